@@ -1,30 +1,44 @@
 #!/usr/bin/env bash
-# Builds every project and runs all tests under Mono; prints "N passed, N failed" and exits non-zero on any failure.
+# Builds every project, starts the program (SQL Server stand-in, FastCGI server, nginx) on a fresh database under
+# run/test, runs all tests under Mono, stops the program, prints "N passed, N failed"; non-zero on any failure.
 set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+. ./settings.env
+export WELNONO_SQL="Data Source=127.0.0.1,$SQL_PORT;Initial Catalog=WELNONO;User ID=sa;Password=sa"
+export WELNONO_URL="http://127.0.0.1:$HTTP_PORT"
 XUNIT=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe
+build() { dotnet build "$@" -nologo -v:q -clp:ErrorsOnly || exit 1; }
 
-dotnet build src/SysAdmin/SysAdmin.csproj -nologo -v:q || exit 1
-dotnet build src/RALNEZO/RALNEZO.csproj -nologo -v:q || exit 1
-dotnet build tests/SysAdmin.Tests/SysAdmin.Tests.csproj -nologo -v:q || exit 1
+build stubs/SqlServerStandIn -o stubs/SqlServerStandIn/bin
+build src/Example/Example.csproj
+build tests/SysAdmin.Tests/SysAdmin.Tests.csproj
+for out in src/Example/bin/Debug/net48 tests/SysAdmin.Tests/bin/Debug/net48; do
+  gcc -shared -fPIC -o "$out/libkernel32.so" stubs/kernel32/kernel32.c || exit 1
+done
 
-mkdir -p run
+export RUN=$PWD/run/test
+rm -rf "$RUN"
+mkdir -p "$RUN"
+dotnet stubs/SqlServerStandIn/bin/SqlServerStandIn.dll --port "$SQL_PORT" --data "$RUN/db" --schema src/Database > "$RUN/sql.log" 2>&1 &
+trap "kill $! 2>/dev/null" EXIT
+until grep -q READY "$RUN/sql.log"; do sleep 0.5; done
+
 passed=0; failed=0
 for dll in tests/SysAdmin.Tests/bin/Debug/net48/SysAdmin.Tests.dll; do
   name=$(basename "$dll" .dll)
-  mono "$XUNIT" "$dll" -xml "run/$name.xml" -noshadow
-  if [ -f "run/$name.xml" ]; then
-    read -r t f e <<<"$(python3 - "run/$name.xml" <<'PY'
+  (cd "$(dirname "$dll")" && mono "$XUNIT" "$name.dll" -xml "$RUN/$name.xml" -noshadow)
+  counts=$(python3 - "$RUN/$name.xml" <<'PY'
 import sys, xml.etree.ElementTree as ET
-a = ET.parse(sys.argv[1]).getroot().find('assembly')
-print(a.get('total'), a.get('failed'), a.get('errors'))
+try:
+    a = ET.parse(sys.argv[1]).getroot().find('assembly')
+    print(int(a.get('total')) - int(a.get('failed')) - int(a.get('skipped')), int(a.get('failed')) + int(a.get('errors')))
+except Exception:
+    print(0, 1)
 PY
-)"
-    passed=$((passed + t - f)); failed=$((failed + f + e))
-  else
-    failed=$((failed + 1))
-  fi
+)
+  read -r p f <<<"$counts"
+  passed=$((passed + p)); failed=$((failed + f))
 done
 echo "$passed passed, $failed failed"
 [ "$failed" -eq 0 ] && [ "$passed" -gt 0 ]
