@@ -11,21 +11,21 @@ XUNIT=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.ex
 build() { dotnet build "$@" -nologo -v:q -clp:ErrorsOnly || exit 1; }
 
 build stubs/SqlServerStandIn -o stubs/SqlServerStandIn/bin
+build src/App.vbproj
 build src/Example/Example.csproj
 build tests/SysAdmin.Tests/SysAdmin.Tests.csproj
+build tests/App.Tests/App.Tests.vbproj
 for out in src/Example/bin/Debug/net48 tests/SysAdmin.Tests/bin/Debug/net48; do
   gcc -shared -fPIC -o "$out/libkernel32.so" stubs/kernel32/kernel32.c || exit 1
 done
 
 export RUN=$PWD/run/test
 rm -rf "$RUN"
-mkdir -p "$RUN"
-dotnet stubs/SqlServerStandIn/bin/SqlServerStandIn.dll --port "$SQL_PORT" --data "$RUN/db" --schema src/Database > "$RUN/sql.log" 2>&1 &
-trap "kill $! 2>/dev/null" EXIT
-until grep -q READY "$RUN/sql.log"; do sleep 0.5; done
+./start.sh || exit 1
+trap './stop.sh' EXIT
 
 passed=0; failed=0
-for dll in tests/SysAdmin.Tests/bin/Debug/net48/SysAdmin.Tests.dll; do
+for dll in tests/SysAdmin.Tests/bin/Debug/net48/SysAdmin.Tests.dll tests/App.Tests/bin/Debug/net48/App.Tests.dll; do
   name=$(basename "$dll" .dll)
   (cd "$(dirname "$dll")" && mono "$XUNIT" "$name.dll" -xml "$RUN/$name.xml" -noshadow)
   counts=$(python3 - "$RUN/$name.xml" <<'PY'

@@ -211,6 +211,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                 drMnu = ds.Tables(0).Rows(0)
 
                 'Assigning Up Menu Detls to HdnPageQryStrVal
+                Dim StrOldPageId As String = HdnPageQryStrVal.Value
                 HdnPageQryStrVal.Value = FnChkDBNull(drMnu("MId").Trim, "String") + "|"
                 HdnPageQryStrVal.Value += FnChkDBNull(drMnu("ScrId").Trim, "String") + "|"
                 HdnPageQryStrVal.Value += FnChkDBNull(drMnu("MenuPath").Trim, "String") + "|"
@@ -224,6 +225,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                 Else
                     ContUrl = accRights + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
                 End If
+                HdnPageQryStrVal.Value = StrOldPageId
                 drMnu = Nothing
                 RegStrScript = "<SCRIPT language='javascript'>FnLinkUp('" + ContUrl + "')</SCRIPT>"
                 RegisterStartupScript("UpMenu", RegStrScript)
@@ -248,6 +250,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                 drMnu = ds.Tables(0).Rows(0)
 
                 'Assigning Top Menu Detls to HdnPageQryStrVal
+                Dim StrOldPageId As String = HdnPageQryStrVal.Value
                 HdnPageQryStrVal.Value = FnChkDBNull(drMnu("MId").Trim, "String") + "|"
                 HdnPageQryStrVal.Value += FnChkDBNull(drMnu("ScrId").Trim, "String") + "|"
                 HdnPageQryStrVal.Value += FnChkDBNull(drMnu("MenuPath").Trim, "String") + "|"
@@ -260,6 +263,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                     ContUrl = accRights + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
                 End If
 
+                HdnPageQryStrVal.Value = StrOldPageId
                 drMnu = Nothing
                 RegStrScript = "<SCRIPT language='javascript'>FnLinkUp('" + ContUrl + "')</SCRIPT>"
                 RegisterStartupScript("CloseMenu", RegStrScript)

@@ -28,6 +28,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
             Else
                 Session("BtnTriggered") = "btnGetIt"
                 If ColGetIt("HasValues") = -1 Then
+                    Dim StrOldPageId As String = HdnPageQryStrVal.Value
                     HdnPageQryStrVal.Value = ColGetIt("MnuId") + "|"
                     HdnPageQryStrVal.Value += ColGetIt("ScreenId") + "|"
                     HdnPageQryStrVal.Value += ColGetIt("MenuPath") + "|"
@@ -51,6 +52,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                     Else
                         Response.Redirect(ColGetIt("PageType"), False)
                     End If
+                    HdnPageQryStrVal.Value = StrOldPageId
                 End If
             End If
         Catch

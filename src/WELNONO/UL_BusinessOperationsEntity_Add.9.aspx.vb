@@ -323,7 +323,7 @@ Partial Class UL_BusinessOperationsEntity_Add
         Try
             ' Focus goes to TXTPrdID only when it is enabled, so a locked form leaves focus where
             ' it is.
-            If IsChildPage() = True Then
+            If IsChildPage = True Then
                 If TXTPrdID.Enabled = True Then SetFocus("TXTPrdID")
             Else
                 If TXTPrdID.Enabled = True Then SetFocus("TXTPrdID")

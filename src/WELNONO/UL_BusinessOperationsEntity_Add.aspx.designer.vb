@@ -436,7 +436,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents GRDOperationDetails As Global.Grid
+    Protected WithEvents GRDOperationDetails As Global.WELNONO.Grid
 
     '''<summary>
     '''GRDSettlementDetails control.
@@ -445,7 +445,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents GRDSettlementDetails As Global.Grid
+    Protected WithEvents GRDSettlementDetails As Global.WELNONO.Grid
 
     '''<summary>
     '''HDNBrId control.

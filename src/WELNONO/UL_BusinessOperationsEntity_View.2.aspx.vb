@@ -102,7 +102,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
     '       Revision History        ******************
     '       Revised On :       03.25.09/ 03/26/09
     '****************************************************************************
-    Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
             btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
             Dim blnCheck As Object

@@ -5,7 +5,6 @@ Imports System.Web.HttpContext
 Imports System.xml
 Imports TTSelector
 Imports TTEnterprise
-Imports System.Enum
 Imports WELNONOFRW.FRW.TTApplicationManager
 Imports WELNONOFRW.FRW.TTAuditTrail
 Imports WELNONOFRW.FRW.TTReportSelection

@@ -68,7 +68,7 @@ Partial Public Class UL_ChrgBOLnk_Add
             ' UNQID must be set before the menu check and the audit call, which both pass it.
             Session("UNQID") = Session.SessionID
 
-            validate = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            validate = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
             ' Only "-1" in the first element counts as a valid menu right; any other value takes
             ' this branch, with validate(1) holding the message.
             If validate(0) <> "-1" Then

@@ -113,7 +113,7 @@ Partial Public Class UL_FMarking_Add
 
                 FnFillcombo(CBOCertType, "TAXEXMP")
                 FnFillcombo(CBOTaxReason, "EXMPTYPE")
-                FnFillcombo(CBOAutoMaturity, "TAXEXMP")
+                FnFillcombo(CBOAutoMaturity, "AUTOMATURITY")
                 Format(TTDCertIssDt.Text, Global_asax.DateFormat)
                 Format(TTDEndDt.Text, Global_asax.DateFormat)
                 If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then

@@ -59,7 +59,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
             Session("UNQID") = Session.SessionID       'Session("UNQID") variable and the value is required for security check and other details are stores in SecurityTable.
             ' Element 0 is "-1" when the menu is allowed. Any other value is a refusal, and
             ' element 1 then holds the message to show.
-            arrMnuAction = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, SESS.TBName), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            arrMnuAction = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
             'Call the "Security" class and to the varify the user security for the given information for corresponding user.
             '-----In this function for given information user role is varified, summary will search and case management role is varified and user branch authorization is varified
             '-----all this info is passed as a parameters

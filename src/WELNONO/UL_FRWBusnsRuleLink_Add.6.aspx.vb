@@ -264,7 +264,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
     Private Function FnAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal strCaptn As String, _
                                  ByVal StrName As String, ByVal ResValue As String) As String
         Dim blnAsgnd As Boolean
-        Dim StrXpath As String, ndeDtltable As Xml.XmlNodeList, xmNode As XmlNode
+        Dim StrXpath As String, ndeDtltable As System.Xml.XmlNodeList, xmNode As XmlNode
         Try
             blnAsgnd = False
             ' A Nothing or empty ResValue never changes the caption, and the original caption is
@@ -435,7 +435,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
                 Select Case incr
                     ' The value must exist in CBOCallerType, so the list has to be filled before
                     ' this runs.
-                    Case 3 : CBOCallerType.Items.FindByValue(StrCtrlTag(3).ToString).Selected = True
+                    Case 3 : CBOCallerType.ClearSelection() : CBOCallerType.Items.FindByValue(StrCtrlTag(3).ToString).Selected = True
                     Case 4 : CType(TXTCallerTypeId, TextBox).Text = StrCtrlTag(4).ToString
                     Case Else
                 End Select

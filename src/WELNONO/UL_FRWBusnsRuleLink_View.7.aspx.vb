@@ -440,7 +440,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
             For i As Integer = 3 To StrData.Length - 1
                 Select Case i
                     Case 3
-                        CBOCallerType.Items.FindByValue(StrData(3).ToString()).Selected = True
+                        CBOCallerType.ClearSelection() : CBOCallerType.Items.FindByValue(StrData(3).ToString()).Selected = True
                     Case 4
                         TXTCallerTypeId.Text = StrData(4).ToString()
                 End Select

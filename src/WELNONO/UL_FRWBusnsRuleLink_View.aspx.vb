@@ -277,7 +277,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
     '''<summary>
     '''GRDGRDBRDetails control.
     '''</summary>
-    Protected WithEvents GRDGRDBRDetails As Global.Grid
+    Protected WithEvents GRDGRDBRDetails As Global.WELNONO.Grid
 
     '''<summary>
     '''HDNOprBrID control.

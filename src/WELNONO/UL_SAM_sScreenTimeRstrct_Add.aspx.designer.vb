@@ -234,7 +234,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents GRDAddress As Global.Grid
+    Protected WithEvents GRDAddress As Global.WELNONO.Grid
 
     '''<summary>
     '''HDNHdnOprBrId control.

@@ -328,7 +328,7 @@ Partial Public Class UL_UserLeaveBlock_Add
             Throw
         End Try
     End Sub
-    Private Sub ProcAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal DView As DataView)
+    Private Sub ProcAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal DView As DataView)
         Dim strPgCtlName As String
         Try
 
@@ -358,7 +358,7 @@ Partial Public Class UL_UserLeaveBlock_Add
     End Sub
 #Region "AsgnValToCaptn"
 #End Region
-    Private Sub ProcAsgnValToCaptn(ByRef xmlDoc As Xml.XmlDocument)
+    Private Sub ProcAsgnValToCaptn(ByRef xmlDoc As System.Xml.XmlDocument)
         Try
 
             Dim strScrId As String

@@ -164,8 +164,8 @@ Partial Public Class UL_UserLeaveBlock_Add
     ''' These page names are plain strings, so renaming either page file is not caught at compile
     ''' time.
     ''' </summary>
-    Dim StrOpenPageName As String = "UL_UserAdministration_View.aspx"
-    Dim StrAddPageName As String = "UL_UserAdministration_Add.aspx"
+    Dim StrOpenPageName As String = "UL_UserLeaveBlock_Add.aspx"
+    Dim StrAddPageName As String = "UL_UserLeaveBlock_Add.aspx"
 
     ''' <summary>
     ''' The field initializers above run inside this constructor, after the base Page constructor

@@ -93,7 +93,7 @@ Partial Public Class UL_UserLeaveUnBlock_Add
                 ' The caption XML and the dataset schema are built only on the first load. They
                 ' are kept in ViewState, and postbacks read them back in the Else branch.
                 StrXmlCaption = FnXMLforCaption()
-                Dim xmlDoc As New Xml.XmlDocument
+                Dim xmlDoc As New System.Xml.XmlDocument
                 xmlDoc.LoadXml(StrXmlCaption)
                 ProcAsgnValToCaptn(xmlDoc)
                 StrXmlCaption = xmlDoc.InnerXml()

@@ -104,8 +104,8 @@ Namespace WELNONO
                 FnRetriveFromDs()
                 ViewState("ClrKeyFlds") = False
                 ViewState("ClrNonKeyFlds") = False
-                FnShowNonKeyFlds()
-                FnEnableBtnCtls()
+                FnShowNonKeyFlds(True, True)
+                FnEnableBtnCtls(True)
             Catch
                 Throw
             End Try
@@ -128,8 +128,8 @@ Namespace WELNONO
                 FnRetriveFromDs()
                 ViewState("ClrKeyFlds") = False
                 ViewState("ClrNonKeyFlds") = True
-                FnShowNonKeyFlds()
-                FnEnableBtnCtls()
+                FnShowNonKeyFlds(True, True)
+                FnEnableBtnCtls(True)
             Catch
                 Throw
             End Try
@@ -177,7 +177,7 @@ Namespace WELNONO
                 FnShowNonKeyFlds(True, False)
                 FnEnableCtls(False)
                 FnEnableSubCtls(False)
-                FnEnableBtnCtls()
+                FnEnableBtnCtls(True)
             Catch
                 Throw
             End Try

@@ -168,8 +168,8 @@ Partial Public Class UL_UserLeaveUnBlock_Add : Inherits System.Web.UI.Page
     ''' These file names are held as plain strings, so renaming either page means updating them here
     ''' as well.
     ''' </summary>
-    Dim StrOpenPageName As String = "UL_UserAdministration_View.aspx"
-    Dim StrAddPageName As String = "UL_UserAdministration_Add.aspx"
+    Dim StrOpenPageName As String = "UL_UserLeaveUnBlock_Add.aspx"
+    Dim StrAddPageName As String = "UL_UserLeaveUnBlock_Add.aspx"
 #End Region
 
 End Class

@@ -35,7 +35,7 @@ Namespace WELNONO
             Dim stript As String
             Dim StrMnuValid As String()
             Dim strPageElementSecurity As String
-            Dim objDocument As Xml.XmlDocument
+            Dim objDocument As System.Xml.XmlDocument
             Dim strJhi As String
             Try
                 ' Session.Timeout is in minutes and setTimeout expects milliseconds. For example,
@@ -124,7 +124,7 @@ Namespace WELNONO
                     ProcAsgnEntValues()
                     ' The captions must be applied to the document before InnerXml is read back.
                     StrXmlCaption = FnXMLforCaption()
-                    objDocument = New Xml.XmlDocument()
+                    objDocument = New System.Xml.XmlDocument()
                     objDocument.LoadXml(StrXmlCaption)
                     ProcAsgnValToCaptn(objDocument)
                     StrXmlCaption = objDocument.InnerXml

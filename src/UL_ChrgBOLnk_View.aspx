@@ -1,0 +1,135 @@
+<%@ Page Inherits="WELNONO.UL_ChrgBOLnk_Add" %>
+<%@ Register TagPrefix="TT" Namespace="TTtext.FRW" Assembly="App" %>
+<%@ Register TagPrefix="GR" Namespace="WELNONO" Assembly="App" %>
+<!DOCTYPE html>
+<html>
+<head>
+    <title>Charge BO Link - View</title>
+    <script type="text/javascript" src="/Includes/TTScript.js"></script>
+</head>
+<body>
+<form id="frmChrgBOLnkView" runat="server">
+    <table width="100%" border="0" cellspacing="0" style="background:#dde">
+        <tr>
+            <td><b><asp:Label id="LBLCmpName" runat="server" /></b></td>
+            <td id="tdBankName" runat="server"></td>
+            <td id="tdPrdDesc" runat="server"></td>
+            <td align="right">Business date:</td>
+            <td id="tdBusDt" runat="server"></td>
+            <td align="right">
+                <input type="button" id="btnChildMnu" value="Menu" onclick="var d=document.getElementById('divChildMnu');d.style.display=d.style.display=='none'?'':'none';" runat="server" />
+                <input type="button" id="BtnHome" value="Home" onclick="FnLinkUp('/UI_login.aspx')" runat="server" />
+                <input type="button" id="BtnLogout" value="Log out" onclick="FnLinkUp('/UI_login.aspx?LOGOUT=Y')" runat="server" />
+                <input type="button" id="BtnExit" value="Exit" onclick="FnLinkUp('/UI_login.aspx')" runat="server" />
+                <input type="button" id="BtnHelp" value="Help" style="display:none" runat="server" />
+            </td>
+        </tr>
+        <tr><td id="tdMenuPath" colspan="6" runat="server"></td></tr>
+    </table>
+    <div id="divChildMnu" style="display:none"><asp:Xml id="Xml1" runat="server" /><asp:Xml id="Xml2" runat="server" /></div>
+
+    <table width="100%" border="0" style="background:#eef">
+        <tr>
+            <td><div id="TTToolBar"></div></td>
+            <td align="right">
+                Get It <input type="text" id="txtGetIt" size="8" runat="server" />
+                <input type="button" id="btnGetIt" value="Go" runat="server" />
+                <input type="button" id="BtnParent" value="Up" runat="server" />
+                <input type="button" id="BtnClose" value="Close" runat="server" />
+            </td>
+        </tr>
+    </table>
+
+    <h3><asp:Label id="LTXTPGCaption" runat="server" /></h3>
+
+    <div id="divKeyF" runat="server">
+        <table>
+            <tr>
+                <td><asp:Label id="LTXTPrdID" runat="server" /><asp:Label id="VTXTPrdID" Text="*" ForeColor="Red" runat="server" /></td><td><TT:TTtext id="TXTPrdID" runat="server" />
+                    <input type="button" id="TTFTXTPrdID" value="..." class="find" style="display:none" runat="server" />
+                    <asp:TextBox id="DTXTPrdID" ReadOnly="true" BorderStyle="None" runat="server" /></td>
+                <td><asp:Label id="LTXTPrdChrgID" runat="server" /><asp:Label id="VTXTPrdChrgID" Text="*" ForeColor="Red" runat="server" /></td><td><TT:TTtext id="TXTPrdChrgID" runat="server" />
+                    <input type="button" id="TTFTXTPrdChrgID" value="..." class="find" style="display:none" runat="server" />
+                    <asp:TextBox id="DTXTPrdChrgID" ReadOnly="true" BorderStyle="None" runat="server" /></td>
+            </tr>
+        </table>
+    </div>
+
+    <div id="divDet" runat="server">
+        <table>
+            <tr>
+                <td><asp:Label id="LTXTChrgBOID" runat="server" /><asp:Label id="VTXTChrgBOID" Text="*" ForeColor="Red" runat="server" /></td><td><TT:TTtext id="TXTChrgBOID" runat="server" />
+                    <input type="button" id="TTFTXTChrgBOID" value="..." class="find" style="display:none" runat="server" />
+                    <asp:TextBox id="DTXTChrgBOID" ReadOnly="true" BorderStyle="None" runat="server" /></td>
+                <td><asp:Label id="LTXTAcctID" runat="server" /></td><td><TT:TTtext id="TXTAcctID" runat="server" /></td>
+            </tr>
+            <tr>
+                <td></td><td><asp:CheckBox id="CHKAllowSingleTime" runat="server" /> <asp:Label id="LCHKAllowSingleTime" runat="server" /></td>
+                <td></td><td><asp:CheckBox id="CHKIsAdjChrg" runat="server" /> <asp:Label id="LCHKIsAdjChrg" runat="server" /></td>
+            </tr>
+            <tr>
+                <td><asp:Label id="LTXTAppAcctSPName" runat="server" /></td><td><TT:TTtext id="TXTAppAcctSPName" runat="server" /></td>
+                <td><asp:Label id="LTXTYrsCalcSPName" runat="server" /></td><td><TT:TTtext id="TXTYrsCalcSPName" runat="server" /></td>
+            </tr>
+            <tr>
+                <td><asp:Label id="LTXTMnsCalcSPName" runat="server" /></td><td><TT:TTtext id="TXTMnsCalcSPName" runat="server" /></td>
+                <td><asp:Label id="LTXTDaysCalcSPName" runat="server" /></td><td><TT:TTtext id="TXTDaysCalcSPName" runat="server" /></td>
+            </tr>
+            <tr>
+                <td><asp:Label id="LTXTAmtCalcSPName" runat="server" /></td><td><TT:TTtext id="TXTAmtCalcSPName" runat="server" /></td>
+            </tr>
+        </table>
+        <table>
+            <tr>
+                <td><asp:Label id="LTXTChargeId" runat="server" /><asp:Label id="VTXTChargeId" Text="*" ForeColor="Red" runat="server" /></td><td><TT:TTtext id="TXTChargeId" runat="server" />
+                    <input type="button" id="TTFTXTChargeId" value="..." class="find" style="display:none" runat="server" />
+                    <asp:TextBox id="DTXTChargeId" ReadOnly="true" BorderStyle="None" runat="server" /></td>
+            </tr>
+        </table>
+        <p><b><asp:Label id="LTXTGN_" runat="server" /></b><asp:Label id="VGRDChrgDetls" runat="server" /></p>
+        <GR:Grid id="GRDChrgDetls" Columns="ChargeId,DChargeId" runat="server" />
+        <input type="button" id="btnAddToGRDChrgDetls" value="Add" onclick="WGrdAdd('GRDChrgDetls')" runat="server" />
+    </div>
+
+    <table width="100%" border="1" cellspacing="0" style="margin-top:12px;font-size:small">
+        <tr>
+            <td id="sbUsrPnl" runat="server"></td>
+            <td id="sbDatePnl" runat="server"></td>
+            <td id="sbOprTag" runat="server"></td>
+            <td id="sbRecStatus" runat="server"></td>
+            <td id="sbRecModifiedStatus" runat="server"></td>
+            <td id="sbModifiedBy" runat="server"></td>
+            <td id="sbModifiedDate" runat="server"></td>
+            <td><asp:Label id="sbProcess" runat="server" /> <asp:Label id="msgvalue" runat="server" /></td>
+        </tr>
+    </table>
+
+    <input type="hidden" id="Hdnxml" runat="server" />
+    <input type="hidden" id="HDN_HDU_PK_ID" runat="server" />
+    <input type="hidden" id="HdnDynTlBrChange" runat="server" />
+    <input type="hidden" id="HDN_URL" runat="server" />
+    <input type="hidden" id="HDNDisableAll" runat="server" />
+    <input type="hidden" id="HDNOprBrID" runat="server" />
+    <input type="hidden" id="HDNSetlmntId" runat="server" />
+    <input type="hidden" id="HDNUIMapID" runat="server" />
+    <input type="hidden" id="HDNCommon" runat="server" />
+    <input type="hidden" id="HdnPageQryStrVal" runat="server" />
+    <input type="hidden" id="HdnScrType" runat="server" />
+    <input type="hidden" id="HdnErrMsgvalue" runat="server" />
+    <input type="hidden" id="ToolTxt" runat="server" />
+    <input type="hidden" id="PrevToolTxt" runat="server" />
+    <input type="hidden" id="HdnErrMsgTxt" runat="server" />
+    <input type="hidden" id="HdnMenuID" runat="server" />
+    <input type="hidden" id="HdnScreenID" runat="server" />
+    <input type="hidden" id="hdndt" runat="server" />
+    <input type="hidden" id="HdnStrTag" runat="server" />
+    <input type="hidden" id="hdnGrdRecStatus" runat="server" />
+    <div style="display:none">
+        <input type="button" id="btnToolHidden" runat="server" />
+        <input type="button" id="btnHidden" runat="server" />
+        <input type="button" id="btnGHUHidden" runat="server" />
+        <input type="button" id="btnHdnErrMsg" runat="server" />
+    </div>
+</form>
+</body>
+</html>

@@ -1,0 +1,121 @@
+<%@ Page Inherits="WELNONO.UL_SAMSequenceCreator_View" %>
+<%@ Register TagPrefix="TT" Namespace="TTtext.FRW" Assembly="App" %>
+<%@ Register TagPrefix="GR" Namespace="WELNONO" Assembly="App" %>
+<!DOCTYPE html>
+<html>
+<head>
+    <title>Sequence Creator - View</title>
+    <script type="text/javascript" src="/Includes/TTScript.js"></script>
+</head>
+<body>
+<form id="frmSAMSequenceCreatorView" runat="server">
+    <table width="100%" border="0" cellspacing="0" style="background:#dde">
+        <tr>
+            <td><b><asp:Label id="LBLCmpName" runat="server" /></b></td>
+            <td id="tdBankName" runat="server"></td>
+            <td id="tdPrdDesc" runat="server"></td>
+            <td align="right">Business date:</td>
+            <td id="tdBusDt" runat="server"></td>
+            <td align="right">
+                <input type="button" id="btnChildMnu" value="Menu" onclick="var d=document.getElementById('divChildMnu');d.style.display=d.style.display=='none'?'':'none';" runat="server" />
+                <input type="button" id="BtnHome" value="Home" onclick="FnLinkUp('/UI_login.aspx')" runat="server" />
+                <input type="button" id="BtnLogout" value="Log out" onclick="FnLinkUp('/UI_login.aspx?LOGOUT=Y')" runat="server" />
+                <input type="button" id="BtnExit" value="Exit" onclick="FnLinkUp('/UI_login.aspx')" runat="server" />
+                <input type="button" id="BtnHelp" value="Help" style="display:none" runat="server" />
+            </td>
+        </tr>
+        <tr><td id="tdMenuPath" colspan="6" runat="server"></td></tr>
+    </table>
+    <div id="divChildMnu" style="display:none"><asp:Xml id="Xml1" runat="server" /><asp:Xml id="Xml2" runat="server" /></div>
+
+    <table width="100%" border="0" style="background:#eef">
+        <tr>
+            <td><div id="TTToolBar"></div></td>
+            <td align="right">
+                Get It <input type="text" id="txtGetIt" size="8" runat="server" />
+                <input type="button" id="btnGetIt" value="Go" runat="server" />
+                <input type="button" id="BtnParent" value="Up" runat="server" />
+                <input type="button" id="BtnClose" value="Close" runat="server" />
+            </td>
+        </tr>
+    </table>
+
+    <h3><asp:Label id="LTXTPGCaption" runat="server" /></h3>
+
+    <div id="divKeyF" runat="server">
+        <table>
+            <tr>
+                <td><asp:Label id="LTXTPurpose" runat="server" /><asp:Label id="VTXTPurpose" Text="*" ForeColor="Red" runat="server" /></td>
+                <td><TT:TTtext id="TXTPurpose" runat="server" />
+                    <input type="button" id="TTFTXTPurpose" value="..." class="find" style="display:none" runat="server" />
+                    <asp:TextBox id="DTXTPurpose" ReadOnly="true" BorderStyle="None" runat="server" /></td>
+            </tr>
+        </table>
+    </div>
+
+    <div id="divDet" runat="server">
+        <table>
+            <tr>
+                <td><asp:Label id="LTXTLocation" runat="server" /><asp:Label id="VTXTLocation" Text="*" ForeColor="Red" runat="server" /></td><td><TT:TTtext id="TXTLocation" runat="server" /></td>
+                <td><asp:Label id="LTXTPrefix" runat="server" /></td><td><TT:TTtext id="TXTPrefix" runat="server" /></td>
+                <td><asp:Label id="LTXTSufix" runat="server" /></td><td><TT:TTtext id="TXTSufix" runat="server" /></td>
+            </tr>
+            <tr>
+                <td><asp:Label id="LTXTInitialVal" runat="server" /></td><td><TT:TTtext id="TXTInitialVal" runat="server" /></td>
+                <td><asp:Label id="LTXTCurrentVal" runat="server" /></td><td><TT:TTtext id="TXTCurrentVal" runat="server" /></td>
+                <td><asp:Label id="LTXTIncBy" runat="server" /></td><td><TT:TTtext id="TXTIncBy" runat="server" /></td>
+            </tr>
+            <tr>
+                <td><asp:Label id="LTXTMaximum" runat="server" /></td><td><TT:TTtext id="TXTMaximum" runat="server" /></td>
+                <td><asp:Label id="LTXTPresentYear" runat="server" /></td><td><TT:TTtext id="TXTPresentYear" runat="server" /></td>
+                <td><asp:Label id="LTXTPresentMonth" runat="server" /></td><td><TT:TTtext id="TXTPresentMonth" runat="server" /></td>
+            </tr>
+            <tr>
+                <td><asp:Label id="LTXTFormatDigit" runat="server" /></td><td><TT:TTtext id="TXTFormatDigit" runat="server" /></td>
+            </tr>
+        </table>
+        <p><b><asp:Label id="LTXTGN_SubRules" runat="server" /></b><asp:Label id="VGRDGRDItems" runat="server" /></p>
+        <GR:Grid id="GRDGRDItems" Columns="Location,PresentYear,PresentMonth,CurrentVal" runat="server" />
+        <input type="button" id="btnAddToGRDGRDItems" value="Add" onclick="WGrdAdd('GRDGRDItems')" runat="server" />
+    </div>
+
+    <table width="100%" border="1" cellspacing="0" style="margin-top:12px;font-size:small">
+        <tr>
+            <td id="sbUsrPnl" runat="server"></td>
+            <td id="sbDatePnl" runat="server"></td>
+            <td id="sbOprTag" runat="server"></td>
+            <td id="sbRecStatus" runat="server"></td>
+            <td id="sbRecModifiedStatus" runat="server"></td>
+            <td id="sbModifiedBy" runat="server"></td>
+            <td id="sbModifiedDate" runat="server"></td>
+            <td><asp:Label id="sbProcess" runat="server" /> <asp:Label id="msgvalue" runat="server" /></td>
+        </tr>
+    </table>
+
+    <input type="hidden" id="HDNCommon" runat="server" />
+    <input type="hidden" id="HdnPageQryStrVal" runat="server" />
+    <input type="hidden" id="HdnScrType" runat="server" />
+    <input type="hidden" id="HdnErrMsgvalue" runat="server" />
+    <input type="hidden" id="ToolTxt" runat="server" />
+    <input type="hidden" id="PrevToolTxt" runat="server" />
+    <input type="hidden" id="HdnErrMsgTxt" runat="server" />
+    <input type="hidden" id="HdnMenuID" runat="server" />
+    <input type="hidden" id="HdnScreenID" runat="server" />
+    <input type="hidden" id="Hdnxml" runat="server" />
+    <input type="hidden" id="hdndt" runat="server" />
+    <input type="hidden" id="HdnStrTag" runat="server" />
+    <input type="hidden" id="HDN_HDU_PK_ID" runat="server" />
+    <input type="hidden" id="HdnDynTlBrChange" runat="server" />
+    <input type="hidden" id="HDN_URL" runat="server" />
+    <input type="hidden" id="HDNDisableAll" runat="server" />
+    <input type="hidden" id="hdnGrdRecStatus" runat="server" />
+    <input type="hidden" id="HDNOprBrID" runat="server" />
+    <div style="display:none">
+        <input type="button" id="btnToolHidden" runat="server" />
+        <input type="button" id="btnHidden" runat="server" />
+        <input type="button" id="btnGHUHidden" runat="server" />
+        <input type="button" id="btnHdnErrMsg" runat="server" />
+    </div>
+</form>
+</body>
+</html>
