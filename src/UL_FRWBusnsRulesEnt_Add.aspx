@@ -1,4 +1,4 @@
-<%@ Page AutoEventWireup="false" Inherits="WELNONO.UL_FRWBusnsRulesEnt_Add" %>
+<%@ Page Inherits="WELNONO.UL_FRWBusnsRulesEnt_Add" %>
 <%@ Register TagPrefix="TT" Namespace="TTtext.FRW" Assembly="App" %>
 <%@ Register TagPrefix="GR" Namespace="WELNONO" Assembly="App" %>
 <!DOCTYPE html>

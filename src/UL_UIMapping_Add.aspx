@@ -1,4 +1,4 @@
-<%@ Page Inherits="WELNONO.UL_UIMapping_Add" AutoEventWireup="false" %>
+<%@ Page Inherits="WELNONO.UL_UIMapping_Add" %>
 <%@ Register TagPrefix="TT" Namespace="TTtext.FRW" Assembly="App" %>
 <%@ Register TagPrefix="GR" Namespace="WELNONO" Assembly="App" %>
 <!DOCTYPE html>

@@ -1,4 +1,4 @@
-<%@ Page Inherits="WELNONO.UL_UIMapping_View" AutoEventWireup="false" %>
+<%@ Page Inherits="WELNONO.UL_UIMapping_View" %>
 <%@ Register TagPrefix="TT" Namespace="TTtext.FRW" Assembly="App" %>
 <%@ Register TagPrefix="GR" Namespace="WELNONO" Assembly="App" %>
 <!DOCTYPE html>

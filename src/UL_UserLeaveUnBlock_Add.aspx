@@ -1,4 +1,4 @@
-<%@ Page Inherits="WELNONO.UL_UserLeaveUnBlock_Add" AutoEventWireup="false" %>
+<%@ Page Inherits="WELNONO.UL_UserLeaveUnBlock_Add" %>
 <%@ Register TagPrefix="TT" Namespace="TTtext.FRW" Assembly="App" %>
 <%@ Register TagPrefix="TD" Namespace="TTDateWeb.TTControl" Assembly="App" %>
 <%@ Register TagPrefix="GR" Namespace="WELNONO" Assembly="App" %>

@@ -42,15 +42,18 @@ Public Class ScreenEntityTests
     Public Sub BranchEntity_AddFetchModifyViewDelete()
         Dim objSession As HttpSession = FnOpen(StrBranchAdd)
         Dim dicKey As New Dictionary(Of String, String) From {{"TXTBrId", FnKey("B")}}
+        Assert.Contains(">Extension counter</option>", objSession.Html)
 
         ProcAct(objSession, "N", Nothing, dicKey)
         ProcAct(objSession, "C", "confirmed", New Dictionary(Of String, String) From {
-            {"TXTBrName", "Main Street"}, {"TXTBrManager", "R. Iyer"}, {"TXTBrMICR", "400002001"},
+            {"TXTBrName", "Main Street"}, {"TXTBrManager", "R. Iyer"}, {"CBOBrType", "BR"}, {"CBOBrLCy", "INR"},
             {"TTDDtofBegin", "01/04/2020"}, {"Hdnxml", "12 Main Street"}})
 
         objSession.Toolbar("Z")
         ProcAct(objSession, "M", Nothing, dicKey)
         Assert.Equal("Main Street", objSession.FieldValue("TXTBrName"))
+        Assert.Equal("BR", objSession.FieldValue("CBOBrType"))
+        Assert.Equal("INR", objSession.FieldValue("CBOBrLCy"))
         Assert.Equal("01/04/2020", objSession.FieldValue("TTDDtofBegin"))
         Assert.Equal("12 Main Street", objSession.FieldValue("Hdnxml"))
         ProcAct(objSession, "F", "draft", New Dictionary(Of String, String) From {{"TXTBrName", "Main Street East"}})

@@ -142,7 +142,8 @@ Namespace WELNONO
             Return XDoc.SelectNodes("/ROWS/ROW")
         End Function
 
-        ' Client side: rebuilds both hidden fields from the table whenever a cell, a delete box or the row count changes.
+        ' Client side: rebuilds both hidden fields from the table whenever a cell, a delete box or the row count changes;
+        ' a new row takes the values of the page's entry fields named after its columns (TXT<Column>, CBO<Column>, ...).
         Private Const StrGridScript As String = _
             "function WGrdEsc(s){return s.replace(/&/g,'&amp;').replace(/</g,'&lt;').replace(/>/g,'&gt;');}" & vbLf & _
             "function WGrdSync(id){var t=document.getElementById(id+'_tbl');var cols=t.getAttribute('data-cols').split(',');" & _
@@ -154,7 +155,9 @@ Namespace WELNONO
             "document.getElementById(id+'_del').value=(old+del=='')?'':'<ROWS>'+old+del+'</ROWS>';}" & vbLf & _
             "function WGrdAdd(id){var t=document.getElementById(id+'_tbl');var n=t.getAttribute('data-cols').split(',').length;" & _
             "var tr=t.insertRow(-1);var td=tr.insertCell(-1);td.innerHTML='<input type=""checkbox"" onclick=""WGrdSync(\''+id+'\')"" />';" & _
-            "for(var c=0;c<n;c++){td=tr.insertCell(-1);td.innerHTML='<input type=""text"" onchange=""WGrdSync(\''+id+'\')"" />';}}"
+            "var cols=t.getAttribute('data-cols').split(','),pf=['TXT','TTN','CBO','TTD','TIM'];" & _
+            "for(var c=0;c<n;c++){td=tr.insertCell(-1);td.innerHTML='<input type=""text"" onchange=""WGrdSync(\''+id+'\')"" />';" & _
+            "for(var p=0;p<pf.length;p++){var f=document.getElementById(pf[p]+cols[c]);if(f){td.firstChild.value=f.value;break;}}}WGrdSync(id);}"
 
     End Class
 

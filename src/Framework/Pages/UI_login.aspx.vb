@@ -128,6 +128,8 @@ Namespace WELNONO
                 End If
                 pnlLogin.Visible = False
                 pnlMenu.Visible = True
+                ' Up and Close of a screen land on this menu: the one-shot flag they set is spent here.
+                Session.Remove("BtnTriggered")
                 lblUser.Text = HttpUtility.HtmlEncode(Session("evUsrId") & " [" & Session("evJobRole") & "], branch " & Session("evBrId"))
 
                 cnnMenu = Global_asax.FnGetConnection()
