@@ -77,6 +77,11 @@ Public Class HostTests
         Assert.Contains("draft", objSession.MessageText())
         objSession.AnswerMessage()
 
+        ' Print: P opens the report viewer with the stored record.
+        Assert.Contains("window.open('/Includes/TTReport.aspx'", objSession.Toolbar("P"))
+        Assert.Contains("<td>REC</td>", objSession.GetPage("/Includes/TTReport.aspx"))
+        objSession.GetPage(StrSeqAdd)
+
         ' View: V opens the view page with the stored record; Z there returns to an empty entry page.
         objSession.Toolbar("Z")
         objSession.Toolbar("V", New Dictionary(Of String, String) From {{"TXTPurpose", StrKey}})

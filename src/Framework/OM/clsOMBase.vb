@@ -125,7 +125,7 @@ Namespace WELNONO.SAM.OM
         '----------------------------------------------------------------------------------------------------------------------
         'FUNCTION      : FnSetToDB
         'PURPOSE       : Write path: F saves a draft, C confirms into unauthorised, A approves, R rejects, E executes,
-        '                P prints (no report exists). F and C arrive after the mode letter (NF, MC, GF ..); with N the
+        '                P prints (the report viewer shows the stored record). F and C arrive after the mode letter (NF, MC, GF ..); with N the
         '                key must be free.
         '----------------------------------------------------------------------------------------------------------------------
         Public Function FnSetToDB(ByVal Xml As String, Optional ByVal AllowOverride As Boolean = False) As String()
@@ -139,7 +139,7 @@ Namespace WELNONO.SAM.OM
                     Case "E"
                         Return FnReply(XDoc, True, "Process", "")
                     Case "P"
-                        Return FnReply(XDoc, False, "Validations", "No report is available for this screen")
+                        Return FnPrintRecord(XDoc)
                     Case Else
                         Return FnReply(XDoc, True, "", "")
                 End Select
@@ -230,6 +230,26 @@ Namespace WELNONO.SAM.OM
             Catch
                 Throw
             End Try
+        End Function
+
+        '----------------------------------------------------------------------------------------------------------------------
+        'FUNCTION      : FnPrintRecord
+        'PURPOSE       : P: hands the stored record (the DETAIL a fetch gives) to the report viewer through the session and
+        '                returns its address in TBLCONTROLDEF.URL, which the page opens
+        '----------------------------------------------------------------------------------------------------------------------
+        Private Function FnPrintRecord(ByVal XDoc As XmlDocument) As String()
+            Dim StrKeys() As String = FnKeyValues(XDoc)
+            Dim StrMsg As String = FnCheckKeys(StrKeys)
+            If StrMsg <> "" Then Return FnReply(XDoc, False, "Validations", StrMsg)
+            Dim XRpt As XmlDocument = FnLoadMessage("<MESSAGE><ENTVARS/><DETAIL/><ERRMSG/></MESSAGE>")
+            Using cnn As SqlClient.SqlConnection = WELNONO.Global_asax.FnGetConnection()
+                Dim drRec As DataRow = FnReadRecord(cnn, StrKeys)
+                If drRec Is Nothing Then Return FnReply(XDoc, False, "Validations", FnKeyText(StrKeys) & " does not exist")
+                ProcFillRecord(cnn, XRpt, StrKeys, drRec)
+            End Using
+            HttpContext.Current.Session("TTReport") = FnDetail(XRpt).OuterXml
+            ProcSetField(FnTableElement(XDoc, "TBLCONTROLDEF"), "URL", "/Includes/TTReport.aspx")
+            Return FnReply(XDoc, True, "", "")
         End Function
 
 #End Region

@@ -1,0 +1,55 @@
+' Stands in for the report viewer the screens open on Print: it shows the record the object manager left in the session.
+Namespace WELNONO
+    '----------------------------------------------------------------------------------------------------------------------
+    'CLASS         : TTReport
+    'PURPOSE       : Shows Session("TTReport") (the DETAIL of the printed record): each table as field/value rows, each
+    '                grid's rows as a table of their own
+    '----------------------------------------------------------------------------------------------------------------------
+    Public Class TTReport
+        Inherits System.Web.UI.Page
+
+        Protected WithEvents litReport As WebControls.Literal
+
+        Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+            Dim StrHtml As New System.Text.StringBuilder
+            Dim XDetail As New XmlDocument
+            Try
+                If CStr(Session("TTReport")) = "" Then
+                    litReport.Text = "No report to show"
+                    Exit Sub
+                End If
+                XDetail.LoadXml(CStr(Session("TTReport")))
+                For Each XTable As XmlNode In XDetail.DocumentElement.ChildNodes
+                    StrHtml.Append("<h3>" & HttpUtility.HtmlEncode(XTable.Name) & "</h3><table border=""1"" cellspacing=""0"">")
+                    For Each XField As XmlNode In XTable.ChildNodes
+                        If XField.InnerText.StartsWith("<ROWS>") Then
+                            StrHtml.Append("<tr><th>" & HttpUtility.HtmlEncode(XField.Name) & "</th><td>" & FnRowsTable(XField.InnerText) & "</td></tr>")
+                        ElseIf XField.InnerText <> "" Then
+                            StrHtml.Append("<tr><th>" & HttpUtility.HtmlEncode(XField.Name) & "</th><td>" & HttpUtility.HtmlEncode(XField.InnerText) & "</td></tr>")
+                        End If
+                    Next
+                    StrHtml.Append("</table>")
+                Next
+                litReport.Text = StrHtml.ToString
+            Catch ex As Exception
+                WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
+                Session("TTErrMsg") = WELNONOFRW.FRW.TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, "en", ex)
+                Response.Redirect("/Includes/TTErrPage.aspx")
+            End Try
+        End Sub
+
+        ' A grid's rows (<ROWS><ROW><Col>v</Col>..</ROW>..</ROWS>) as a table with one column per field.
+        Private Function FnRowsTable(ByVal StrRows As String) As String
+            Dim StrHtml As New System.Text.StringBuilder("<table border=""1"" cellspacing=""0"">")
+            For Each XRow As XmlNode In WELNONO.Grid.FnRows(StrRows)
+                StrHtml.Append("<tr>")
+                For Each XCell As XmlNode In XRow.ChildNodes
+                    StrHtml.Append("<td>" & HttpUtility.HtmlEncode(XCell.InnerText) & "</td>")
+                Next
+                StrHtml.Append("</tr>")
+            Next
+            Return StrHtml.Append("</table>").ToString
+        End Function
+
+    End Class
+End Namespace
