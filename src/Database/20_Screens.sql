@@ -424,6 +424,8 @@ INSERT INTO SAM_tListItem (Purpose, SeqNo, ItemText, ItemValue) VALUES ('TAXEXMP
 INSERT INTO SAM_tListItem (Purpose, SeqNo, ItemText, ItemValue) VALUES ('TAXEXMP', 2, 'Form 15H', '15H')
 INSERT INTO SAM_tListItem (Purpose, SeqNo, ItemText, ItemValue) VALUES ('EXMPTYPE', 1, 'Senior citizen', 'SC')
 INSERT INTO SAM_tListItem (Purpose, SeqNo, ItemText, ItemValue) VALUES ('EXMPTYPE', 2, 'Income below taxable limit', 'BTL')
+INSERT INTO SAM_tListItem (Purpose, SeqNo, ItemText, ItemValue) VALUES ('AUTOMATURITY', 1, 'Yes', 'Y')
+INSERT INTO SAM_tListItem (Purpose, SeqNo, ItemText, ItemValue) VALUES ('AUTOMATURITY', 2, 'No', 'N')
 INSERT INTO SAM_tListItem (Purpose, SeqNo, ItemText, ItemValue) VALUES ('LEAVEREASON', 1, 'Annual leave', 'AL')
 INSERT INTO SAM_tListItem (Purpose, SeqNo, ItemText, ItemValue) VALUES ('LEAVEREASON', 2, 'Sick leave', 'SL')
 INSERT INTO SAM_tListItem (Purpose, SeqNo, ItemText, ItemValue) VALUES ('LEAVEREASON', 3, 'Casual leave', 'CL')

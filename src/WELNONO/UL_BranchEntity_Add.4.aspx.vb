@@ -204,7 +204,9 @@ Partial Public Class UL_BranchEntity_Add
                 FnMsgBoxSettings(XDoc, StrBtnType, StrDefFocus, StrDefEvent)
             Else
                 Select Case Action
-                    Case "F", "V", "D", "N", "M", "R", "H", "G", "U", "PB", "Z", "AP", "P"
+                    Case "F", "V", "D"
+                        'Do nothing
+                    Case "N", "M", "R", "H", "G", "U", "PB", "Z", "AP", "P"
                         StrBtnType = "ok"
                         StrDefFocus = "ok"
                         StrDefEvent = "ok"

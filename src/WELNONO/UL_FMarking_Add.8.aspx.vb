@@ -171,7 +171,7 @@ Partial Class UL_FMarking_Add
             End If
 
             With dsFlds.Tables("TBLCONTROL").Rows(0)
-                .Item("NewReceiptNo") = TXTIFSC.Text.ToString
+                .Item("NewReceiptNo") = TXTOLD_BANKNAME.Text.ToString
                 .Item("OprBrID") = HDNOprBrID.Value.ToString()
             End With
             ''Header and Detail Control Info 
