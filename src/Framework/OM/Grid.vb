@@ -1,7 +1,8 @@
 Namespace WELNONO
 
     ''' <summary>
-    ''' An editable grid: one text box per cell, a delete check box per row and an "add row" button.
+    ''' An editable grid: one text box per cell and a delete check box per row; the screen's own "Add" button
+    ''' (onclick WGrdAdd) adds a row.
     ''' Its rows travel as &lt;ROWS&gt;&lt;ROW&gt;&lt;Column&gt;value&lt;/Column&gt;..&lt;/ROW&gt;..&lt;/ROWS&gt;, the column names being
     ''' those of the detail table (markup property Columns="ColA,ColB"). The browser keeps the rows in a
     ''' hidden field named after the control and the deleted rows in a second one, and posts both back.
@@ -115,7 +116,6 @@ Namespace WELNONO
                 writer.Write("</tr>")
             Next
             writer.Write("</table>")
-            writer.Write("<input type=""button"" value=""Add Row"" onclick=""WGrdAdd('" & StrId & "')""" & StrDisabled & " />")
         End Sub
 
         Private Function FnColumns() As String()
@@ -143,7 +143,8 @@ Namespace WELNONO
         End Function
 
         ' Client side: rebuilds both hidden fields from the table whenever a cell, a delete box or the row count changes;
-        ' a new row takes the values of the page's entry fields named after its columns (TXT<Column>, CBO<Column>, ...).
+        ' a new row takes the values of the page's entry fields named after its columns (TXT<Column>, CBO<Column>, ...),
+        ' a check box giving Y or N.
         Private Const StrGridScript As String = _
             "function WGrdEsc(s){return s.replace(/&/g,'&amp;').replace(/</g,'&lt;').replace(/>/g,'&gt;');}" & vbLf & _
             "function WGrdSync(id){var t=document.getElementById(id+'_tbl');var cols=t.getAttribute('data-cols').split(',');" & _
@@ -155,9 +156,9 @@ Namespace WELNONO
             "document.getElementById(id+'_del').value=(old+del=='')?'':'<ROWS>'+old+del+'</ROWS>';}" & vbLf & _
             "function WGrdAdd(id){var t=document.getElementById(id+'_tbl');var n=t.getAttribute('data-cols').split(',').length;" & _
             "var tr=t.insertRow(-1);var td=tr.insertCell(-1);td.innerHTML='<input type=""checkbox"" onclick=""WGrdSync(\''+id+'\')"" />';" & _
-            "var cols=t.getAttribute('data-cols').split(','),pf=['TXT','TTN','CBO','TTD','TIM'];" & _
+            "var cols=t.getAttribute('data-cols').split(','),pf=['TXT','TTN','CBO','TTD','TIM','CHK'];" & _
             "for(var c=0;c<n;c++){td=tr.insertCell(-1);td.innerHTML='<input type=""text"" onchange=""WGrdSync(\''+id+'\')"" />';" & _
-            "for(var p=0;p<pf.length;p++){var f=document.getElementById(pf[p]+cols[c]);if(f){td.firstChild.value=f.value;break;}}}WGrdSync(id);}"
+            "for(var p=0;p<pf.length;p++){var f=document.getElementById(pf[p]+cols[c]);if(f){td.firstChild.value=(f.type=='checkbox')?(f.checked?'Y':'N'):f.value;break;}}}WGrdSync(id);}"
 
     End Class
 

@@ -463,14 +463,15 @@ Namespace WELNONO.SAM.OM
             Return String.Join(", ", LstText)
         End Function
 
-        ' The reply: (0) "-1" when done; (1) the message with StrText under ERRMSG/StrMsgType/MSGVALUE.
+        ' The reply: (0) "-1" when done; (1) the message with StrText under ERRMSG/StrMsgType/MSGVALUE, without the
+        ' characters the pages cannot take there (they inline it into script and read it back as XML after UCase).
         Private Function FnReply(ByVal XDoc As XmlDocument, ByVal blnDone As Boolean, ByVal StrMsgType As String, ByVal StrText As String) As String()
             Dim XErr As XmlNode = XDoc.DocumentElement.SelectSingleNode("ERRMSG")
             If XErr Is Nothing Then XErr = XDoc.DocumentElement.AppendChild(XDoc.CreateElement("ERRMSG"))
             XErr.RemoveAll()
             If StrMsgType <> "" Then
                 XErr.AppendChild(XDoc.CreateElement(StrMsgType)).AppendChild(XDoc.CreateElement("MSGVALUE")).InnerText = _
-                    StrText.Replace("'", "").Replace(vbCr, " ").Replace(vbLf, " ")
+                    StrText.Replace("'", "").Replace("&", " ").Replace("<", " ").Replace(">", " ").Replace(vbCr, " ").Replace(vbLf, " ")
             End If
             Return New String() {IIf(blnDone, "-1", "0"), XDoc.OuterXml}
         End Function
