@@ -10,13 +10,6 @@ Public Class HostTests
         Return objSession.Submit("btnLogin", New Dictionary(Of String, String) From {{"txtUserId", "admin"}, {"txtPassword", StrPassword}})
     End Function
 
-    Private Shared Function FnLoggedIn() As HttpSession
-        Dim objSession As New HttpSession()
-        objSession.GetPage("/UI_login.aspx")
-        FnLogin(objSession, "admin")
-        Return objSession
-    End Function
-
     <Fact>
     Public Sub Login_RightPassword_ListsTheScreens()
         Dim objSession As New HttpSession()
@@ -49,8 +42,8 @@ Public Class HostTests
 
     <Fact>
     Public Sub SequenceCreator_AddFetchModifyViewDelete()
-        Dim objSession As HttpSession = FnLoggedIn()
-        Dim StrKey As String = "T" & DateTime.Now.Ticks.ToString().Substring(8)
+        Dim objSession As HttpSession = HttpSession.LoggedIn()
+        Dim StrKey As String = HttpSession.NewKey("T")
         objSession.GetPage(StrSeqAdd)
 
         ' Add: N with the key opens the fields, C saves the record.

@@ -140,6 +140,36 @@ Public Class HttpSession
         Return If(objValue.Success, System.Net.WebUtility.HtmlDecode(objValue.Groups(1).Value), "")
     End Function
 
+    ''' <summary>A new session logged in as the seed user (admin/admin), on StrPage when one is given.</summary>
+    Public Shared Function LoggedIn(Optional ByVal StrPage As String = Nothing) As HttpSession
+        Dim objSession As New HttpSession()
+        objSession.GetPage("/UI_login.aspx")
+        objSession.Submit("btnLogin", New Dictionary(Of String, String) From {{"txtUserId", "admin"}, {"txtPassword", "admin"}})
+        If StrPage IsNot Nothing Then objSession.GetPage(StrPage)
+        Return objSession
+    End Function
+
+    ''' <summary>Presses a toolbar letter and checks the message the page shows (Nothing: none), then closes it.</summary>
+    Public Sub Act(ByVal StrLetter As String, ByVal StrMsg As String, Optional ByVal dicValues As IDictionary(Of String, String) = Nothing)
+        Toolbar(StrLetter, dicValues)
+        If StrMsg Is Nothing Then
+            Assert.Null(MessageText())
+        Else
+            Assert.Contains(StrMsg, MessageText())
+            AnswerMessage()
+        End If
+    End Sub
+
+    ''' <summary>A key value unique to this run: StrPrefix and the clock's ticks.</summary>
+    Public Shared Function NewKey(ByVal StrPrefix As String) As String
+        Return StrPrefix & DateTime.Now.Ticks.ToString().Substring(8)
+    End Function
+
+    ''' <summary>Grid XML of the given rows (each the inner XML of one ROW).</summary>
+    Public Shared Function GridRows(ByVal ParamArray StrRows() As String) As String
+        Return "<ROWS>" & String.Concat(StrRows.Select(Function(r) "<ROW>" & r & "</ROW>")) & "</ROWS>"
+    End Function
+
     Private Function FnPost(ByVal lstFields As List(Of KeyValuePair(Of String, String)), ByVal dicValues As Dictionary(Of String, String)) As String
         Dim objBody As New System.Text.StringBuilder
         Dim dicLeft As New Dictionary(Of String, String)(dicValues)

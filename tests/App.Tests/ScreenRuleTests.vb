@@ -9,58 +9,30 @@ Public Class ScreenRuleTests
     Private Const StrLinkAdd As String = "/UL_FRWBusnsRuleLink_Add.aspx?ACR=NMDVFCARLZPHGUE&MID=BRLNK&SCR=BRLNK&MPT=SAM%3EBusiness+Rule+Link"
     Private Const StrTimeAdd As String = "/UL_SAM_sScreenTimeRstrct_Add.aspx?ACR=NMDVFCARLZPHGUE&MID=SCRTR&SCR=SCRTR&MPT=SAM%3EScreen+Time+Restriction"
 
-    Private Shared Function FnOpen(ByVal StrPage As String) As HttpSession
-        Dim objSession As New HttpSession()
-        objSession.GetPage("/UI_login.aspx")
-        objSession.Submit("btnLogin", New Dictionary(Of String, String) From {{"txtUserId", "admin"}, {"txtPassword", "admin"}})
-        objSession.GetPage(StrPage)
-        Return objSession
-    End Function
-
-    Private Shared Function FnKey(ByVal StrPrefix As String) As String
-        Return StrPrefix & DateTime.Now.Ticks.ToString().Substring(8)
-    End Function
-
-    Private Shared Function FnRows(ByVal ParamArray StrRows() As String) As String
-        Return "<ROWS>" & String.Concat(StrRows.Select(Function(r) "<ROW>" & r & "</ROW>")) & "</ROWS>"
-    End Function
-
-    ' Presses a letter and checks the message the page shows (Nothing: none), then closes it.
-    Private Shared Sub ProcAct(ByVal objSession As HttpSession, ByVal StrLetter As String, ByVal StrMsg As String, _
-                               Optional ByVal dicValues As Dictionary(Of String, String) = Nothing)
-        objSession.Toolbar(StrLetter, dicValues)
-        If StrMsg Is Nothing Then
-            Assert.Null(objSession.MessageText())
-        Else
-            Assert.Contains(StrMsg, objSession.MessageText())
-            objSession.AnswerMessage()
-        End If
-    End Sub
-
     <Fact>
     Public Sub BusinessRules_AddFetchModifyViewDelete()
-        Dim objSession As HttpSession = FnOpen(StrRulesAdd)
-        Dim StrKey As String = FnKey("BR")
+        Dim objSession As HttpSession = HttpSession.LoggedIn(StrRulesAdd)
+        Dim StrKey As String = HttpSession.NewKey("BR")
         Dim dicKey As New Dictionary(Of String, String) From {{"TXTBRuleId", StrKey}}
         Assert.Contains(">Greater than</option>", objSession.Html)
         Assert.Contains(">Procedure</option>", objSession.Html)
 
         ' Add: N with the key, C saves the record with its grid rows; the same key again is refused.
-        ProcAct(objSession, "N", Nothing, dicKey)
-        ProcAct(objSession, "C", "confirmed", New Dictionary(Of String, String) From {
+        objSession.Act("N", Nothing, dicKey)
+        objSession.Act("C", "confirmed", New Dictionary(Of String, String) From {
             {"TXTDescription", "Limit check"}, {"TXTSuccessMsgId", "M01"}, {"TXTFailureMsgId", "M02"},
-            {"GRDGRDSubRules", FnRows("<SubRuleId>S1</SubRuleId><SPName>spLimit</SPName><oprtr>&gt;</oprtr><SeqOrder>1</SeqOrder>")}})
+            {"GRDGRDSubRules", HttpSession.GridRows("<SubRuleId>S1</SubRuleId><SPName>spLimit</SPName><oprtr>&gt;</oprtr><SeqOrder>1</SeqOrder>")}})
         objSession.Toolbar("Z")
-        ProcAct(objSession, "N", "already exists", dicKey)
+        objSession.Act("N", "already exists", dicKey)
 
         ' Modify: M shows the record and its rows, F keeps the change as a draft.
         objSession.Toolbar("Z")
-        ProcAct(objSession, "M", Nothing, dicKey)
+        objSession.Act("M", Nothing, dicKey)
         Assert.Equal("Limit check", objSession.FieldValue("TXTDescription"))
         Assert.Contains("<SPName>spLimit</SPName>", objSession.FieldValue("GRDGRDSubRules"))
-        ProcAct(objSession, "F", "draft", New Dictionary(Of String, String) From {
+        objSession.Act("F", "draft", New Dictionary(Of String, String) From {
             {"TXTDescription", "Limit and age check"},
-            {"GRDGRDSubRules", FnRows("<SubRuleId>S1</SubRuleId><SPName>spLimit</SPName>", "<SubRuleId>S2</SubRuleId><SPName>spAge</SPName>")}})
+            {"GRDGRDSubRules", HttpSession.GridRows("<SubRuleId>S1</SubRuleId><SPName>spLimit</SPName>", "<SubRuleId>S2</SubRuleId><SPName>spAge</SPName>")}})
 
         ' View: V opens the view page with the stored record; Z there returns to the entry page.
         objSession.Toolbar("Z")
@@ -72,30 +44,30 @@ Public Class ScreenRuleTests
         Assert.Contains("UL_FRWBusnsRulesEnt_Add.aspx", objSession.Url)
 
         ' Delete, then the refusals: a missing record and an empty key.
-        ProcAct(objSession, "D", "deleted", dicKey)
+        objSession.Act("D", "deleted", dicKey)
         objSession.Toolbar("Z")
-        ProcAct(objSession, "M", "does not exist", dicKey)
+        objSession.Act("M", "does not exist", dicKey)
         objSession.Toolbar("Z")
-        ProcAct(objSession, "N", "BRuleId is required", New Dictionary(Of String, String) From {{"TXTBRuleId", ""}})
+        objSession.Act("N", "BRuleId is required", New Dictionary(Of String, String) From {{"TXTBRuleId", ""}})
     End Sub
 
     <Fact>
     Public Sub BusinessRuleLink_AddFetchModifyViewDelete()
-        Dim objSession As HttpSession = FnOpen(StrLinkAdd)
-        Dim StrKey As String = FnKey("CT")
+        Dim objSession As HttpSession = HttpSession.LoggedIn(StrLinkAdd)
+        Dim StrKey As String = HttpSession.NewKey("CT")
         Dim dicKey As New Dictionary(Of String, String) From {{"CBOCallerType", "V"}, {"TXTCallerTypeId", StrKey}}
         Assert.Contains(">Service</option>", objSession.Html)
         Assert.Contains(">Approve</option>", objSession.Html)
 
         ' Add: N with the key, C saves the record with its grid rows; the same key again is refused.
-        ProcAct(objSession, "N", Nothing, dicKey)
-        ProcAct(objSession, "C", "confirmed", New Dictionary(Of String, String) From {
+        objSession.Act("N", Nothing, dicKey)
+        objSession.Act("C", "confirmed", New Dictionary(Of String, String) From {
             {"TXTBruleId", "BR1"}, {"TXTSuccessAction", "OK"}, {"TXTFailureAction", "STOP"}, {"TTNChkOrder", "2"}, {"CBOOperation", "M"},
-            {"GRDGRDBRDetails", FnRows("<BruleId>BR1</BruleId><ChkOrder>1</ChkOrder><Operation>N</Operation>")}})
+            {"GRDGRDBRDetails", HttpSession.GridRows("<BruleId>BR1</BruleId><ChkOrder>1</ChkOrder><Operation>N</Operation>")}})
         objSession.Toolbar("Z")
-        ProcAct(objSession, "N", "already exists", dicKey)
+        objSession.Act("N", "already exists", dicKey)
         objSession.Toolbar("Z")
-        ProcAct(objSession, "N", Nothing, New Dictionary(Of String, String) From {{"CBOCallerType", "S"}, {"TXTCallerTypeId", StrKey}})
+        objSession.Act("N", Nothing, New Dictionary(Of String, String) From {{"CBOCallerType", "S"}, {"TXTCallerTypeId", StrKey}})
 
         ' Get It "<screen> <mode> <keys>" opens the record for modify.
         objSession.Toolbar("Z")
@@ -105,9 +77,9 @@ Public Class ScreenRuleTests
         Assert.Equal("2", objSession.FieldValue("TTNChkOrder"))
         Assert.Equal("M", objSession.FieldValue("CBOOperation"))
         Assert.Contains("<Operation>N</Operation>", objSession.FieldValue("GRDGRDBRDetails"))
-        ProcAct(objSession, "F", "draft", New Dictionary(Of String, String) From {
+        objSession.Act("F", "draft", New Dictionary(Of String, String) From {
             {"TXTFailureAction", "RETRY"}, {"CBOOperation", "D"},
-            {"GRDGRDBRDetails", FnRows("<BruleId>BR1</BruleId>", "<BruleId>BR2</BruleId><Operation>A</Operation>")}})
+            {"GRDGRDBRDetails", HttpSession.GridRows("<BruleId>BR1</BruleId>", "<BruleId>BR2</BruleId><Operation>A</Operation>")}})
 
         ' View: V opens the view page with the stored record; Z there returns to the entry page.
         objSession.Toolbar("Z")
@@ -121,32 +93,32 @@ Public Class ScreenRuleTests
         Assert.Contains("UL_FRWBusnsRuleLink_Add.aspx", objSession.Url)
 
         ' Delete, then the refusals: a missing record and an empty key.
-        ProcAct(objSession, "D", "deleted", dicKey)
+        objSession.Act("D", "deleted", dicKey)
         objSession.Toolbar("Z")
-        ProcAct(objSession, "M", "does not exist", dicKey)
+        objSession.Act("M", "does not exist", dicKey)
         objSession.Toolbar("Z")
-        ProcAct(objSession, "N", "CallerType is required", New Dictionary(Of String, String) From {{"CBOCallerType", ""}, {"TXTCallerTypeId", StrKey}})
+        objSession.Act("N", "CallerType is required", New Dictionary(Of String, String) From {{"CBOCallerType", ""}, {"TXTCallerTypeId", StrKey}})
     End Sub
 
     <Fact>
     Public Sub ScreenTimeRestriction_AddFetchModifyViewDelete()
-        Dim objSession As HttpSession = FnOpen(StrTimeAdd)
-        Dim StrKey As String = FnKey("ST")
+        Dim objSession As HttpSession = HttpSession.LoggedIn(StrTimeAdd)
+        Dim StrKey As String = HttpSession.NewKey("ST")
         Dim dicKey As New Dictionary(Of String, String) From {{"TXTMenu_Id", StrKey}}
 
         ' Add: N with the key, C saves the record with its grid rows; the same key again is refused.
-        ProcAct(objSession, "N", Nothing, dicKey)
-        ProcAct(objSession, "C", "confirmed", New Dictionary(Of String, String) From {
-            {"GRDAddress", FnRows("<MondayStartTime>09:00</MondayStartTime><MondayEndTime>17:00</MondayEndTime>")}})
+        objSession.Act("N", Nothing, dicKey)
+        objSession.Act("C", "confirmed", New Dictionary(Of String, String) From {
+            {"GRDAddress", HttpSession.GridRows("<MondayStartTime>09:00</MondayStartTime><MondayEndTime>17:00</MondayEndTime>")}})
         objSession.Toolbar("Z")
-        ProcAct(objSession, "N", "already exists", dicKey)
+        objSession.Act("N", "already exists", dicKey)
 
         ' Modify: M shows the record and its rows, F keeps the change as a draft.
         objSession.Toolbar("Z")
-        ProcAct(objSession, "M", Nothing, dicKey)
+        objSession.Act("M", Nothing, dicKey)
         Assert.Contains("<MondayEndTime>17:00</MondayEndTime>", objSession.FieldValue("GRDAddress"))
-        ProcAct(objSession, "F", "draft", New Dictionary(Of String, String) From {
-            {"GRDAddress", FnRows("<MondayStartTime>08:00</MondayStartTime>", "<SaturdayStartTime>10:00</SaturdayStartTime>")}})
+        objSession.Act("F", "draft", New Dictionary(Of String, String) From {
+            {"GRDAddress", HttpSession.GridRows("<MondayStartTime>08:00</MondayStartTime>", "<SaturdayStartTime>10:00</SaturdayStartTime>")}})
 
         ' View: V opens the view page with the stored record; Z there returns to the entry page.
         objSession.Toolbar("Z")
@@ -158,11 +130,11 @@ Public Class ScreenRuleTests
         Assert.Contains("UL_SAM_sScreenTimeRstrct_Add.aspx", objSession.Url)
 
         ' Delete, then the refusals: a missing record and an empty key.
-        ProcAct(objSession, "D", "deleted", dicKey)
+        objSession.Act("D", "deleted", dicKey)
         objSession.Toolbar("Z")
-        ProcAct(objSession, "M", "does not exist", dicKey)
+        objSession.Act("M", "does not exist", dicKey)
         objSession.Toolbar("Z")
-        ProcAct(objSession, "N", "Menu_Id is required", New Dictionary(Of String, String) From {{"TXTMenu_Id", ""}})
+        objSession.Act("N", "Menu_Id is required", New Dictionary(Of String, String) From {{"TXTMenu_Id", ""}})
     End Sub
 
 End Class

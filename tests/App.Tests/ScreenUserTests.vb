@@ -7,16 +7,9 @@ Public Class ScreenUserTests
     Private Const StrQuery As String = "?ACR=NMDVFCARLZPHGUE&MID={0}&SCR={0}&MPT=SAM%3E{1}"
 
     Private Shared Function FnOpen(ByVal StrPage As String, ByVal StrMid As String, ByVal StrName As String) As HttpSession
-        Dim objSession As New HttpSession()
-        objSession.GetPage("/UI_login.aspx")
-        objSession.Submit("btnLogin", New Dictionary(Of String, String) From {{"txtUserId", "admin"}, {"txtPassword", "admin"}})
-        objSession.GetPage("/" & StrPage & String.Format(StrQuery, StrMid, StrName))
+        Dim objSession As HttpSession = HttpSession.LoggedIn("/" & StrPage & String.Format(StrQuery, StrMid, StrName))
         Assert.Contains(StrPage, objSession.Url)
         Return objSession
-    End Function
-
-    Private Shared Function FnKey(ByVal StrPrefix As String) As String
-        Return StrPrefix & DateTime.Now.Ticks.ToString().Substring(7)
     End Function
 
     Private Shared Function FnValues(ByVal ParamArray StrPairs() As String) As Dictionary(Of String, String)
@@ -30,19 +23,13 @@ Public Class ScreenUserTests
     ' Presses a toolbar letter, checks the message the page shows (Nothing = no message box) and closes it.
     Private Shared Sub ProcAct(ByVal objSession As HttpSession, ByVal StrLetter As String, ByVal StrMsg As String, _
                                ByVal ParamArray StrPairs() As String)
-        objSession.Toolbar(StrLetter, FnValues(StrPairs))
-        If StrMsg Is Nothing Then
-            Assert.Null(objSession.MessageText())
-        Else
-            Assert.Contains(StrMsg, objSession.MessageText())
-            objSession.AnswerMessage()
-        End If
+        objSession.Act(StrLetter, StrMsg, FnValues(StrPairs))
     End Sub
 
     <Fact>
     Public Sub UIMapping_AddFetchModifyViewDelete_WithGridRows()
         Dim objSession As HttpSession = FnOpen("UL_UIMapping_Add.aspx", "UIMAP", "UI+Mapping")
-        Dim StrKey As String = FnKey("UM")
+        Dim StrKey As String = HttpSession.NewKey("UM")
 
         ProcAct(objSession, "N", Nothing, "TXTScrId", StrKey)
         ProcAct(objSession, "C", "confirmed", "CHKShowApprop", "on", "GRDDetails",
@@ -81,7 +68,7 @@ Public Class ScreenUserTests
     <InlineData("UL_UserLeaveUnBlock_Add.aspx", "ULUBK", "User+Leave+Unblock")>
     Public Sub UserLeave_AddFetchModifyViewDelete(ByVal StrPage As String, ByVal StrMid As String, ByVal StrName As String)
         Dim objSession As HttpSession = FnOpen(StrPage, StrMid, StrName)
-        Dim StrKey As String = FnKey("U")
+        Dim StrKey As String = HttpSession.NewKey("U")
 
         ' The block reasons come from the database.
         Assert.Contains("<option value=""SL"">Sick leave</option>", objSession.Html)
@@ -123,7 +110,7 @@ Public Class ScreenUserTests
     <Fact>
     Public Sub UserTimeRestriction_AddFetchModifyViewDelete_WithGridRows()
         Dim objSession As HttpSession = FnOpen("UL_UserTimeRestriction_Add.aspx", "UTRST", "User+Time+Restriction")
-        Dim StrKey As String = FnKey("UT")
+        Dim StrKey As String = HttpSession.NewKey("UT")
 
         ProcAct(objSession, "N", Nothing, "TXTUsrId", StrKey)
         ProcAct(objSession, "C", "confirmed", "GRDADDRESS",
@@ -161,7 +148,7 @@ Public Class ScreenUserTests
     Public Sub Refusals_DuplicateMissingEmptyKey(ByVal StrPage As String, ByVal StrMid As String, ByVal StrName As String, _
                                                   ByVal StrKeyCtl As String, ByVal StrKeyCol As String)
         Dim objSession As HttpSession = FnOpen(StrPage, StrMid, StrName)
-        Dim StrKey As String = FnKey("R")
+        Dim StrKey As String = HttpSession.NewKey("R")
 
         ProcAct(objSession, "M", "does not exist", StrKeyCtl, StrKey)
         ProcAct(objSession, "Z", Nothing)
