@@ -27,7 +27,7 @@ trap './stop.sh' EXIT
 passed=0; failed=0
 for dll in tests/SysAdmin.Tests/bin/Debug/net48/SysAdmin.Tests.dll tests/App.Tests/bin/Debug/net48/App.Tests.dll; do
   name=$(basename "$dll" .dll)
-  (cd "$(dirname "$dll")" && mono "$XUNIT" "$name.dll" -xml "$RUN/$name.xml" -noshadow)
+  (cd "$(dirname "$dll")" && mono "$XUNIT" "$name.dll" -xml "$RUN/$name.xml" -noshadow -noappdomain)
   counts=$(python3 - "$RUN/$name.xml" <<'PY'
 import sys, xml.etree.ElementTree as ET
 try:

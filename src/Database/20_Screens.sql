@@ -242,6 +242,26 @@ CREATE TABLE SAM_tScrTimeRstrctDetl (
     PRIMARY KEY (Menu_Id, RowNo)
 )
 GO
+-- The day times of the screen (the one-row table of the entry page)
+CREATE TABLE SAM_tScrTimeRstrctDays (
+    Menu_Id varchar(50) NOT NULL,
+    SundayStartTime varchar(10) NULL,
+    SundayEndTime varchar(10) NULL,
+    MondayStartTime varchar(10) NULL,
+    MondayEndTime varchar(10) NULL,
+    TuesdayStartTime varchar(10) NULL,
+    TuesdayEndTime varchar(10) NULL,
+    WednesdayStartTime varchar(10) NULL,
+    WednesdayEndTime varchar(10) NULL,
+    ThursdayStartTime varchar(10) NULL,
+    ThursdayEndTime varchar(10) NULL,
+    FridayStartTime varchar(10) NULL,
+    FridayEndTime varchar(10) NULL,
+    SaturdayStartTime varchar(10) NULL,
+    SaturdayEndTime varchar(10) NULL,
+    PRIMARY KEY (Menu_Id)
+)
+GO
 -- User time restriction (UTRST)
 CREATE TABLE SAM_tUsrTimeRstrct_h (
     UsrId varchar(50) NOT NULL,
@@ -272,6 +292,26 @@ CREATE TABLE SAM_tUsrTimeRstrct_d (
     SaturdayStartTime varchar(10) NULL,
     SaturdayEndTime varchar(10) NULL,
     PRIMARY KEY (UsrId, RowNo)
+)
+GO
+-- The day times of the user (the one-row table of the entry page)
+CREATE TABLE SAM_tUsrTimeRstrctDays (
+    UsrId varchar(50) NOT NULL,
+    SundayStartTime varchar(10) NULL,
+    SundayEndTime varchar(10) NULL,
+    MondayStartTime varchar(10) NULL,
+    MondayEndTime varchar(10) NULL,
+    TuesdayStartTime varchar(10) NULL,
+    TuesdayEndTime varchar(10) NULL,
+    WednesdayStartTime varchar(10) NULL,
+    WednesdayEndTime varchar(10) NULL,
+    ThursdayStartTime varchar(10) NULL,
+    ThursdayEndTime varchar(10) NULL,
+    FridayStartTime varchar(10) NULL,
+    FridayEndTime varchar(10) NULL,
+    SaturdayStartTime varchar(10) NULL,
+    SaturdayEndTime varchar(10) NULL,
+    PRIMARY KEY (UsrId)
 )
 GO
 -- Branches (BRENT)

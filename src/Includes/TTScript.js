@@ -41,6 +41,19 @@ function FnHdnValue(id, value) {
     return el.value;
 }
 
+// A box over the page (placed by place) with its title; the caller adds the rest and puts it on the page.
+function FnBox(id, place, title) {
+    var box = document.createElement('div');
+    box.id = id;
+    box.setAttribute('style', 'position:fixed;' + place + ';background:#fff;border:2px solid #336;' +
+                              'padding:12px;z-index:1000;box-shadow:4px 4px 8px #888');
+    var head = document.createElement('div');
+    head.setAttribute('style', 'font-weight:bold;margin-bottom:8px');
+    head.appendChild(document.createTextNode(title));
+    box.appendChild(head);
+    return box;
+}
+
 // The message box. xml is an ERRMSG block; its first MSGVALUE is shown. btnType is 'ok' or 'yesno';
 // defFocus names the button that takes the focus; extra is a further line of text. Closing the box
 // tells the page the answer: HdnErrMsgvalue = 'Y', 'N' or '' (ok), then a click on btnHdnErrMsg.
@@ -55,14 +68,7 @@ function FnDispMsg(xml, a, b, btnType, title, modal, defFocus, defEvent, extra) 
     } catch (e) { }
     if (extra) text = text + '\n' + extra;
 
-    var box = document.createElement('div');
-    box.id = 'TTMsgBox';
-    box.setAttribute('style', 'position:fixed;left:30%;top:25%;width:40%;background:#fff;border:2px solid #336;' +
-                              'padding:12px;z-index:1000;box-shadow:4px 4px 8px #888');
-    var head = document.createElement('div');
-    head.setAttribute('style', 'font-weight:bold;margin-bottom:8px');
-    head.appendChild(document.createTextNode(title || 'Message'));
-    box.appendChild(head);
+    var box = FnBox('TTMsgBox', 'left:30%;top:25%;width:40%', title || 'Message');
     var body = document.createElement('div');
     body.id = 'TTMsgText';
     body.setAttribute('style', 'white-space:pre-wrap;margin-bottom:12px');
@@ -134,12 +140,68 @@ var objTB = {
         }
     },
 
+    // Get Draft, Get Unauthorised and History first open the list of the screen's records (FnGHUList).
     Press: function (letter) {
         FnHdnValue('PrevToolTxt', FnHdnValue('ToolTxt'));
         FnHdnValue('ToolTxt', letter);
-        FnPostBtn('btnToolHidden');
+        if ('GUH'.indexOf(letter) >= 0 && document.getElementById('btnGHUHidden')) {
+            FnGHUList(letter);
+        } else {
+            FnPostBtn('btnToolHidden');
+        }
     }
 };
+
+// The list of Get Draft (G), Get Unauthorised (U) or History (H): the rows come from /Includes/TTList.ashx, which
+// reads the screen's fields, locked ones included. Picking a row puts its id in HDN_HDU_PK_ID; closing the list without a pick sets
+// HdnErrMsgvalue to '1'. Either way btnGHUHidden posts the page back.
+function FnGHUList(letter) {
+    var data = new FormData(document.forms[0]);
+    var els = document.forms[0].elements;
+    for (var i = 0; i < els.length; i++) {
+        if (els[i].disabled && els[i].name) data.append(els[i].name, els[i].value);   // a locked key is still on the screen
+    }
+    data.append('PAGE', window.location.pathname);
+    data.append('ACT', letter);
+    var req = new XMLHttpRequest();
+    req.open('POST', '/Includes/TTList.ashx');
+    req.onload = function () {
+        var rows = req.responseXML ? req.responseXML.getElementsByTagName('ROW') : [];
+        var box = FnBox('TTListBox', 'left:20%;top:15%;width:60%;max-height:70%;overflow:auto', objTB.names[letter]);
+        var pick = function (id, answer) {
+            box.parentNode.removeChild(box);
+            if (id !== null) FnHdnValue('HDN_HDU_PK_ID', id);
+            FnHdnValue('HdnErrMsgvalue', answer);
+            FnPostBtn('btnGHUHidden');
+        };
+        if (rows.length == 0) {
+            var empty = { G: 'No drafts', U: 'No records awaiting authorisation', H: 'No history' };
+            box.appendChild(document.createTextNode(req.status == 200 ? empty[letter] : 'The list could not be read'));
+        } else {
+            var tbl = document.createElement('table');
+            tbl.setAttribute('border', '1');
+            tbl.setAttribute('cellspacing', '0');
+            var tr = tbl.insertRow(-1);
+            for (var c = 0; c < rows[0].childNodes.length; c++) tr.insertCell(-1).outerHTML = '<th>' + rows[0].childNodes[c].nodeName + '</th>';
+            for (var r = 0; r < rows.length; r++) {
+                tr = tbl.insertRow(-1);
+                tr.style.cursor = 'pointer';
+                tr.onclick = (function (id) { return function () { pick(id, ''); }; })(rows[r].getAttribute('ID'));
+                for (c = 0; c < rows[r].childNodes.length; c++) tr.insertCell(-1).appendChild(document.createTextNode(rows[r].childNodes[c].textContent));
+            }
+            box.appendChild(tbl);
+        }
+        var close = document.createElement('input');
+        close.type = 'button';
+        close.value = 'Close';
+        close.setAttribute('style', 'display:block;margin-top:12px;min-width:60px');
+        close.onclick = function () { pick(null, '1'); };
+        box.appendChild(close);
+        document.body.appendChild(box);
+        close.focus();
+    };
+    req.send(data);
+}
 
 // Runs a task that the object manager named in evTaskName, when the page defines a function of that name.
 function FnExecuteTasks(task) {

@@ -94,4 +94,107 @@ Public Class HostTests
         Assert.Contains("does not exist", objSession.MessageText())
     End Sub
 
+    ' Print: an empty grid reads "no rows"; grid rows stand under their column names, empty cells kept.
+    <Fact>
+    Public Sub Print_EmptyAndSparseGrids()
+        Dim objSession As HttpSession = HttpSession.LoggedIn(StrSeqAdd)
+        Dim dicKey As New Dictionary(Of String, String) From {{"TXTPurpose", HttpSession.NewKey("P")}}
+        objSession.Act("N", Nothing, dicKey)
+        objSession.Act("C", "confirmed", New Dictionary(Of String, String) From {{"TXTPrefix", "EMP"}})
+        objSession.Toolbar("P")
+        Dim StrReport As String = objSession.GetPage("/Includes/TTReport.aspx")
+        Assert.Contains("<th>GRDItems_GrdXml</th><td>no rows</td>", StrReport)
+
+        objSession.GetPage(StrSeqAdd)
+        objSession.Act("M", Nothing, dicKey)
+        objSession.Act("F", "draft", New Dictionary(Of String, String) From {
+            {"GRDGRDItems", HttpSession.GridRows("<Location>HO</Location><CurrentVal>5</CurrentVal>", "<PresentYear>2024</PresentYear>")}})
+        objSession.Toolbar("P")
+        StrReport = objSession.GetPage("/Includes/TTReport.aspx")
+        Assert.Contains("<tr><th>Location</th><th>CurrentVal</th><th>PresentYear</th></tr>" &
+                        "<tr><td>HO</td><td>5</td><td></td></tr><tr><td></td><td></td><td>2024</td></tr>", StrReport)
+    End Sub
+
+    ' Draft after Cancel is refused: the screen holds no record that Add or a fetch put there; the stored one stays.
+    <Fact>
+    Public Sub SaveAfterCancel_IsRefused_AndTheRecordStays()
+        Dim objSession As HttpSession = HttpSession.LoggedIn(StrSeqAdd)
+        Dim dicKey As New Dictionary(Of String, String) From {{"TXTPurpose", HttpSession.NewKey("K")}}
+        objSession.Act("N", Nothing, dicKey)
+        objSession.Act("C", "confirmed", New Dictionary(Of String, String) From {
+            {"TXTPrefix", "KEEP"}, {"TTNMaximum", "77"}, {"GRDGRDItems", HttpSession.GridRows("<Location>HO</Location>")}})
+        objSession.Toolbar("Z")
+        objSession.Act("F", "Add or fetch a record before saving it", dicKey)
+        objSession.Toolbar("Z")
+        objSession.Act("M", Nothing, dicKey)
+        Assert.Equal("KEEP", objSession.FieldValue("TXTPrefix"))
+        Assert.Equal("77", objSession.FieldValue("TTNMaximum"))
+        Assert.Contains("<Location>HO</Location>", objSession.FieldValue("GRDGRDItems"))
+    End Sub
+
+    ' A screen opened from the menu starts afresh, also after its View page was left by Home.
+    <Fact>
+    Public Sub ScreenFromMenu_AfterItsViewPage_StartsAfresh()
+        Dim objSession As HttpSession = HttpSession.LoggedIn(StrSeqAdd)
+        Dim dicKey As New Dictionary(Of String, String) From {{"TXTPurpose", HttpSession.NewKey("V")}}
+        objSession.Act("N", Nothing, dicKey)
+        objSession.Act("C", "confirmed", New Dictionary(Of String, String) From {{"TXTPrefix", "OLD"}})
+        objSession.Toolbar("Z")
+        objSession.Toolbar("V", dicKey)
+        Assert.Contains("UL_SAMSequenceCreator_View.aspx", objSession.Url)
+        objSession.GetPage("/UI_login.aspx", objSession.Url)
+        objSession.GetPage(StrSeqAdd, objSession.Url)
+        Assert.Equal("", objSession.FieldValue("TXTPurpose"))
+        Assert.Equal("", objSession.FieldValue("TXTPrefix"))
+    End Sub
+
+    ' Get Draft lists the screen's drafts; a pick loads that record, closing the list sets the toolbar back to Z.
+    <Fact>
+    Public Sub GetDraftList_PickLoadsTheRecord_CloseResetsTheToolbar()
+        Dim objSession As HttpSession = HttpSession.LoggedIn(StrSeqAdd)
+        Dim StrKeys() As String = {HttpSession.NewKey("GA"), HttpSession.NewKey("GB")}
+        For Each StrKey As String In StrKeys
+            objSession.Act("N", Nothing, New Dictionary(Of String, String) From {{"TXTPurpose", StrKey}})
+            objSession.Act("F", "draft", New Dictionary(Of String, String) From {{"TXTPrefix", StrKey.Substring(0, 2)}})
+            objSession.Toolbar("Z")
+        Next
+        Dim StrList As String = objSession.GHUList("G")
+        Assert.Contains("<ROW ID=""" & StrKeys(0) & """><Purpose>" & StrKeys(0) & "</Purpose><RecStatus>D</RecStatus><ModifiedBy>admin</ModifiedBy>", StrList)
+        Assert.Contains("<ROW ID=""" & StrKeys(1) & """>", StrList)
+
+        objSession.GHUPick("G", StrKeys(1))
+        Assert.Equal(StrKeys(1), objSession.FieldValue("TXTPurpose"))
+        Assert.Equal("GB", objSession.FieldValue("TXTPrefix"))
+        Assert.Equal("", objSession.FieldValue("HDN_HDU_PK_ID"))
+
+        objSession.Toolbar("Z")
+        objSession.GHUPick("U", Nothing)
+        Assert.Equal("Z", objSession.FieldValue("ToolTxt"))
+    End Sub
+
+    ' History lists the earlier versions of the typed record (of all records with no key); a pick loads that version.
+    <Fact>
+    Public Sub HistoryList_PickLoadsTheOlderVersion()
+        Dim objSession As HttpSession = HttpSession.LoggedIn(StrSeqAdd)
+        Dim dicKey As New Dictionary(Of String, String) From {{"TXTPurpose", HttpSession.NewKey("H")}}
+        objSession.Act("N", Nothing, dicKey)
+        objSession.Act("C", "confirmed", New Dictionary(Of String, String) From {{"TXTPrefix", "V1"}})
+        For Each StrPrefix As String In {"V2", "V3"}
+            objSession.Toolbar("Z")
+            objSession.Act("M", Nothing, dicKey)
+            objSession.Act("F", "draft", New Dictionary(Of String, String) From {{"TXTPrefix", StrPrefix}})
+        Next
+        objSession.Toolbar("Z")
+        Dim StrIds As New List(Of String)
+        For Each objId As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(objSession.GHUList("H", dicKey), "ID=""(\d+)""")
+            StrIds.Add(objId.Groups(1).Value)
+        Next
+        Assert.Equal(2, StrIds.Count)
+        Assert.Contains(">" & dicKey("TXTPurpose") & "<", objSession.GHUList("H"))
+
+        objSession.GHUPick("H", StrIds(1))
+        Assert.Equal(dicKey("TXTPurpose"), objSession.FieldValue("TXTPurpose"))
+        Assert.Equal("V1", objSession.FieldValue("TXTPrefix"))
+    End Sub
+
 End Class

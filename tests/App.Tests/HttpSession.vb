@@ -140,6 +140,36 @@ Public Class HttpSession
         Return If(objValue.Success, System.Net.WebUtility.HtmlDecode(objValue.Groups(1).Value), "")
     End Function
 
+    ''' <summary>
+    ''' The list that G, U or H opens (TTScript.js FnGHUList): the form's fields with PAGE and ACT posted to
+    ''' /Includes/TTList.ashx; its XML. The current page stays.
+    ''' </summary>
+    Public Function GHUList(ByVal StrLetter As String, Optional ByVal dicValues As IDictionary(Of String, String) = Nothing) As String
+        Dim objBody As New System.Text.StringBuilder
+        Dim dicAll As New Dictionary(Of String, String)
+        If Not dicValues Is Nothing Then dicAll = New Dictionary(Of String, String)(dicValues)
+        For Each objField In Fields()
+            If Not dicAll.ContainsKey(objField.Key) Then FnAppend(objBody, objField.Key, objField.Value)
+        Next
+        dicAll("PAGE") = New Uri(Url).AbsolutePath
+        dicAll("ACT") = StrLetter
+        For Each objPair In dicAll
+            FnAppend(objBody, objPair.Key, objPair.Value)
+        Next
+        Dim objReq As New System.Net.Http.HttpRequestMessage(System.Net.Http.HttpMethod.Post, FnAbsolute("/Includes/TTList.ashx"))
+        objReq.Content = New System.Net.Http.StringContent(objBody.ToString, System.Text.Encoding.UTF8, "application/x-www-form-urlencoded")
+        Using objResp As System.Net.Http.HttpResponseMessage = objClient.SendAsync(objReq).Result
+            Return objResp.Content.ReadAsStringAsync().Result
+        End Using
+    End Function
+
+    ''' <summary>Picks the row StrId of that list, or closes it without a pick (Nothing), posted through btnGHUHidden.</summary>
+    Public Function GHUPick(ByVal StrLetter As String, ByVal StrId As String) As String
+        Return PostBack("btnGHUHidden", New Dictionary(Of String, String) From {
+            {"PrevToolTxt", FieldValue("ToolTxt")}, {"ToolTxt", StrLetter}, {"HDN_HDU_PK_ID", If(StrId, "")},
+            {"HdnErrMsgvalue", If(StrId Is Nothing, "1", "")}})
+    End Function
+
     ''' <summary>A new session logged in as the seed user (admin/admin), on StrPage when one is given.</summary>
     Public Shared Function LoggedIn(Optional ByVal StrPage As String = Nothing) As HttpSession
         Dim objSession As New HttpSession()

@@ -74,6 +74,8 @@ Public Class ScreenRuleTests
         objSession.PostBack("btnGetIt", New Dictionary(Of String, String) From {{"txtGetIt", "BRLNK M V " & StrKey}})
         Assert.Equal(StrKey, objSession.FieldValue("TXTCallerTypeId"))
         Assert.Equal("STOP", objSession.FieldValue("TXTFailureAction"))
+        ' The locked caller type renders disabled, so the browser neither lets it change nor posts it.
+        Assert.DoesNotContain(objSession.Fields(), Function(f) f.Key = "CBOCallerType")
         Assert.Equal("2", objSession.FieldValue("TTNChkOrder"))
         Assert.Equal("M", objSession.FieldValue("CBOOperation"))
         Assert.Contains("<Operation>N</Operation>", objSession.FieldValue("GRDGRDBRDetails"))

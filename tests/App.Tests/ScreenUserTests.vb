@@ -139,6 +139,23 @@ Public Class ScreenUserTests
         ProcAct(objSession, "M", "does not exist", "TXTUsrId", StrKey)
     End Sub
 
+    ' The day times typed in the boxes (the one-row table beside the grid) are stored and shown again on fetch and View.
+    <Fact>
+    Public Sub UserTimeRestriction_DayTimes_StoredAndFetchedBack()
+        Dim objSession As HttpSession = FnOpen("UL_UserTimeRestriction_Add.aspx", "UTRST", "User+Time+Restriction")
+        Dim StrKey As String = HttpSession.NewKey("UD")
+
+        ProcAct(objSession, "N", Nothing, "TXTUsrId", StrKey)
+        ProcAct(objSession, "C", "confirmed", "TIMMondayStartTime", "09:00", "TIMSaturdayEndTime", "13:00")
+        ProcAct(objSession, "Z", Nothing)
+        ProcAct(objSession, "M", Nothing, "TXTUsrId", StrKey)
+        Assert.Equal("09:00", objSession.FieldValue("TIMMondayStartTime"))
+        Assert.Equal("13:00", objSession.FieldValue("TIMSaturdayEndTime"))
+        ProcAct(objSession, "Z", Nothing)
+        ProcAct(objSession, "V", Nothing, "TXTUsrId", StrKey)
+        Assert.Equal("09:00", objSession.FieldValue("TIMMondayStartTime"))
+    End Sub
+
     ' The object manager refuses a key that is taken, a record that is not there and an empty key.
     <Theory>
     <InlineData("UL_UIMapping_Add.aspx", "UIMAP", "UI+Mapping", "TXTScrId", "ScrId")>

@@ -61,6 +61,7 @@ Namespace WELNONO.SAM.OM
         Inherits clsOMBase
         Public Sub New()
             ProcSetRecord("SAM_tScrTimeRstrctHdr", "SAM_tScrTimeRstrctHdr", "Menu_Id")
+            ProcAddTable("SAM_tScrTimeRstrctDetl", "SAM_tScrTimeRstrctDays")
             ProcAddGrid("Address", "SAM_tAddDetl", "SAM_tScrTimeRstrctDetl")
         End Sub
     End Class
@@ -69,6 +70,7 @@ Namespace WELNONO.SAM.OM
         Inherits clsOMBase
         Public Sub New()
             ProcSetRecord("SAM_tUsrTimeRstrct_h", "SAM_tUsrTimeRstrct_h", "UsrId")
+            ProcAddTable("SAM_tUsrTimeRstrct_d", "SAM_tUsrTimeRstrctDays")
             ProcAddGrid("ADDRESS", "tAddress", "SAM_tUsrTimeRstrct_d")
         End Sub
     End Class

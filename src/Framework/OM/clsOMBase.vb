@@ -69,15 +69,28 @@ Namespace WELNONO.SAM.OM
         '----------------------------------------------------------------------------------------------------------------------
         'FUNCTION      : FnFetchFrmDB
         'PURPOSE       : Read path: N checks the key is free, M/V/D read the record, G the draft, U the unauthorised
-        '                record and H its last replaced version
+        '                record and H its last replaced version. A row picked in the G/U/H list (TBLCONTROLDEF.HDU_PK_ID,
+        '                see FnGHUList) names the record, or for H the version, in place of the typed key; it is spent here.
         '----------------------------------------------------------------------------------------------------------------------
         Public Function FnFetchFrmDB(ByVal Xml As String, Optional ByVal AllowOverride As Boolean = False) As String()
             Try
                 Dim XDoc As XmlDocument = FnLoadMessage(Xml)
                 Dim StrAction As String = Right(FnEntVar(XDoc, "evOprtnTag"), 1)
+                Dim StrPickId As String = ""
+                Dim XPick As XmlNode = XDoc.DocumentElement.SelectSingleNode("DETAIL/*/HDU_PK_ID")
+                If Not XPick Is Nothing AndAlso StrAction <> "" AndAlso "GUH".Contains(StrAction) Then
+                    StrPickId = XPick.InnerText
+                    XPick.InnerText = ""
+                End If
+                If StrPickId <> "" AndAlso StrAction <> "H" Then
+                    Dim StrPicked() As String = StrPickId.Split("|"c)
+                    For i As Integer = 0 To Math.Min(StrPicked.Length, StrKeyCols.Length) - 1
+                        ProcSetField(FnTableElement(XDoc, StrRecTable), StrKeyCols(i), StrPicked(i))
+                    Next
+                End If
                 Dim StrKeys() As String = FnKeyValues(XDoc)
                 Dim StrMsg As String = FnCheckKeys(StrKeys)
-                If StrMsg <> "" Then Return FnReply(XDoc, False, "Validations", StrMsg)
+                If StrMsg <> "" AndAlso Not (StrAction = "H" AndAlso StrPickId <> "") Then Return FnReply(XDoc, False, "Validations", StrMsg)
 
                 Using cnn As SqlClient.SqlConnection = WELNONO.Global_asax.FnGetConnection()
                     Dim drRec As DataRow = FnReadRecord(cnn, StrKeys)
@@ -87,9 +100,15 @@ Namespace WELNONO.SAM.OM
                             ProcSetStatusVars(XDoc, "", "", "", "")
                             Return FnReply(XDoc, True, "", "")
                         Case "H"
-                            Dim dtHist As DataTable = FnSelect(cnn, "SELECT RecStatus, ModifiedBy, ModifiedDate, HistDetail FROM SAM_tRecHistory" & _
-                                                               " WHERE TableName = @TableName AND KeyValue = @KeyValue ORDER BY HistId DESC", _
-                                                               "@TableName", StrRecDbTable, "@KeyValue", String.Join("|", StrKeys))
+                            Dim dtHist As DataTable
+                            If StrPickId <> "" Then
+                                dtHist = FnSelect(cnn, "SELECT RecStatus, ModifiedBy, ModifiedDate, HistDetail FROM SAM_tRecHistory" & _
+                                                  " WHERE TableName = @TableName AND HistId = @HistId", "@TableName", StrRecDbTable, "@HistId", CInt(Val(StrPickId)))
+                            Else
+                                dtHist = FnSelect(cnn, "SELECT RecStatus, ModifiedBy, ModifiedDate, HistDetail FROM SAM_tRecHistory" & _
+                                                  " WHERE TableName = @TableName AND KeyValue = @KeyValue ORDER BY HistId DESC", _
+                                                  "@TableName", StrRecDbTable, "@KeyValue", String.Join("|", StrKeys))
+                            End If
                             If dtHist.Rows.Count = 0 Then Return FnReply(XDoc, False, "Validations", "No history for " & FnKeyText(StrKeys))
                             Dim XHist As New XmlDocument
                             XHist.LoadXml(FnDbText(dtHist.Rows(0)("HistDetail")))
@@ -125,8 +144,9 @@ Namespace WELNONO.SAM.OM
         '----------------------------------------------------------------------------------------------------------------------
         'FUNCTION      : FnSetToDB
         'PURPOSE       : Write path: F saves a draft, C confirms into unauthorised, A approves, R rejects, E executes,
-        '                P prints (the report viewer shows the stored record). F and C arrive after the mode letter (NF, MC, GF ..); with N the
-        '                key must be free.
+        '                P prints (the report viewer shows the stored record). F and C arrive after the mode letter (NF, MC, GF ..):
+        '                only the modes whose fields the pages open for entry (N add, M modify, G get draft) save, and with
+        '                N the key must be free.
         '----------------------------------------------------------------------------------------------------------------------
         Public Function FnSetToDB(ByVal Xml As String, Optional ByVal AllowOverride As Boolean = False) As String()
             Try
@@ -144,6 +164,9 @@ Namespace WELNONO.SAM.OM
                         Return FnReply(XDoc, True, "", "")
                 End Select
 
+                If (StrAction = "F" Or StrAction = "C") AndAlso (StrTag.Length < 2 OrElse Not "NMG".Contains(Left(StrTag, 1))) Then
+                    Return FnReply(XDoc, False, "Validations", "Add or fetch a record before saving it")
+                End If
                 Dim StrKeys() As String = FnKeyValues(XDoc)
                 Dim StrMsg As String = FnCheckKeys(StrKeys)
                 If StrMsg <> "" Then Return FnReply(XDoc, False, "Validations", StrMsg)
@@ -205,6 +228,56 @@ Namespace WELNONO.SAM.OM
                 Throw
             End Try
         End Function
+
+        '----------------------------------------------------------------------------------------------------------------------
+        'FUNCTION      : FnGHUList
+        'PURPOSE       : The rows of the Get Draft (G), Get Unauthorised (U) or History (H) list: the screen's drafts, its
+        '                records awaiting authorisation, or the stored earlier versions of the record StrKeys names (of all
+        '                records when a key is empty). <ROWS><ROW ID="HDU_PK_ID"><key fields/><RecStatus/><ModifiedBy/>
+        '                <ModifiedDate/></ROW>..</ROWS>; the ID is the key (k1|k2..) or, for H, the version's HistId.
+        '----------------------------------------------------------------------------------------------------------------------
+        Public Function FnGHUList(ByVal StrAction As String, ByVal StrKeys() As String) As String
+            Dim XRows As New XmlDocument
+            Dim dtList As DataTable
+            XRows.AppendChild(XRows.CreateElement("ROWS"))
+            Using cnn As SqlClient.SqlConnection = WELNONO.Global_asax.FnGetConnection()
+                If StrAction <> "H" Then
+                    dtList = FnSelect(cnn, "SELECT * FROM " & StrRecDbTable & " WHERE RecStatus = @RecStatus ORDER BY [" & _
+                                      String.Join("], [", StrKeyCols) & "]", "@RecStatus", IIf(StrAction = "G", "D", "U"))
+                ElseIf FnCheckKeys(StrKeys) = "" Then
+                    dtList = FnSelect(cnn, "SELECT * FROM SAM_tRecHistory WHERE TableName = @TableName AND KeyValue = @KeyValue ORDER BY HistId DESC", _
+                                      "@TableName", StrRecDbTable, "@KeyValue", String.Join("|", StrKeys))
+                Else
+                    dtList = FnSelect(cnn, "SELECT * FROM SAM_tRecHistory WHERE TableName = @TableName ORDER BY HistId DESC", "@TableName", StrRecDbTable)
+                End If
+            End Using
+            For Each drRow As DataRow In dtList.Rows
+                Dim XRow As XmlElement = XRows.CreateElement("ROW")
+                Dim StrRowKeys() As String
+                If StrAction = "H" Then
+                    StrRowKeys = FnDbText(drRow("KeyValue")).Split("|"c)
+                    XRow.SetAttribute("ID", FnDbText(drRow("HistId")))
+                Else
+                    StrRowKeys = Array.ConvertAll(StrKeyCols, Function(k) FnDbText(drRow(k)))
+                    XRow.SetAttribute("ID", String.Join("|", StrRowKeys))
+                End If
+                For i As Integer = 0 To Math.Min(StrRowKeys.Length, StrKeyCols.Length) - 1
+                    XRow.AppendChild(XRows.CreateElement(StrKeyCols(i))).InnerText = StrRowKeys(i)
+                Next
+                For Each StrCol As String In StrStatusCols
+                    XRow.AppendChild(XRows.CreateElement(StrCol)).InnerText = FnDbText(drRow(StrCol))
+                Next
+                XRows.DocumentElement.AppendChild(XRow)
+            Next
+            Return XRows.OuterXml
+        End Function
+
+        ' The key fields of the screen's record, in order.
+        Public ReadOnly Property KeyFields() As String()
+            Get
+                Return StrKeyCols
+            End Get
+        End Property
 
         Public Function FnInitPage(ByVal Xml As String, Optional ByVal AllowOverride As Boolean = False) As String()
             Return New String() {"-1", Xml}

@@ -22,7 +22,7 @@ Namespace WELNONO
                 For Each XTable As XmlNode In XDetail.DocumentElement.ChildNodes
                     StrHtml.Append("<h3>" & HttpUtility.HtmlEncode(XTable.Name) & "</h3><table border=""1"" cellspacing=""0"">")
                     For Each XField As XmlNode In XTable.ChildNodes
-                        If XField.InnerText.StartsWith("<ROWS>") Then
+                        If XField.InnerText.StartsWith("<ROWS") Then
                             StrHtml.Append("<tr><th>" & HttpUtility.HtmlEncode(XField.Name) & "</th><td>" & FnRowsTable(XField.InnerText) & "</td></tr>")
                         ElseIf XField.InnerText <> "" Then
                             StrHtml.Append("<tr><th>" & HttpUtility.HtmlEncode(XField.Name) & "</th><td>" & HttpUtility.HtmlEncode(XField.InnerText) & "</td></tr>")
@@ -38,13 +38,29 @@ Namespace WELNONO
             End Try
         End Sub
 
-        ' A grid's rows (<ROWS><ROW><Col>v</Col>..</ROW>..</ROWS>) as a table with one column per field.
+        ' A grid's rows (<ROWS><ROW><Col>v</Col>..</ROW>..</ROWS>) as a table under their column names (every name that a
+        ' row holds), a cell left empty where a row has no value; "no rows" for an empty grid.
         Private Function FnRowsTable(ByVal StrRows As String) As String
-            Dim StrHtml As New System.Text.StringBuilder("<table border=""1"" cellspacing=""0"">")
-            For Each XRow As XmlNode In WELNONO.Grid.FnRows(StrRows)
-                StrHtml.Append("<tr>")
+            Dim XRows As XmlNodeList = WELNONO.Grid.FnRows(StrRows)
+            Dim LstCols As New List(Of String)
+            If XRows.Count = 0 Then Return "no rows"
+            For Each XRow As XmlNode In XRows
                 For Each XCell As XmlNode In XRow.ChildNodes
-                    StrHtml.Append("<td>" & HttpUtility.HtmlEncode(XCell.InnerText) & "</td>")
+                    If Not LstCols.Contains(XCell.Name) Then LstCols.Add(XCell.Name)
+                Next
+            Next
+            Dim StrHtml As New System.Text.StringBuilder("<table border=""1"" cellspacing=""0""><tr>")
+            For Each StrCol As String In LstCols
+                StrHtml.Append("<th>" & HttpUtility.HtmlEncode(StrCol) & "</th>")
+            Next
+            StrHtml.Append("</tr>")
+            For Each XRow As XmlNode In XRows
+                StrHtml.Append("<tr>")
+                For Each StrCol As String In LstCols
+                    Dim XCell As XmlNode = XRow.SelectSingleNode(StrCol)
+                    Dim StrVal As String = ""
+                    If Not XCell Is Nothing Then StrVal = XCell.InnerText
+                    StrHtml.Append("<td>" & HttpUtility.HtmlEncode(StrVal) & "</td>")
                 Next
                 StrHtml.Append("</tr>")
             Next

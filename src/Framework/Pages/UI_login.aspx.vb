@@ -146,6 +146,9 @@ Namespace WELNONO
 
                 StrMenu.Append("<ul>")
                 For Each drMenu As DataRow In dtMenu.Rows
+                    ' A screen opened from the menu starts afresh: the state its pages keep under its screen id goes.
+                    Session.Remove(CStr(drMenu("ScrId")) & "EntColl")
+                    Session.Remove(CStr(drMenu("ScrId")) & "Dsflds")
                     StrUrl = CStr(drMenu("link")) & "?ACR=" & HttpUtility.UrlEncode(CStr(drMenu("AccessRights"))) & _
                              "&MID=" & HttpUtility.UrlEncode(CStr(drMenu("MId"))) & "&SCR=" & HttpUtility.UrlEncode(CStr(drMenu("ScrId"))) & _
                              "&MPT=" & HttpUtility.UrlEncode(CStr(drMenu("MenuPath")))
