@@ -145,19 +145,12 @@ Public Class HttpSession
     ''' /Includes/TTList.ashx; its XML. The current page stays.
     ''' </summary>
     Public Function GHUList(ByVal StrLetter As String, Optional ByVal dicValues As IDictionary(Of String, String) = Nothing) As String
-        Dim objBody As New System.Text.StringBuilder
         Dim dicAll As New Dictionary(Of String, String)
         If Not dicValues Is Nothing Then dicAll = New Dictionary(Of String, String)(dicValues)
-        For Each objField In Fields()
-            If Not dicAll.ContainsKey(objField.Key) Then FnAppend(objBody, objField.Key, objField.Value)
-        Next
         dicAll("PAGE") = New Uri(Url).AbsolutePath
         dicAll("ACT") = StrLetter
-        For Each objPair In dicAll
-            FnAppend(objBody, objPair.Key, objPair.Value)
-        Next
         Dim objReq As New System.Net.Http.HttpRequestMessage(System.Net.Http.HttpMethod.Post, FnAbsolute("/Includes/TTList.ashx"))
-        objReq.Content = New System.Net.Http.StringContent(objBody.ToString, System.Text.Encoding.UTF8, "application/x-www-form-urlencoded")
+        objReq.Content = FnBody(Fields(), dicAll)
         Using objResp As System.Net.Http.HttpResponseMessage = objClient.SendAsync(objReq).Result
             Return objResp.Content.ReadAsStringAsync().Result
         End Using
@@ -201,6 +194,17 @@ Public Class HttpSession
     End Function
 
     Private Function FnPost(ByVal lstFields As List(Of KeyValuePair(Of String, String)), ByVal dicValues As Dictionary(Of String, String)) As String
+        Dim objAction As System.Text.RegularExpressions.Match = FnMatch(Html, "<form\b[^>]*\baction=""([^""]*)""")
+        Dim StrAction As String = If(objAction.Success, System.Net.WebUtility.HtmlDecode(objAction.Groups(1).Value), Url)
+        Dim objReq As New System.Net.Http.HttpRequestMessage(System.Net.Http.HttpMethod.Post, New Uri(New Uri(Url), StrAction))
+        objReq.Headers.Referrer = New Uri(Url)
+        objReq.Content = FnBody(lstFields, dicValues)
+        Return FnSend(objReq)
+    End Function
+
+    ' A form body: lstFields in order, each with the value dicValues gives it, then the rest of dicValues.
+    Private Shared Function FnBody(ByVal lstFields As List(Of KeyValuePair(Of String, String)), _
+                                   ByVal dicValues As Dictionary(Of String, String)) As System.Net.Http.StringContent
         Dim objBody As New System.Text.StringBuilder
         Dim dicLeft As New Dictionary(Of String, String)(dicValues)
         For Each objField In lstFields
@@ -214,12 +218,7 @@ Public Class HttpSession
         For Each objPair In dicLeft
             FnAppend(objBody, objPair.Key, objPair.Value)
         Next
-        Dim objAction As System.Text.RegularExpressions.Match = FnMatch(Html, "<form\b[^>]*\baction=""([^""]*)""")
-        Dim StrAction As String = If(objAction.Success, System.Net.WebUtility.HtmlDecode(objAction.Groups(1).Value), Url)
-        Dim objReq As New System.Net.Http.HttpRequestMessage(System.Net.Http.HttpMethod.Post, New Uri(New Uri(Url), StrAction))
-        objReq.Headers.Referrer = New Uri(Url)
-        objReq.Content = New System.Net.Http.StringContent(objBody.ToString, System.Text.Encoding.UTF8, "application/x-www-form-urlencoded")
-        Return FnSend(objReq)
+        Return New System.Net.Http.StringContent(objBody.ToString, System.Text.Encoding.UTF8, "application/x-www-form-urlencoded")
     End Function
 
     Private Shared Sub FnAppend(ByVal objBody As System.Text.StringBuilder, ByVal StrName As String, ByVal StrValue As String)

@@ -100,15 +100,10 @@ Namespace WELNONO.SAM.OM
                             ProcSetStatusVars(XDoc, "", "", "", "")
                             Return FnReply(XDoc, True, "", "")
                         Case "H"
-                            Dim dtHist As DataTable
-                            If StrPickId <> "" Then
-                                dtHist = FnSelect(cnn, "SELECT RecStatus, ModifiedBy, ModifiedDate, HistDetail FROM SAM_tRecHistory" & _
-                                                  " WHERE TableName = @TableName AND HistId = @HistId", "@TableName", StrRecDbTable, "@HistId", CInt(Val(StrPickId)))
-                            Else
-                                dtHist = FnSelect(cnn, "SELECT RecStatus, ModifiedBy, ModifiedDate, HistDetail FROM SAM_tRecHistory" & _
-                                                  " WHERE TableName = @TableName AND KeyValue = @KeyValue ORDER BY HistId DESC", _
-                                                  "@TableName", StrRecDbTable, "@KeyValue", String.Join("|", StrKeys))
-                            End If
+                            Dim dtHist As DataTable = FnSelect(cnn, "SELECT RecStatus, ModifiedBy, ModifiedDate, HistDetail FROM SAM_tRecHistory" & _
+                                                               " WHERE TableName = @TableName AND " & IIf(StrPickId <> "", "HistId = @HistId", "KeyValue = @KeyValue") & _
+                                                               " ORDER BY HistId DESC", "@TableName", StrRecDbTable, "@HistId", CInt(Val(StrPickId)), _
+                                                               "@KeyValue", String.Join("|", StrKeys))
                             If dtHist.Rows.Count = 0 Then Return FnReply(XDoc, False, "Validations", "No history for " & FnKeyText(StrKeys))
                             Dim XHist As New XmlDocument
                             XHist.LoadXml(FnDbText(dtHist.Rows(0)("HistDetail")))
@@ -244,11 +239,9 @@ Namespace WELNONO.SAM.OM
                 If StrAction <> "H" Then
                     dtList = FnSelect(cnn, "SELECT * FROM " & StrRecDbTable & " WHERE RecStatus = @RecStatus ORDER BY [" & _
                                       String.Join("], [", StrKeyCols) & "]", "@RecStatus", IIf(StrAction = "G", "D", "U"))
-                ElseIf FnCheckKeys(StrKeys) = "" Then
-                    dtList = FnSelect(cnn, "SELECT * FROM SAM_tRecHistory WHERE TableName = @TableName AND KeyValue = @KeyValue ORDER BY HistId DESC", _
-                                      "@TableName", StrRecDbTable, "@KeyValue", String.Join("|", StrKeys))
                 Else
-                    dtList = FnSelect(cnn, "SELECT * FROM SAM_tRecHistory WHERE TableName = @TableName ORDER BY HistId DESC", "@TableName", StrRecDbTable)
+                    dtList = FnSelect(cnn, "SELECT * FROM SAM_tRecHistory WHERE TableName = @TableName" & IIf(FnCheckKeys(StrKeys) = "", " AND KeyValue = @KeyValue", "") & _
+                                      " ORDER BY HistId DESC", "@TableName", StrRecDbTable, "@KeyValue", String.Join("|", StrKeys))
                 End If
             End Using
             For Each drRow As DataRow In dtList.Rows

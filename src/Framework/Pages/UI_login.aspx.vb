@@ -116,10 +116,6 @@ Namespace WELNONO
         '----------------------------------------------------------------------------------------------------------------------
         Private Sub ProcShowPanels()
             Dim StrMenu As New System.Text.StringBuilder
-            Dim cnnMenu As SqlClient.SqlConnection
-            Dim cmdMenu As SqlClient.SqlCommand
-            Dim dtMenu As New DataTable
-            Dim StrUrl As String
             Try
                 If CStr(Session("evUsrId")) = "" Then
                     pnlLogin.Visible = True
@@ -132,27 +128,12 @@ Namespace WELNONO
                 Session.Remove("BtnTriggered")
                 lblUser.Text = HttpUtility.HtmlEncode(Session("evUsrId") & " [" & Session("evJobRole") & "], branch " & Session("evBrId"))
 
-                cnnMenu = Global_asax.FnGetConnection()
-                Try
-                    cmdMenu = New SqlClient.SqlCommand("SELECT MId, ScrId, MenuName, MenuPath, AccessRights, link FROM FRW_tMenu " & _
-                                                       "WHERE parent = @Parent AND MnuType = 'S' ORDER BY MenuOrder", cnnMenu)
-                    cmdMenu.Parameters.AddWithValue("@Parent", StrMenuId)
-                    Using daMenu As New SqlClient.SqlDataAdapter(cmdMenu)
-                        daMenu.Fill(dtMenu)
-                    End Using
-                Finally
-                    cnnMenu.Close()
-                End Try
-
                 StrMenu.Append("<ul>")
-                For Each drMenu As DataRow In dtMenu.Rows
+                For Each drMenu As DataRow In OM_MainPage.FnGetMenuTable().Select("[parent] = '" & StrMenuId & "' AND MnuType = 'S'", "MenuOrder")
                     ' A screen opened from the menu starts afresh: the state its pages keep under its screen id goes.
                     Session.Remove(CStr(drMenu("ScrId")) & "EntColl")
                     Session.Remove(CStr(drMenu("ScrId")) & "Dsflds")
-                    StrUrl = CStr(drMenu("link")) & "?ACR=" & HttpUtility.UrlEncode(CStr(drMenu("AccessRights"))) & _
-                             "&MID=" & HttpUtility.UrlEncode(CStr(drMenu("MId"))) & "&SCR=" & HttpUtility.UrlEncode(CStr(drMenu("ScrId"))) & _
-                             "&MPT=" & HttpUtility.UrlEncode(CStr(drMenu("MenuPath")))
-                    StrMenu.Append("<li><a href=""" & HttpUtility.HtmlAttributeEncode(StrUrl) & """>" & _
+                    StrMenu.Append("<li><a href=""" & HttpUtility.HtmlAttributeEncode(OM_MainPage.FnMenuUrl(drMenu)) & """>" & _
                                    HttpUtility.HtmlEncode(CStr(drMenu("MenuName"))) & "</a></li>")
                 Next
                 StrMenu.Append("</ul>")
