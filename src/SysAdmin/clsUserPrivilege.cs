@@ -64,8 +64,8 @@ namespace SysAdmin
         }
 
         /// <summary>
-        /// Grants PrivilegeId to UserId through a stored procedure. Failures are only written to
-        /// the console, so the caller cannot tell whether the grant was stored.
+        /// Grants PrivilegeId to UserId through a stored procedure. Failures are written to
+        /// the console and then rethrown to the caller.
         /// </summary>
         public void Add()
         {
@@ -92,6 +92,7 @@ namespace SysAdmin
             catch (System.Exception e)
             {
                 Console.WriteLine(e.Message);
+                throw;
             }
         }
 

@@ -28,6 +28,9 @@ namespace SysAdmin.Tests
             Assert.Equal(new[] { "EXPORT" }, Column(objPrivilege.GetByUserId(), "PrivilegeId"));
             Assert.True(objPrivilege.DeleteAll());
             Assert.Empty(Column(objPrivilege.GetByUserId(), "PrivilegeId"));
+
+            objPrivilege.cnnCls = new System.Data.SqlClient.SqlConnection(strCnn);
+            Assert.Throws<System.InvalidOperationException>(() => objPrivilege.Add());
         }
 
         [Fact]
