@@ -36,8 +36,8 @@ namespace SysAdmin
         }
 
         /// <summary>
-        /// The procedure runs through a reader that is closed straight away; any error is only
-        /// written to the console, so the caller cannot tell it failed.
+        /// The procedure runs through a reader that is closed straight away; any error is
+        /// written to the console and then rethrown to the caller.
         /// </summary>
         public void Add()
         {
@@ -64,6 +64,7 @@ namespace SysAdmin
             catch (Exception ex)
             {
                 Console.WriteLine(ex.Message);
+                throw;
             }
         }
 

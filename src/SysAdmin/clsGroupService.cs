@@ -79,7 +79,7 @@ namespace SysAdmin
         }
 
         /// <summary>
-        /// Failures are swallowed entirely; the caller gets no signal that the link was not saved.
+        /// Failures are rethrown to the caller.
         /// </summary>
         public void Insert()
         {
@@ -103,12 +103,12 @@ namespace SysAdmin
             }
             catch
             {
-                
+                throw;
             }
         }
 
         /// <summary>
-        /// Deletes only the one group and service pair; failures are silent.
+        /// Deletes only the one group and service pair; failures are rethrown to the caller.
         /// </summary>
         public void Delete()
         {
@@ -132,7 +132,7 @@ namespace SysAdmin
             }
             catch
             {
-
+                throw;
             }
         }
     }

@@ -99,7 +99,7 @@ namespace SysAdmin
 
         /// <summary>
         /// Links ServiceId to UserId. Any failure, such as a closed connection or a rejection from
-        /// the procedure, is silently ignored.
+        /// the procedure, is rethrown to the caller.
         /// </summary>
         public void Insert()
         {
@@ -121,12 +121,13 @@ namespace SysAdmin
             }
             catch
             {
+                throw;
             }
         }
 
         /// <summary>
-        /// Unlinks one user and service pair. Nothing is reported when no row matches or when the
-        /// delete fails.
+        /// Unlinks one user and service pair. Nothing is reported when no row matches; a failed
+        /// delete is rethrown to the caller.
         /// </summary>
         public void Delete()
         {
@@ -146,6 +147,7 @@ namespace SysAdmin
             }
             catch
             {
+                throw;
             }
         }
     }

@@ -202,12 +202,12 @@ namespace SysAdmin
 
                 SqlDataReader myReader = null;
                 myReader = cmdInsert.ExecuteReader();
-                // Closing the reader frees the connection for the next command. Exceptions are
-                // swallowed entirely, so a failed insert leaves no trace.
+                // Closing the reader frees the connection for the next command.
                 myReader.Close();
             }
             catch (Exception)
             {
+                throw;
             }
         }
         #endregion

@@ -39,6 +39,7 @@ namespace SysAdmin.Tests
             string strGroupId = Key(10);
             new clsGroupPrivileges { cnnCls = cnnCls, GroupId = strGroupId, PrivilegeId = "PRINT" }.Add();
             new clsGroupPrivileges { cnnCls = cnnCls, GroupId = strGroupId, PrivilegeId = "EXPORT" }.Add();
+            Assert.Throws<System.InvalidOperationException>(() => new clsGroupPrivileges { cnnCls = new System.Data.SqlClient.SqlConnection(strCnn), GroupId = strGroupId, PrivilegeId = "PRINT" }.Add());
             clsGroupPrivileges objPrivilege = new clsGroupPrivileges { cnnCls = cnnCls, GroupId = strGroupId, PrivilegeId = "EXPORT" };
             Assert.Equal(2, objPrivilege.GetByGroupId().Tables["GroupPrivilege"].Rows.Count);
 
@@ -61,7 +62,7 @@ namespace SysAdmin.Tests
             string strUserId = AddUser();
             clsUserService objService = new clsUserService { cnnCls = cnnCls, UserId = strUserId, ServiceId = 2 };
             objService.Insert();
-            objService.Insert();
+            Assert.Throws<System.Data.SqlClient.SqlException>(() => objService.Insert());
             Assert.Equal(new[] { "Storage charge" }, Column(objService.GetByUser(), "ServiceName"));
             objService.Delete();
             Assert.Empty(Column(objService.GetByUser(), "ServiceName"));
@@ -72,7 +73,7 @@ namespace SysAdmin.Tests
         {
             clsGroupService objService = new clsGroupService { cnnCls = cnnCls, GroupId = Key(10), ServiceId = 1 };
             objService.Insert();
-            objService.Insert();
+            Assert.Throws<System.Data.SqlClient.SqlException>(() => objService.Insert());
             Assert.Equal(new[] { "Handling charge" }, Column(objService.GetByGroup(), "ServiceName"));
             objService.Delete();
             Assert.Empty(Column(objService.GetByGroup(), "ServiceName"));
