@@ -15,7 +15,7 @@ namespace SysAdmin
         /// of directory does not move the log.
         /// </summary>
         public static string strLogFile = Directory.GetCurrentDirectory() + "\\LogFile.log";
-        public static DateTime NULL_DATE = DateTime.Parse("01-JAN-1990");
+        public static DateTime NULL_DATE = new DateTime(1990, 1, 1);
         public static string SQL_CONNECTION_STRING = string.Empty;
 
         public static string UserId = string.Empty;
