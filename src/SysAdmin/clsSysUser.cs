@@ -120,27 +120,29 @@ namespace SysAdmin
                 cmd.Parameters.Add(prm);
 
 
-                SqlDataReader dtrCls = cmd.ExecuteReader();
-                int i = 0;
-
-                while (dtrCls.Read())
+                using (SqlDataReader dtrCls = cmd.ExecuteReader())
                 {
-                    mvarUserId = Convert.ToString(dtrCls["UserId"]);
-                    mvarUserName = Convert.ToString(dtrCls["UserName"]);
-                    mvarUserPos = Convert.ToString(dtrCls["UserPos"]);
-                    mvarMobileNumber = Convert.ToString(dtrCls["MobileNumber"]);
-                    mvarUserPwd = Convert.ToString(dtrCls["UserPwd"]);
-                    mvarStatus = Convert.ToBoolean(dtrCls["Status"]);
-                    mvarIsOuterSAGS = Convert.ToBoolean(dtrCls["IsOuterSAGS"] == DBNull.Value ? 0 : dtrCls["IsOuterSAGS"]);
-                    mvarEmail = Convert.ToString(dtrCls["Email"]);
-                    mvarBaseStation = Convert.ToString(dtrCls["BaseStation"]);
-                    i++;
+                    int i = 0;
+
+                    while (dtrCls.Read())
+                    {
+                        mvarUserId = Convert.ToString(dtrCls["UserId"]);
+                        mvarUserName = Convert.ToString(dtrCls["UserName"]);
+                        mvarUserPos = Convert.ToString(dtrCls["UserPos"]);
+                        mvarMobileNumber = Convert.ToString(dtrCls["MobileNumber"]);
+                        mvarUserPwd = Convert.ToString(dtrCls["UserPwd"]);
+                        mvarStatus = Convert.ToBoolean(dtrCls["Status"]);
+                        mvarIsOuterSAGS = Convert.ToBoolean(dtrCls["IsOuterSAGS"] == DBNull.Value ? 0 : dtrCls["IsOuterSAGS"]);
+                        mvarEmail = Convert.ToString(dtrCls["Email"]);
+                        mvarBaseStation = Convert.ToString(dtrCls["BaseStation"]);
+                        i++;
+                    }
+
+                    cmd.Dispose();
+                    dtrCls.Close();
+
+                    return (i > 0);
                 }
-
-                cmd.Dispose();
-                dtrCls.Close();
-
-                return (i > 0);
             }
             catch (Exception ex)
             {
@@ -208,7 +210,7 @@ namespace SysAdmin
                 prm.Value = IsOuterSags;
                 cmd.Parameters.Add(prm);
 
-                prm = new SqlParameter("@Email", SqlDbType.VarChar, 20);
+                prm = new SqlParameter("@Email", SqlDbType.VarChar);
                 prm.Value = Email;
                 cmd.Parameters.Add(prm);
                 prm = new SqlParameter("@BaseStation", SqlDbType.VarChar, 3);
@@ -288,7 +290,7 @@ namespace SysAdmin
                 prm.Value = IsOuterSags;
                 cmd.Parameters.Add(prm);
 
-                prm = new SqlParameter("@Email", SqlDbType.VarChar, 20);
+                prm = new SqlParameter("@Email", SqlDbType.VarChar);
                 prm.Value = Email;
                 cmd.Parameters.Add(prm);
                 prm = new SqlParameter("@BaseStation", SqlDbType.VarChar, 3);
