@@ -156,11 +156,14 @@ namespace SysAdmin
             try
             {
                 string strSql;
-                strSql = "SELECT * FROM SysUserRight WHERE UserId = @UserId";
+                strSql = "SELECT * FROM SysUserRight WHERE UserId = @UserId AND RightId = @RightId";
 
                 SqlCommand cmd = new SqlCommand(strSql, cnnCls);
                 SqlParameter prm = new SqlParameter("@UserId", SqlDbType.VarChar, 20);
                 prm.Value = mvarUserId;
+                cmd.Parameters.Add(prm);
+                prm = new SqlParameter("@RightId", SqlDbType.VarChar, 30);
+                prm.Value = mvarRightId;
                 cmd.Parameters.Add(prm);
 
 

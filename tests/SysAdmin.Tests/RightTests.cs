@@ -55,7 +55,8 @@ namespace SysAdmin.Tests
             clsSysUserRight objRead = UserRight(strUserId, "");
             Assert.True(objRead.GetByKey());
             Assert.Equal(strRight1, objRead.RightId);
-            Assert.True(UserRight(strUserId, "").CheckRight());
+            Assert.True(UserRight(strUserId, strRight1).CheckRight());
+            Assert.False(UserRight(strUserId, strRight2).CheckRight());
             Assert.True(UserRight(strUserId, strRight1).CheckUserRight());
             Assert.Equal(new[] { strUserId }, Column(UserRight("", strRight1).GetUsersHaveRight(), "UserId"));
             Assert.Contains(strUserId, Column(objRead.GetAll(), "UserId"));
@@ -65,7 +66,7 @@ namespace SysAdmin.Tests
             Assert.True(UserRight(strUserId, strRight2).CheckUserRight());
 
             Assert.True(UserRight(strUserId, "").Delete());
-            Assert.False(UserRight(strUserId, "").CheckRight());
+            Assert.False(UserRight(strUserId, strRight2).CheckRight());
             Assert.False(UserRight(strUserId, strRight2).CheckUserRight());
         }
 
