@@ -104,6 +104,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
 
     Protected WithEvents divDet As System.Web.UI.HtmlControls.HtmlGenericControl  'Panel where details of the entity is displayed
     Protected WithEvents divKeyF As System.Web.UI.HtmlControls.HtmlGenericControl 'Panel where Search results of the entity is displayed
+    Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
 
 
 #End Region
@@ -148,6 +149,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                 ' Sub leaves the rest of the load, including the state saves at the end, undone.
                 strScript1 = "<SCRIPT language='javascript'>" & "FnLinkUp('/UI_login.aspx')" & "</SCRIPT>"
                 Me.RegisterStartupScript("Login", strScript1)
+                blnStopEvents = True
                 Exit Sub
             End If
 
@@ -173,11 +175,13 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
             If Arl_STMnu(0) <> "-1" Then
                 If ViewState("IsFromPostBack") = "True" Then
                     ProcBtnUp()
+                    blnStopEvents = True
                     Exit Sub
                 Else
                     ViewState("IsFromPostBack") = "True"
                     StrRtnErrMsg = Arl_STMnu(1)
                     FnShowMsgPage("PB", False)
+                    blnStopEvents = True
                     Exit Sub
                 End If
             End If
@@ -378,6 +382,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
 
     Private Sub btnToolHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnToolbarActions(ToolTxt.Value.Trim(), False)
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -391,6 +396,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
         Dim evClkVal As Object
         Dim strMyScript1 As String
         Try
+            If blnStopEvents Then Exit Sub
             btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
             evClkVal = FnUIEventRtnFuncs("btnHidden", "ServerClick") 'Calling standard Control Events
             'If the return value is other than -1 means there is switch to view on error so disabling all, storing event name
@@ -421,6 +427,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
 #Region "Auto generated function to change when PageEnt changed to GHU screen"
     Private Sub btnGHUHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ' An error flag of "1" resets both toolbar values to "Z" and goes back to the previous
             ' toolbar action instead of running the GHU action.
             If HdnErrMsgvalue.Value = "1" Then
@@ -446,6 +453,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
     Private Sub BtnParent_ServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles BtnParent.ServerClick
         Try
 
+            If blnStopEvents Then Exit Sub
             ProcBtnUp()
             ' The flag is set after ProcBtnUp and is read by the next first load, which then
             ' replays the parent toolbar action.
