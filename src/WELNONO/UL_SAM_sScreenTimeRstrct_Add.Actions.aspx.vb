@@ -324,7 +324,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
 
-        Dim strPgCtnTblVwNm As String
+        Dim strPgCtnTblVwNm As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
 
         Try
 
