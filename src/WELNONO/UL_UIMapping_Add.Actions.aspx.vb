@@ -330,7 +330,7 @@ Partial Public Class UL_UIMapping_Add
 
     'Assign Captions 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strSearch As String
+        Dim strSearch As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim i As Integer
             Dim xmlNodeList As Xml.XmlNodeList
