@@ -239,7 +239,7 @@ Partial Public Class UL_BranchEntity_Add
                 FnRetriveFromDs()
                 Exit Function
             End If
-            StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & StrGetItMsg & "');"
+            StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & StrGetItMsg & "');"
             If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
                 If Me.ViewState("ScrType") <> Nothing Then
                     StrDefStrType = Me.ViewState("ScrType")
