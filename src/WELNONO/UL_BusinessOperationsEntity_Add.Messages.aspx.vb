@@ -212,7 +212,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
             If blnFlg Then
                 FnRetriveFromDs()
             Else
-                StrShowMsg = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & strBtmType & "', 'Alert',true,'" & strDefEvnt & "','" & strDefBtn & "');"
+                StrShowMsg = "<SCRIPT language='javascript'>FnDispMsg('" & System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & strBtmType & "', 'Alert',true,'" & strDefEvnt & "','" & strDefBtn & "');"
                 '' Dont show the 'CallAfter...' msg if the Error Msg During Transaction Action.
                 blnFlg = (AfterTbAction) And (FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")))
                 If blnFlg Then
