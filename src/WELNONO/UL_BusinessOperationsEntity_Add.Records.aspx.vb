@@ -247,7 +247,10 @@ Partial Class UL_BusinessOperationsEntity_Add
             End If
             ' Selection is restored by value. An empty previous value matches the leading
             ' "<Select>" entry, which is the default after a refill.
-            ctrlName.Items.FindByValue(FnChkDBNull(SelVal, "String")).Selected = True
+            Dim SelItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(SelVal, "String"))
+            If IsNothing(SelItem) = False Then
+                SelItem.Selected = True
+            End If
         Catch
             Throw
         End Try
@@ -273,7 +276,7 @@ Partial Class UL_BusinessOperationsEntity_Add
                         TXTOprtnId.Text = CmdParam(3).ToString()
                 End Select
             Next
-            If (CmdParam.Length > 1) Then
+            If (CmdParam.Length > 2) Then
                 StrCmdVal = CmdParam(2)
                 ' Command "C" keeps "C" in ToolTxt but runs the toolbar in mode "M". An empty
                 ' command becomes "Z".
