@@ -489,14 +489,14 @@ Partial Public Class UL_BusinessOperationsEntity_View
                 Dim tempStr As String
                 tempStr = HdnPageQryStrVal.Value
 
-                HdnPageQryStrVal.Value = FnChkDBNull(drParentRow("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drParentRow("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drParentRow("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drParentRow("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drParentRow("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drParentRow("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drParentRow("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drParentRow("AccessRights"), "String").Trim
 
 
-                StrLinkVal = FnChkDBNull(drParentRow("link").Trim, "String")
-                StrMnuType = FnChkDBNull(drParentRow("MnuType").Trim, "String")
+                StrLinkVal = FnChkDBNull(drParentRow("link"), "String").Trim
+                StrMnuType = FnChkDBNull(drParentRow("MnuType"), "String").Trim
 
                 If StrMnuType = "M" Then
                     StrMnuPath = StrLinkVal
