@@ -24,13 +24,13 @@ Partial Public Class UL_BusinessOperationsEntity_View
                 Dim pgStr As String = HdnPageQryStrVal.Value
                 ' Pipe-separated layout, read back by position: 1 MId, 2 ScrId, 3 MenuPath, 4
                 ' AccessRights. For example, "M1|S2|Home|R" gives position 2 = "S2".
-                HdnPageQryStrVal.Value = FnChkDBNull(drTmp("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTmp("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTmp("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTmp("AccessRights").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drTmp("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTmp("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTmp("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTmp("AccessRights"), "String").Trim()
 
-                Dim strMenuPkg As String = FnChkDBNull(drTmp("link").Trim(), "String")
-                Dim strMenuType As String = FnChkDBNull(drTmp("MnuType").Trim(), "String")
+                Dim strMenuPkg As String = FnChkDBNull(drTmp("link"), "String").Trim()
+                Dim strMenuType As String = FnChkDBNull(drTmp("MnuType"), "String").Trim()
                 Dim strPgName As String
                 ' Menu type "M" uses the link as stored. Any other type gets the ACR, MID, SCR and
                 ' MPT query string built from the row just loaded.
@@ -507,9 +507,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
             If IsChildPage Then
                 ' Passing False to Redirect does not end the response at this point. Exit Sub then
                 ' stops any further work in this procedure.
-                Response.Redirect(StrOpenPageName + "?ACR=" + strAccessright + "&MID=" + strMenuId + "&SCR=" + strScreenId + "&MPT=" + strMenuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                Response.Redirect(StrOpenPageName + "?ACR=" + strAccessright + "&MID=" + strMenuId + "&SCR=" + strScreenId + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMenuPath) + "&SCRTYP=" + System.Web.HttpUtility.UrlEncode(StrScrType) + "&CHILD=YES", False)
             Else
-                Response.Redirect(StrOpenPageName + "?ACR=" + strAccessright + "&MID=" + strMenuId + "&SCR=" + strScreenId + "&MPT=" + strMenuPath + "&SCRTYP=" + StrScrType, False)
+                Response.Redirect(StrOpenPageName + "?ACR=" + strAccessright + "&MID=" + strMenuId + "&SCR=" + strScreenId + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMenuPath) + "&SCRTYP=" + System.Web.HttpUtility.UrlEncode(StrScrType), False)
             End If
             Exit Sub
         Catch
