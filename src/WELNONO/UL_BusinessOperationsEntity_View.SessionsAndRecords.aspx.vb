@@ -378,7 +378,8 @@ Partial Public Class UL_BusinessOperationsEntity_View
                 End If
                 DtCombo = Nothing
             End If
-            ctrlName.Items.FindByValue(FnChkDBNull(StrSelVal, "String")).Selected = True
+            Dim liSelItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(StrSelVal, "String"))
+            If Not IsNothing(liSelItem) Then liSelItem.Selected = True
         Catch
             Throw
         End Try
@@ -403,7 +404,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
                 End Select
             Next
 
-            If arrKeywds.Length > 1 Then
+            If arrKeywds.Length > 2 Then
                 Select Case arrKeywds(2)
                     ' Action "C" is kept in ToolTxt, but the toolbar runs action "M".
                     Case "C"
@@ -418,7 +419,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
                         FnToolbarActions(Me.ToolTxt.Value, True)
                 End Select
             Else
-                ' With fewer than two fields, the mode becomes "Z" and no toolbar action runs.
+                ' With fewer than three fields, the mode becomes "Z" and no toolbar action runs.
                 Me.ToolTxt.Value = "Z"
             End If
         Catch
