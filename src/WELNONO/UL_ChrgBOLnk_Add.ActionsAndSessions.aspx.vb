@@ -147,14 +147,14 @@ Partial Public Class UL_ChrgBOLnk_Add
       If ds.Tables.Count > 0 Then
         Dim dr As DataRow = ds.Tables(0).Rows(0)
         strprevqrystr = HdnPageQryStrVal.Value
-        HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim(), "String") + "|"
-        HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim(), "String") + "|"
+        HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim() + "|"
+        HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId"), "String").Trim() + "|"
 
-        HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim(), "String") + "|"
-        HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim(), "String")
+        HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath"), "String").Trim() + "|"
+        HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights"), "String").Trim()
 
-        strlnk = FnChkDBNull(dr("link").Trim(), "String")
-        strmnutyp = FnChkDBNull(dr("MnuType").Trim(), "String")
+        strlnk = FnChkDBNull(dr("link"), "String").Trim()
+        strmnutyp = FnChkDBNull(dr("MnuType"), "String").Trim()
 
         If strmnutyp = "M" Then
           strquerystring = strlnk
@@ -194,14 +194,14 @@ Partial Public Class UL_ChrgBOLnk_Add
       If ds.Tables.Count > 0 Then
         Dim dr As DataRow = ds.Tables(0).Rows(0)
         strprevqrystr = HdnPageQryStrVal.Value
-        HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim(), "String") + "|"
-        HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim(), "String") + "|"
+        HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim() + "|"
+        HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId"), "String").Trim() + "|"
 
-        HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim(), "String") + "|"
-        HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim(), "String")
+        HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath"), "String").Trim() + "|"
+        HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights"), "String").Trim()
 
-        strlnk = FnChkDBNull(dr("link").Trim(), "String")
-        strmnutyp = FnChkDBNull(dr("MnuType").Trim(), "String")
+        strlnk = FnChkDBNull(dr("link"), "String").Trim()
+        strmnutyp = FnChkDBNull(dr("MnuType"), "String").Trim()
 
         If strmnutyp = "M" Then
           strquerystring = strlnk
