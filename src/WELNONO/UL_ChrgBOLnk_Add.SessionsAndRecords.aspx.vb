@@ -344,7 +344,7 @@ Partial Public Class UL_ChrgBOLnk_Add
                         TXTPrdChrgID.Text = arrKeyWords(4).ToString
                 End Select
             Next
-            If arrKeyWords.Length > 1 Then
+            If arrKeyWords.Length > 2 Then
                 Select Case arrKeyWords(2)
                     ' "C" is kept in ToolTxt, but the action that runs is "M".
                     Case "C"
