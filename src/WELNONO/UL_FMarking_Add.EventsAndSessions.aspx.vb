@@ -316,12 +316,12 @@ Partial Public Class UL_FMarking_Add
             If Dsdata.Tables.Count > 0 Then
                 Drrow = Dsdata.Tables(0).Rows(0)
                 StrFocus = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(Drrow("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(Drrow("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(Drrow("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(Drrow("AccessRights").Trim, "String")
-                StrLnkURl = FnChkDBNull(Drrow("link").Trim, "String")
-                StrLnkType = FnChkDBNull(Drrow("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = Trim(FnChkDBNull(Drrow("MId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(Drrow("ScrId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(Drrow("MenuPath"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(Drrow("AccessRights"), "String"))
+                StrLnkURl = Trim(FnChkDBNull(Drrow("link"), "String"))
+                StrLnkType = Trim(FnChkDBNull(Drrow("MnuType"), "String"))
                 If StrLnkType = "M" Then
                     StrLnkHref = StrLnkURl
                 Else
@@ -353,12 +353,12 @@ Partial Public Class UL_FMarking_Add
             If Dsdata.Tables.Count > 0 Then
                 Drrow = Dsdata.Tables(0).Rows(0)
                 StrFocus = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(Drrow("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(Drrow("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(Drrow("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(Drrow("AccessRights").Trim, "String")
-                StrLnkURl = FnChkDBNull(Drrow("link").Trim, "String")
-                StrLnkType = FnChkDBNull(Drrow("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = Trim(FnChkDBNull(Drrow("MId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(Drrow("ScrId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(Drrow("MenuPath"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(Drrow("AccessRights"), "String"))
+                StrLnkURl = Trim(FnChkDBNull(Drrow("link"), "String"))
+                StrLnkType = Trim(FnChkDBNull(Drrow("MnuType"), "String"))
                 If StrLnkType = "M" Then
                     StrLnkHref = StrLnkURl
                 Else
