@@ -659,7 +659,7 @@ Partial Class UL_FMarking_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strCtlCaptn As String
+        Dim strCtlCaptn As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Dim strDelimitedNode As String
         Dim xmlCtlNode As XmlNode
         Dim xmlNodList As XmlNodeList
