@@ -278,7 +278,7 @@ Namespace WELNONO
                     FnRetriveFromDs()
                 Else
                     StrScriptToAppend = "<SCRIPT language='javascript'>" & _
-                                             "FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & _
+                                             "FnDispMsg('" & System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & _
                                        StrDefFocus & "','" & StrDefEvent & "','" & btnChdNames & "');"
                     blnIsMsgTypeExist = AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process"))
                     If blnIsMsgTypeExist = True Then
