@@ -384,7 +384,7 @@ Partial Public Class UL_FMarking_Add
                         TXTAcctID.Text = StrKeyArr(5).ToString()
                 End Select
             Next
-            If StrKeyArr.Length > 1 Then
+            If StrKeyArr.Length > 2 Then
                 Select Case StrKeyArr(2)
                     ' "C" is kept as the shown action, but the toolbar is driven as "M".
                     Case "C"
@@ -398,7 +398,7 @@ Partial Public Class UL_FMarking_Add
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With fewer than two parts there is no action, so "Z" is set without running
+                ' With fewer than three parts there is no action, so "Z" is set without running
                 ' toolbar actions.
                 ToolTxt.Value = "Z"
             End If
