@@ -160,12 +160,12 @@ Namespace WELNONO
             If dsMenu.Tables.Count > 0 Then
                 drMenu = dsMenu.Tables(0).Rows(0)
                 StrHdnVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights").Trim, "String")
-                strMenuId = FnChkDBNull(drMenu("link").Trim, "String")
-                strMenuPath = FnChkDBNull(drMenu("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights"), "String").Trim
+                strMenuId = FnChkDBNull(drMenu("link"), "String").Trim
+                strMenuPath = FnChkDBNull(drMenu("MnuType"), "String").Trim
                 If strMenuPath = "M" Then
                     strLinkUrl = strMenuId
                 Else
@@ -192,12 +192,12 @@ Namespace WELNONO
             If dsMenu.Tables.Count > 0 Then
                 drMenu = dsMenu.Tables(0).Rows(0)
                 StrHdnVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights").Trim, "String")
-                strMenuId = FnChkDBNull(drMenu("link").Trim, "String")
-                strMenuPath = FnChkDBNull(drMenu("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights"), "String").Trim
+                strMenuId = FnChkDBNull(drMenu("link"), "String").Trim
+                strMenuPath = FnChkDBNull(drMenu("MnuType"), "String").Trim
                 If strMenuPath = "M" Then
                     strLinkUrl = strMenuId
                 Else
