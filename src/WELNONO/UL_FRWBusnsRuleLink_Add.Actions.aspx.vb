@@ -302,7 +302,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
             Dim objCtlNodeList As XmlNodeList 'to extract Control Caption from xml
             Dim objCtlNode As XmlNode
             Dim strXpath As String
-            Dim StrTemp As String
+            Dim StrTemp As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
 
 
             For intCnt = 0 To DView.Count - 1
