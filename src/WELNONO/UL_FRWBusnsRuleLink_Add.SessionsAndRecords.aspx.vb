@@ -441,7 +441,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
                 End Select
             Next
             'TOOLBARTAG§VALUE
-            If StrCtrlTag.Length > 1 Then
+            If StrCtrlTag.Length > 2 Then
                 ResDBNullStr = StrCtrlTag(2)
                 Select Case ResDBNullStr
                     ' Tag "C" is kept in ToolTxt as "C" but the toolbar is driven as "M".
@@ -456,7 +456,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With a single element no toolbar action runs; only ToolTxt is set to "Z".
+                ' With fewer than three elements no toolbar action runs; only ToolTxt is set to "Z".
                 ToolTxt.Value = "Z"
             End If
         Catch
