@@ -164,13 +164,13 @@ Partial Public Class UL_FRWBusnsRuleLink_View
 
                 TempHdnVal = HdnPageQryStrVal.Value
 
-                HdnPageQryStrVal.Value = FnChkDBNull(objDR.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objDR.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objDR.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objDR.Item("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(objDR.Item("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objDR.Item("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objDR.Item("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objDR.Item("AccessRights"), "String").Trim
 
-                StrLink = FnChkDBNull(objDR.Item("link").Trim, "String")
-                StrMenuType = FnChkDBNull(objDR.Item("MnuType").Trim, "String")
+                StrLink = FnChkDBNull(objDR.Item("link"), "String").Trim
+                StrMenuType = FnChkDBNull(objDR.Item("MnuType"), "String").Trim
 
                 If StrMenuType = "M" Then
                     StrUpLink = StrLink
@@ -212,13 +212,13 @@ Partial Public Class UL_FRWBusnsRuleLink_View
 
                 TempHdnVal = HdnPageQryStrVal.Value
 
-                HdnPageQryStrVal.Value = FnChkDBNull(objDR.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objDR.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objDR.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objDR.Item("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(objDR.Item("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objDR.Item("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objDR.Item("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objDR.Item("AccessRights"), "String").Trim
 
-                StrLink = FnChkDBNull(objDR.Item("link").Trim, "String")
-                StrMenuType = FnChkDBNull(objDR.Item("MnuType").Trim, "String")
+                StrLink = FnChkDBNull(objDR.Item("link"), "String").Trim
+                StrMenuType = FnChkDBNull(objDR.Item("MnuType"), "String").Trim
 
                 If StrMenuType = "M" Then
                     StrUpLink = StrLink
