@@ -298,6 +298,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
         Dim objNodeCtlCaptn As XmlNodeList
 
         Try
+            PageName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             For i = 0 To DView.Count - 1
                 strCtlName = "DETAIL/Table[PageCtlName='" & Mid(DView(i)("Name"), PageName.Length + 2) & "']/PageCtlName"
                 objNode = xmlDoc.SelectSingleNode(strCtlName)
