@@ -420,7 +420,10 @@ Partial Public Class UL_FRWBusnsRuleLink_View
 
             ' The "<Select>" entry added above has value "", so when nothing was selected before
             ' the refill, the placeholder ends up selected again.
-            ctrlName.Items.FindByValue(FnChkDBNull(strselectedvalue, "String")).Selected = True
+            Dim selItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(strselectedvalue, "String"))
+            If Not IsNothing(selItem) Then
+                selItem.Selected = True
+            End If
         Catch ex As Exception
             Throw
         End Try
@@ -447,7 +450,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
             Next
 
             If StrData.Length > 1 Then
-                Dim clickAction As String = StrData(2)
+                Dim clickAction As String = If(StrData.Length > 2, StrData(2), "")
 
                 ' "C" stays in ToolTxt but runs the "M" toolbar action; an empty action is treated
                 ' as "Z".
