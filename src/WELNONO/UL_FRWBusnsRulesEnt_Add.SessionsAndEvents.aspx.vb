@@ -285,12 +285,12 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
             If ObjDsUpMenu.Tables.Count > 0 Then
                 Dim dr As DataRow = ObjDsUpMenu.Tables(0).Rows(0)
                 PageQryStrVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
-                StrLink = FnChkDBNull(dr("link").Trim, "String")
-                StrMnuType = FnChkDBNull(dr("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = Trim(FnChkDBNull(dr("MId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(dr("ScrId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(dr("MenuPath"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(dr("AccessRights"), "String"))
+                StrLink = Trim(FnChkDBNull(dr("link"), "String"))
+                StrMnuType = Trim(FnChkDBNull(dr("MnuType"), "String"))
                 If StrMnuType = "M" Then
                     StrScript = StrLink
                 Else
@@ -314,12 +314,12 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
             If ObjDsTopMenu.Tables.Count > 0 Then
                 Dim dr As DataRow = ObjDsTopMenu.Tables(0).Rows(0)
                 PageQryStrVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
-                StrLink = FnChkDBNull(dr("link").Trim, "String")
-                StrMnuType = FnChkDBNull(dr("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = Trim(FnChkDBNull(dr("MId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(dr("ScrId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(dr("MenuPath"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(dr("AccessRights"), "String"))
+                StrLink = Trim(FnChkDBNull(dr("link"), "String"))
+                StrMnuType = Trim(FnChkDBNull(dr("MnuType"), "String"))
                 If StrMnuType = "M" Then
                     StrScript = StrLink
                 Else
