@@ -795,7 +795,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
     ''' -----------------------------------------------------------------------------
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal DView As DataView)
 
-        Dim StrPageName As String
+        Dim StrPageName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
 
         Try
             Dim intCount As Integer
