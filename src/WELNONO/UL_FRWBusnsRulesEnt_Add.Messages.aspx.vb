@@ -280,7 +280,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                 FnRetriveFromDs()
             Else
                 ScrptAsSt = "<SCRIPT language='javascript'>" & _
-                            "FnDispMsg('" & StrRtnErrMsg & "','','','" & MsgBoxButtons & "', " & _
+                            "FnDispMsg('" & System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & MsgBoxButtons & "', " & _
                             "'Alert',true,'" & FocusEnabled & "','" & NoEnabled & "','" & BtnNoTxt & "');"
                 If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
                     If ViewState("ScrType") <> Nothing Then
