@@ -407,7 +407,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
             End If
 
             'maintains the selected item after postback
-            ctrlName.Items.FindByValue(FnChkDBNull(strItemCode, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strItemCode, "String"))) Then
+                ctrlName.Items.FindByValue(FnChkDBNull(strItemCode, "String")).Selected = True
+            End If
 
         Catch
             Throw
@@ -434,7 +436,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                 End Select
             Next
 
-            If arrKey.Length > 1 Then
+            If arrKey.Length > 2 Then
                 ssign = arrKey(2)
                 Select Case ssign
                     ' Mode "C" is kept in ToolTxt, but the toolbar runs as "M".
@@ -443,7 +445,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                         'Purpose:Change it to MODIFY when called from Approval OR from TODO LIST
                         FnToolbarActions("M", True)
                     ' An empty mode falls back to "Z", the same value used when the key string has
-                    ' one part or fewer.
+                    ' two parts or fewer.
                     Case ""
                         ToolTxt.Value = "Z"
                         FnToolbarActions("Z", True)
