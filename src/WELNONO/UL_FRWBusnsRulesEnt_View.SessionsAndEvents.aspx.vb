@@ -253,12 +253,12 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
             If dsparam.Tables.Count > 0 Then
                 MstrRow = dsparam.Tables(0).Rows(0)
                 strMnuIdSesIdau = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(MstrRow("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(MstrRow("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(MstrRow("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(MstrRow("AccessRights").Trim(), "String")
-                PageLink = FnChkDBNull(MstrRow("link").Trim(), "String")
-                mnutyp = FnChkDBNull(MstrRow("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(MstrRow("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(MstrRow("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(MstrRow("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(MstrRow("AccessRights"), "String").Trim()
+                PageLink = FnChkDBNull(MstrRow("link"), "String").Trim()
+                mnutyp = FnChkDBNull(MstrRow("MnuType"), "String").Trim()
                 If mnutyp = "M" Then
                     FinalLink = PageLink
                 Else
@@ -293,12 +293,12 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
             If dsparam.Tables.Count > 0 Then
                 MstrRow = dsparam.Tables(0).Rows(0)
                 strMnuIdSesIdau = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(MstrRow("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(MstrRow("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(MstrRow("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(MstrRow("AccessRights").Trim(), "String")
-                PageLink = FnChkDBNull(MstrRow("link").Trim(), "String")
-                mnutyp = FnChkDBNull(MstrRow("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(MstrRow("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(MstrRow("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(MstrRow("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(MstrRow("AccessRights"), "String").Trim()
+                PageLink = FnChkDBNull(MstrRow("link"), "String").Trim()
+                mnutyp = FnChkDBNull(MstrRow("MnuType"), "String").Trim()
                 If mnutyp = "M" Then
                     FinalLink = PageLink
                 Else
