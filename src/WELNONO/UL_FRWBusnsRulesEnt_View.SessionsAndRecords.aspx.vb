@@ -380,7 +380,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                     Case 3 : CType(TXTBRuleId, TextBox).Text = Split(3).ToString
                 End Select
             Next
-            If Split.Length > 1 Then
+            If Split.Length > 2 Then
                 StrToolTxt = Split(2)
                 Select Case StrToolTxt
                     ' ToolTxt keeps "C", but the toolbar is set up as for "M".
