@@ -144,13 +144,13 @@ Namespace WELNONO
 
                     With ds.Tables(0).Rows(0)
                         StrTmp = HdnPageQryStrVal.Value
-                        HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim(), "String") + "|"
-                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim(), "String") + "|"
-                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim(), "String") + "|"
-                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim(), "String")
+                        HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim() + "|"
+                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim() + "|"
+                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim() + "|"
+                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim()
 
-                        strtempLink = FnChkDBNull(.Item("link").Trim(), "String")
-                        strMnuType = FnChkDBNull(.Item("MnuType").Trim(), "String")
+                        strtempLink = FnChkDBNull(.Item("link"), "String").Trim()
+                        strMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim()
 
                         If strMnuType = "M" Then
                             strLocation = strtempLink
@@ -193,13 +193,13 @@ Namespace WELNONO
 
                     With ds.Tables(0).Rows(0)
                         StrTmp = HdnPageQryStrVal.Value
-                        HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim(), "String") + "|"
-                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim(), "String") + "|"
-                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim(), "String") + "|"
-                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim(), "String")
+                        HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim() + "|"
+                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim() + "|"
+                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim() + "|"
+                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim()
 
-                        strtempLink = FnChkDBNull(.Item("link").Trim(), "String")
-                        strMnuType = FnChkDBNull(.Item("MnuType").Trim(), "String")
+                        strtempLink = FnChkDBNull(.Item("link"), "String").Trim()
+                        strMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim()
 
                         If strMnuType = "M" Then
                             strLocation = strtempLink
