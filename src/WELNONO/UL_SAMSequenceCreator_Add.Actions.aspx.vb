@@ -283,6 +283,7 @@ Partial Public Class UL_SAMSequenceCreator_Add
             Dim NCount, ctr As Integer
             Dim xPath, StrPge As String
             Dim ActCtlNode As Xml.XmlNode
+            StrPge = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             NCount = DView.Count - 1
             For ctr = 0 To NCount
                 ' Only matched table entries are changed. An entry with no PageCtlCaption child is
