@@ -287,8 +287,8 @@ Partial Public Class UL_SAMSequenceCreator_Add
                 FnRetriveFromDs()
             Else
 
-                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & _
-                            StrDefBtn & "', 'Alert',true,'" & Yes & "','" & No & "','" & strConfirmMsg & "');"
+                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & _
+                            StrDefBtn & "', 'Alert',true,'" & Yes & "','" & No & "','" & System.Web.HttpUtility.JavaScriptStringEncode(strConfirmMsg) & "');"
 
                 If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
                     Dim StrScrTyp As String
