@@ -128,12 +128,12 @@ Partial Public Class UL_SAMSequenceCreator_View : Inherits System.Web.UI.Page
                 Dim drMenuRow As DataRow
                 drMenuRow = dsUpMenuItems.Tables(0).Rows(0)
                 strHdnVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMenuRow("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuRow("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuRow("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuRow("AccessRights").Trim(), "String")
-                strSrc = FnChkDBNull(drMenuRow("link").Trim(), "String")
-                strOpMnuLevel = FnChkDBNull(drMenuRow("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenuRow("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuRow("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuRow("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuRow("AccessRights"), "String").Trim()
+                strSrc = FnChkDBNull(drMenuRow("link"), "String").Trim()
+                strOpMnuLevel = FnChkDBNull(drMenuRow("MnuType"), "String").Trim()
                 If strOpMnuLevel = "M" Then
                     strLinkUp = strSrc
                 Else
@@ -163,12 +163,12 @@ Partial Public Class UL_SAMSequenceCreator_View : Inherits System.Web.UI.Page
                 Dim drMenuRow As DataRow
                 drMenuRow = dsTopMenuItems.Tables(0).Rows(0)
                 strHdnVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMenuRow("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuRow("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuRow("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuRow("AccessRights").Trim(), "String")
-                strSrc = FnChkDBNull(drMenuRow("link").Trim(), "String")
-                strOpMnuLevel = FnChkDBNull(drMenuRow("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenuRow("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuRow("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuRow("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuRow("AccessRights"), "String").Trim()
+                strSrc = FnChkDBNull(drMenuRow("link"), "String").Trim()
+                strOpMnuLevel = FnChkDBNull(drMenuRow("MnuType"), "String").Trim()
                 If strOpMnuLevel = "M" Then
                     strLinkUp = strSrc
                 Else
