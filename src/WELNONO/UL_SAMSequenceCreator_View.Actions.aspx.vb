@@ -405,7 +405,7 @@ Namespace WELNONO
         ''' <param name="DView">DataView holding the names and values of the captions</param>
         ''' <remarks></remarks>
         Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-            Dim IntLblPrxLen As String
+            Dim IntLblPrxLen As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Try
                 Dim StrCtlName As String
                 Dim xmlNdlst As XmlNodeList
