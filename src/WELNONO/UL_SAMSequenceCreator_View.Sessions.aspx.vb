@@ -345,7 +345,7 @@ Partial Public Class UL_SAMSequenceCreator_View
                         TXTPurpose.Text = sKeyWords(3).ToString
                 End Select
             Next
-            If sKeyWords.Length > 1 Then
+            If sKeyWords.Length > 2 Then
                 Dim StrAction As String
                 StrAction = sKeyWords(2)
                 Select Case StrAction
@@ -361,7 +361,7 @@ Partial Public Class UL_SAMSequenceCreator_View
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With a single field, ToolTxt becomes "Z" without calling FnToolbarActions.
+                ' With fewer than three fields, ToolTxt becomes "Z" without calling FnToolbarActions.
                 ToolTxt.Value = "Z"
             End If
         Catch
