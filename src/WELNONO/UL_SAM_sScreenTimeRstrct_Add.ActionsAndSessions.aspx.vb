@@ -125,12 +125,12 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                 Dim dtrow As DataRow
                 dtrow = dsUpScreen.Tables(0).Rows(0)
                 strHdnVal = Me.HdnPageQryStrVal.Value
-                Me.HdnPageQryStrVal.Value = FnChkDBNull(dtrow("MId").Trim, "String") + "|"
-                Me.HdnPageQryStrVal.Value += FnChkDBNull(dtrow("ScrId").Trim, "String") + "|"
-                Me.HdnPageQryStrVal.Value += FnChkDBNull(dtrow("MenuPath").Trim, "String") + "|"
-                Me.HdnPageQryStrVal.Value += FnChkDBNull(dtrow("AccessRights").Trim, "String")
-                strMenuLink = FnChkDBNull(dtrow("link").Trim, "String")
-                strMnuType = FnChkDBNull(dtrow("MnuType").Trim, "String")
+                Me.HdnPageQryStrVal.Value = FnChkDBNull(dtrow("MId"), "String").Trim + "|"
+                Me.HdnPageQryStrVal.Value += FnChkDBNull(dtrow("ScrId"), "String").Trim + "|"
+                Me.HdnPageQryStrVal.Value += FnChkDBNull(dtrow("MenuPath"), "String").Trim + "|"
+                Me.HdnPageQryStrVal.Value += FnChkDBNull(dtrow("AccessRights"), "String").Trim
+                strMenuLink = FnChkDBNull(dtrow("link"), "String").Trim
+                strMnuType = FnChkDBNull(dtrow("MnuType"), "String").Trim
                 If strMnuType = "M" Then
                     strLink = strMenuLink
                 Else
@@ -160,12 +160,12 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                 Dim dtrow As DataRow
                 dtrow = dsTopScreen.Tables(0).Rows(0)
                 strHdnVal = Me.HdnPageQryStrVal.Value
-                Me.HdnPageQryStrVal.Value = FnChkDBNull(dtrow("MId").Trim, "String") + "|"
-                Me.HdnPageQryStrVal.Value += FnChkDBNull(dtrow("ScrId").Trim, "String") + "|"
-                Me.HdnPageQryStrVal.Value += FnChkDBNull(dtrow("MenuPath").Trim, "String") + "|"
-                Me.HdnPageQryStrVal.Value += FnChkDBNull(dtrow("AccessRights").Trim, "String")
-                strMenuLink = FnChkDBNull(dtrow("link").Trim, "String")
-                strMnuType = FnChkDBNull(dtrow("MnuType").Trim, "String")
+                Me.HdnPageQryStrVal.Value = FnChkDBNull(dtrow("MId"), "String").Trim + "|"
+                Me.HdnPageQryStrVal.Value += FnChkDBNull(dtrow("ScrId"), "String").Trim + "|"
+                Me.HdnPageQryStrVal.Value += FnChkDBNull(dtrow("MenuPath"), "String").Trim + "|"
+                Me.HdnPageQryStrVal.Value += FnChkDBNull(dtrow("AccessRights"), "String").Trim
+                strMenuLink = FnChkDBNull(dtrow("link"), "String").Trim
+                strMnuType = FnChkDBNull(dtrow("MnuType"), "String").Trim
                 If strMnuType = "M" Then
                     strLink = strMenuLink
                 Else
