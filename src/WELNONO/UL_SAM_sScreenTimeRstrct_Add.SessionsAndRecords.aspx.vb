@@ -376,7 +376,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                     TXTMenu_Id.Text = ArrCol(3).ToString
                 End If
             Next 'end of looping
-            If ArrCol.Length > 1 Then
+            If ArrCol.Length > 2 Then
                 StrOpValue = ArrCol(2)
                 Select Case StrOpValue
                     ' "C" is kept in ToolTxt, but the toolbar is driven as "M".
