@@ -574,7 +574,7 @@ Partial Public Class UL_UIMapping_Add
 #Region "Assign Key Fields from Other Screen to Current Screen"
     ''' <summary>
     ''' After splitting on StrSeperator, part 2 is the operation and part 3 the screen id. Fewer
-    ''' than two parts sets ToolTxt to "Z" without running an action.
+    ''' than three parts sets ToolTxt to "Z" without running an action.
     ''' </summary>
     Public Function ProcRetKeyFldValFrmSes(ByVal KeyWords As String)
         Try
@@ -587,7 +587,7 @@ Partial Public Class UL_UIMapping_Add
                         TXTScrId.Text = KeyFlds(3).ToString
                 End Select
             Next
-            If KeyFlds.Length > 1 Then ' If the Record is Available and Success Run
+            If KeyFlds.Length > 2 Then ' If the Record is Available and Success Run
                 StrOperation = KeyFlds(2)
                 Select Case StrOperation
                     ' Operation "C" leaves ToolTxt as "C" but runs toolbar action "M".
