@@ -210,14 +210,14 @@ Partial Public Class UL_UIMapping_Add
 
                 strPageHdnVal = HdnPageQryStrVal.Value
                 'Assign Menu path to the hidden variable to be used by Child page
-                HdnPageQryStrVal.Value = FnChkDBNull(drow("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drow("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drow("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drow("AccessRights").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drow("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drow("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drow("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drow("AccessRights"), "String").Trim()
 
-                strLinkPath = FnChkDBNull(drow("link").Trim(), "String")
+                strLinkPath = FnChkDBNull(drow("link"), "String").Trim()
 
-                strMnuType = FnChkDBNull(drow("MnuType").Trim(), "String")
+                strMnuType = FnChkDBNull(drow("MnuType"), "String").Trim()
 
                 If strMnuType = "M" Then
                     strLinkUp = strLinkPath
@@ -260,13 +260,13 @@ Partial Public Class UL_UIMapping_Add
 
                 strPageHdnVal = HdnPageQryStrVal.Value
                 'Assign Menu path to the hidden variable to be used by Child page
-                HdnPageQryStrVal.Value = FnChkDBNull(drow("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drow("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drow("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drow("AccessRights").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drow("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drow("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drow("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drow("AccessRights"), "String").Trim()
 
-                strLinkPath = FnChkDBNull(drow("link").Trim(), "String")
-                strMnuType = FnChkDBNull(drow("MnuType").Trim(), "String")
+                strLinkPath = FnChkDBNull(drow("link"), "String").Trim()
+                strMnuType = FnChkDBNull(drow("MnuType"), "String").Trim()
 
                 If strMnuType = "M" Then
                     strLnkTop = strLinkPath
