@@ -181,12 +181,12 @@ Partial Public Class UL_UIMapping_View
                 dsRowUp = dsFldsUp.Tables(0).Rows(0)
                 Dim LocalHdnPageQryStrVal As String
                 LocalHdnPageQryStrVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dsRowUp.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dsRowUp.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dsRowUp.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dsRowUp.Item("AccessRights").Trim, "String")
-                dbLinkUp = FnChkDBNull(dsRowUp.Item("link").Trim, "String")
-                btnType = FnChkDBNull(dsRowUp.Item("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dsRowUp.Item("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dsRowUp.Item("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dsRowUp.Item("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dsRowUp.Item("AccessRights"), "String").Trim
+                dbLinkUp = FnChkDBNull(dsRowUp.Item("link"), "String").Trim
+                btnType = FnChkDBNull(dsRowUp.Item("MnuType"), "String").Trim
                 If (btnType = "M") Then
                     dbCmd = dbLinkUp
                 Else
@@ -218,12 +218,12 @@ Partial Public Class UL_UIMapping_View
                 dsRowTop = dsFldsTop.Tables(0).Rows(0)
                 Dim LocalHdnPageQryStrVal As String
                 LocalHdnPageQryStrVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dsRowTop.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dsRowTop.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dsRowTop.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dsRowTop.Item("AccessRights").Trim, "String")
-                dbLinkTop = FnChkDBNull(dsRowTop.Item("link").Trim, "String")
-                btnType = FnChkDBNull(dsRowTop.Item("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dsRowTop.Item("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dsRowTop.Item("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dsRowTop.Item("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dsRowTop.Item("AccessRights"), "String").Trim
+                dbLinkTop = FnChkDBNull(dsRowTop.Item("link"), "String").Trim
+                btnType = FnChkDBNull(dsRowTop.Item("MnuType"), "String").Trim
                 If (btnType = "M") Then
                     dbCmd = dbLinkTop
                 Else
