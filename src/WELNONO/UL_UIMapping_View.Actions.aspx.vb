@@ -254,7 +254,7 @@ Partial Class UL_UIMapping_View
             Dim IntCnt As Integer
             Dim XPthCntrl1 As String
             Dim ControlNode As System.Xml.XmlNode
-            Dim strParent As String
+            Dim strParent As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim xPathCol As Xml.XmlNodeList
             With DView
                 For IntCnt = 0 To .Count - 1
