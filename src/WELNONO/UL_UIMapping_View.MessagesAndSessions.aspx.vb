@@ -630,7 +630,7 @@ Partial Public Class UL_UIMapping_View
 
                 End Select
             Next
-            If StrKeyVal.Length > 1 Then
+            If StrKeyVal.Length > 2 Then
                 StrVal = StrKeyVal(2)
                 Select Case StrVal
                     ' A stored "C" is kept in ToolTxt, but the action actually run is "M".
