@@ -196,13 +196,13 @@ Partial Public Class UL_UserLeaveBlock_Add
                 rdrData = dsTmp.Tables(0).Rows(0)
 
                 strTmp = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(rdrData.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(rdrData.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(rdrData.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(rdrData.Item("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(rdrData.Item("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(rdrData.Item("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(rdrData.Item("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(rdrData.Item("AccessRights"), "String").Trim
 
-                strLink = FnChkDBNull(rdrData.Item("link").Trim, "String")
-                strMnuType = FnChkDBNull(rdrData.Item("MnuType").Trim, "String")
+                strLink = FnChkDBNull(rdrData.Item("link"), "String").Trim
+                strMnuType = FnChkDBNull(rdrData.Item("MnuType"), "String").Trim
 
                 If strMnuType = "M" Then
                     strTmpLink = strLink
@@ -241,13 +241,13 @@ Partial Public Class UL_UserLeaveBlock_Add
                 rdrData = dsTmp.Tables(0).Rows(0)
 
                 strTmp = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(rdrData.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(rdrData.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(rdrData.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(rdrData.Item("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(rdrData.Item("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(rdrData.Item("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(rdrData.Item("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(rdrData.Item("AccessRights"), "String").Trim
 
-                strLink = FnChkDBNull(rdrData.Item("link").Trim, "String")
-                strMnuType = FnChkDBNull(rdrData.Item("MnuType").Trim, "String")
+                strLink = FnChkDBNull(rdrData.Item("link"), "String").Trim
+                strMnuType = FnChkDBNull(rdrData.Item("MnuType"), "String").Trim
 
                 If strMnuType = "M" Then
                     strTmpLink = strLink
