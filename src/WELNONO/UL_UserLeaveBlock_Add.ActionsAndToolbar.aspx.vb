@@ -331,6 +331,7 @@ Partial Public Class UL_UserLeaveBlock_Add
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal DView As DataView)
         Dim strPgCtlName As String
         Try
+            strPgCtlName = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1)
 
             Dim len As Integer = DView.Count - 1
             Dim i As Integer
