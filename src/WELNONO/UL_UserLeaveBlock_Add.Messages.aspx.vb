@@ -309,7 +309,8 @@ Partial Public Class UL_UserLeaveBlock_Add
                 End If
                 Tb = Nothing
             End If
-            ctrlName.Items.FindByValue(FnChkDBNull(strValue, "String")).Selected = True
+            Dim SelItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(strValue, "String"))
+            If Not IsNothing(SelItem) Then SelItem.Selected = True
         Catch Ex As Exception
             Throw
         End Try
