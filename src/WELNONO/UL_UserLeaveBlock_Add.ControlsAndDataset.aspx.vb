@@ -29,7 +29,7 @@ Partial Public Class UL_UserLeaveBlock_Add
             Next
 
 
-            If StrVals.Length > 1 Then
+            If StrVals.Length > 2 Then
                 ' An action of "C" is kept in ToolTxt, but the toolbar is set up as "M". An empty
                 ' action becomes "Z". Any other code passes through unchanged.
                 Select Case StrVals(2)
@@ -45,7 +45,7 @@ Partial Public Class UL_UserLeaveBlock_Add
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With one part or fewer, ToolTxt becomes "Z" but FnToolbarActions is not called,
+                ' With two parts or fewer, ToolTxt becomes "Z" but FnToolbarActions is not called,
                 ' so the toolbar keeps its current state.
                 ToolTxt.Value = "Z"
             End If
