@@ -194,13 +194,13 @@ Partial Public Class UL_UserLeaveUnBlock_Add
             If dsMenu.Tables.Count > 0 Then
                 drMenu = dsMenu.Tables(0).Rows(0)
                 strURL = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights"), "String").Trim
 
-                strLink = FnChkDBNull(drMenu("link").Trim, "String")
-                strMnuDes = FnChkDBNull(drMenu("MnuType").Trim, "String")
+                strLink = FnChkDBNull(drMenu("link"), "String").Trim
+                strMnuDes = FnChkDBNull(drMenu("MnuType"), "String").Trim
                 If strMnuDes = "M" Then
                     strhref = strLink
                 Else
@@ -235,13 +235,13 @@ Partial Public Class UL_UserLeaveUnBlock_Add
             If dsMenu.Tables.Count > 0 Then
                 drMenu = dsMenu.Tables(0).Rows(0)
                 strURL = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights"), "String").Trim
 
-                strLink = FnChkDBNull(drMenu("link").Trim, "String")
-                strMnuDes = FnChkDBNull(drMenu("MnuType").Trim, "String")
+                strLink = FnChkDBNull(drMenu("link"), "String").Trim
+                strMnuDes = FnChkDBNull(drMenu("MnuType"), "String").Trim
                 If strMnuDes = "M" Then
                     strhref = strLink
                 Else
