@@ -262,7 +262,7 @@ Namespace WELNONO
         End Sub
 
         Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-            Dim strFLDprefix As String
+            Dim strFLDprefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Try
                 Dim I As Integer
                 Dim strQry As String
