@@ -152,7 +152,7 @@ Partial Public Class UL_UserLeaveUnBlock_Add
             End If
 
             v_ErrMsg = "<SCRIPT language='javascript'>" & _
-                   "FnDispMsg('" & StrRtnErrMsg & "','','','" & v_DtButton & "', " & _
+                   "FnDispMsg('" & System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & v_DtButton & "', " & _
                    "'Alert',true,'" & v_DefFocus & "','" & v_DefEvent & "');"
 
             ' Only a Process message after a toolbar action calls FnAfterTBaction. A Validations
@@ -410,9 +410,11 @@ Partial Public Class UL_UserLeaveUnBlock_Add
                 optionTable = Nothing
             End If
 
-            ' The value selected before the refill is selected again. When nothing was selected,
+            ' The value selected before the refill is selected again when it is still listed. When nothing was selected,
             ' SelValue is "" and the "<Select>" entry is chosen.
-            ctrlName.Items.FindByValue(FnChkDBNull(SelValue, "String")).Selected = True
+            If ctrlName.Items.FindByValue(FnChkDBNull(SelValue, "String")) IsNot Nothing Then
+                ctrlName.Items.FindByValue(FnChkDBNull(SelValue, "String")).Selected = True
+            End If
         Catch
 
             Throw
