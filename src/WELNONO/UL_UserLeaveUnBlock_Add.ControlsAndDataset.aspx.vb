@@ -34,9 +34,9 @@ Namespace WELNONO
                 Next
 
                 ' A "C" action stays in ToolTxt, but the toolbar is set up as for "M". An empty
-                ' action becomes "Z". With a single element no toolbar call is made and only
-                ' ToolTxt is set to "Z".
-                If KWords.Length > 1 Then
+                ' action becomes "Z". With fewer than three elements no toolbar call is made and
+                ' only ToolTxt is set to "Z".
+                If KWords.Length > 2 Then
                     Select Case KWords(2)
                         Case "C"
                             ToolTxt.Value = KWords(2)
