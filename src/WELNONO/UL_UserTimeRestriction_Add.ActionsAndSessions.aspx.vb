@@ -110,12 +110,12 @@ Namespace WELNONO
                     Dim dr As DataRow
                     dr = ds.Tables(0).Rows(0)
                     strUpMenu = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
-                    strPath = FnChkDBNull(dr("link").Trim, "String")
-                    strMType = FnChkDBNull(dr("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights"), "String").Trim
+                    strPath = FnChkDBNull(dr("link"), "String").Trim
+                    strMType = FnChkDBNull(dr("MnuType"), "String").Trim
                     If strMType = "M" Then
                         strLoadPage = strPath
                     Else
@@ -152,12 +152,12 @@ Namespace WELNONO
                     Dim dr As DataRow
                     dr = ds.Tables(0).Rows(0)
                     strUpMenu = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
-                    strPath = FnChkDBNull(dr("link").Trim, "String")
-                    strMType = FnChkDBNull(dr("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights"), "String").Trim
+                    strPath = FnChkDBNull(dr("link"), "String").Trim
+                    strMType = FnChkDBNull(dr("MnuType"), "String").Trim
                     If strMType = "M" Then
                         strLoadPage = strPath
                     Else
