@@ -318,7 +318,7 @@ Partial Public Class UL_UserTimeRestriction_Add
                     TXTUsrId.Text = KeyValArray(3).ToString
                 End If
             Next
-            If KeyValArray.Length > 1 Then
+            If KeyValArray.Length > 2 Then
                 Dim strCallCaller As String
                 strCallCaller = KeyValArray(2)
                 ' "C" runs the M toolbar action while ToolTxt keeps "C".
@@ -333,7 +333,7 @@ Partial Public Class UL_UserTimeRestriction_Add
                     FnToolbarActions(ToolTxt.Value, True)
                 End If
             Else
-                ' With fewer than two parts the action falls back to "Z" without running
+                ' With fewer than three parts the action falls back to "Z" without running
                 ' FnToolbarActions.
                 ToolTxt.Value = "Z"
             End If
