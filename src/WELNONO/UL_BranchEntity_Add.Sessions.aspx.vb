@@ -129,12 +129,12 @@ Partial Public Class UL_BranchEntity_Add
             If dsMenu.Tables.Count > 0 Then
                 drMenu = dsMenu.Tables(0).Rows(0)
                 StrOldHdnVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights").Trim(), "String")
-                StrLink = FnChkDBNull(drMenu("link").Trim(), "String")
-                StrMnuType = FnChkDBNull(drMenu("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights"), "String").Trim()
+                StrLink = FnChkDBNull(drMenu("link"), "String").Trim()
+                StrMnuType = FnChkDBNull(drMenu("MnuType"), "String").Trim()
                 If StrMnuType = "M" Then
                     StrUrl = StrLink
                 Else
@@ -162,12 +162,12 @@ Partial Public Class UL_BranchEntity_Add
             If dsMenu.Tables.Count > 0 Then
                 drMenu = dsMenu.Tables(0).Rows(0)
                 StrOldHdnVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights").Trim(), "String")
-                StrLink = FnChkDBNull(drMenu("link").Trim(), "String")
-                StrMnuType = FnChkDBNull(drMenu("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights"), "String").Trim()
+                StrLink = FnChkDBNull(drMenu("link"), "String").Trim()
+                StrMnuType = FnChkDBNull(drMenu("MnuType"), "String").Trim()
                 If StrMnuType = "M" Then
                     StrUrl = StrLink
                 Else

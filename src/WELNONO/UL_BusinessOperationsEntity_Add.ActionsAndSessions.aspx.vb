@@ -212,13 +212,13 @@ Partial Public Class UL_BusinessOperationsEntity_Add
 
                 'Assigning Up Menu Detls to HdnPageQryStrVal
                 Dim StrOldPageId As String = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMnu("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMnu("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("AccessRights"), "String").Trim
 
-                accRights = FnChkDBNull(drMnu("link").Trim, "String")
-                urlType = FnChkDBNull(drMnu("MnuType").Trim, "String")
+                accRights = FnChkDBNull(drMnu("link"), "String").Trim
+                urlType = FnChkDBNull(drMnu("MnuType"), "String").Trim
 
                 If urlType = "M" Then
                     ContUrl = accRights
@@ -251,12 +251,12 @@ Partial Public Class UL_BusinessOperationsEntity_Add
 
                 'Assigning Top Menu Detls to HdnPageQryStrVal
                 Dim StrOldPageId As String = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMnu("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("AccessRights").Trim, "String")
-                accRights = FnChkDBNull(drMnu("link").Trim, "String")
-                urlType = FnChkDBNull(drMnu("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMnu("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("AccessRights"), "String").Trim
+                accRights = FnChkDBNull(drMnu("link"), "String").Trim
+                urlType = FnChkDBNull(drMnu("MnuType"), "String").Trim
                 If urlType = "M" Then
                     ContUrl = accRights
                 Else
