@@ -514,7 +514,7 @@ Partial Public Class UL_BranchEntity_Add
                 Next
                 DtList = Nothing
             End If
-            ctrlName.Items.FindByValue(FnChkDBNull(strValf, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strValf, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strValf, "String")).Selected = True
         Catch
             Throw
         End Try

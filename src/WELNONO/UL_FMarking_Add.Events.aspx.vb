@@ -241,7 +241,7 @@ Partial Public Class UL_FMarking_Add
             ' The value kept from before the refresh must be in the new list. FindByValue returns
             ' Nothing otherwise, and the resulting exception is rethrown to the caller. An empty
             ' value always matches the "<Select>" entry.
-            ctrlName.Items.FindByValue(FnChkDBNull(strValf, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strValf, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strValf, "String")).Selected = True
         Catch
             Throw
         End Try

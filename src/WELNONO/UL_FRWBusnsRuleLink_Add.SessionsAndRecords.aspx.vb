@@ -414,7 +414,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
             ' Requires the previously selected value to still be among the refreshed items, since
             ' FindByValue otherwise returns Nothing; with no earlier selection the empty value
             ' reselects the "<Select>" entry.
-            ctrlName.Items.FindByValue(FnChkDBNull(strSelectVal, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strSelectVal, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strSelectVal, "String")).Selected = True
         Catch
             Throw
         End Try
