@@ -535,7 +535,7 @@ Partial Public Class UL_BranchEntity_Add
                         TXTBrId.Text = arrKeyWords(3).ToString
                 End Select
             Next
-            If arrKeyWords.Length > 1 Then
+            If arrKeyWords.Length > 2 Then
                 Select Case arrKeyWords(2)
                     Case "C"
                         ToolTxt.Value = arrKeyWords(2)

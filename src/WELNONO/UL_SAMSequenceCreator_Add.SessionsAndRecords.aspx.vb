@@ -454,7 +454,7 @@ Partial Public Class UL_SAMSequenceCreator_Add
                         CType(TXTPurpose, TextBox).Text = StrKVal(3).ToString
                 End Select
             Next intCtr
-            If StrKVal.Length > 1 Then  'Key Fields Exist 
+            If StrKVal.Length > 2 Then  'Key Fields Exist 
                 'While Editing Data or Coming from Views to Edit
                 Select Case StrKVal(2)
                     ' "C" keeps ToolTxt as "C" but drives the toolbar in "M" mode.
