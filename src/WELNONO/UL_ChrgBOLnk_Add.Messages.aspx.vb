@@ -295,7 +295,7 @@ Partial Class UL_ChrgBOLnk_Add
             Else
 
 
-                Dim ErrMsg As String = "<SCRIPT language='javascript'>FnDispMsg('" + StrRtnErrMsg + "','','','" + CancelBtnProp + "', 'Alert',true,'" + YesBtnProp + _
+                Dim ErrMsg As String = "<SCRIPT language='javascript'>FnDispMsg('" + System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + CancelBtnProp + "', 'Alert',true,'" + YesBtnProp + _
                                                                                "','" + OkBtnProp + "','" + strMessageshort + "');"
                 If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
                     Dim strTBScrType As String

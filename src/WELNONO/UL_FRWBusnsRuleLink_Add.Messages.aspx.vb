@@ -355,7 +355,7 @@ Partial Class UL_FRWBusnsRuleLink_Add
             If (Action = "E") And (FnGetTagValue(StrRtnErrMsg, "MSGVALUE") = "") Then
                 FnRetriveFromDs()
             Else
-                StrScript = "<SCRIPT language='javascript'>" & "FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & StrBtnCloseTxt & "');"
+                StrScript = "<SCRIPT language='javascript'>" & "FnDispMsg('" & System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & StrBtnCloseTxt & "');"
 
                 ' After a toolbar action that returned a Process message, the client follow-up
                 ' runs. On Validations, ToolTxt goes back to the previous toolbar action and the

@@ -262,7 +262,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                 FnRetriveFromDs()
                 Exit Function
             End If
-            StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & StrMsgCaption & "');"
+            StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & StrMsgCaption & "');"
             If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
                 If ViewState("ScrType") <> Nothing Then
                     StrScrTyp = ViewState("ScrType")

@@ -142,7 +142,7 @@ Partial Public Class UL_UIMapping_Add
                 FnRetriveFromDs()
                 Exit Function
             Else
-                StrJvSCr = "<SCRIPT language='javascript'>FnDispMsg('" + StrRtnErrMsg + "','','','" + _
+                StrJvSCr = "<SCRIPT language='javascript'>FnDispMsg('" + System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + _
                            StrBtnType + "', 'Alert',true,'" + StrDefEvent + "','" + StrDefFocus + "');"
             End If
 
