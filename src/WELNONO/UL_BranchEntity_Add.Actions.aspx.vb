@@ -485,7 +485,7 @@ Partial Public Class UL_BranchEntity_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strCtrlPrefix As String
+        Dim strCtrlPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim iCount As Integer
             Dim strXpath As String

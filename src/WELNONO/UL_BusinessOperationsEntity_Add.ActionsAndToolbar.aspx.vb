@@ -309,7 +309,7 @@ Namespace WELNONO
   ''' </summary>
   Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
     Try
-      Dim StrEvPrfx As String
+      Dim StrEvPrfx As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
       Dim dvRow As DataRowView
       Dim Cnt As Integer
       Dim nodeLst As XmlNodeList

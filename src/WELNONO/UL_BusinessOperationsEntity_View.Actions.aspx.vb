@@ -626,7 +626,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
     End Sub
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
         Dim X As Integer
-        Dim myvar As String
+        Dim myvar As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim intNOTmp As XmlNodeList
             Dim xnTmp As XmlNode

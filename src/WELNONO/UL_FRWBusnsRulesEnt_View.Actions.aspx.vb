@@ -566,7 +566,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
         'Variable Declaration
         Dim LngCnt As Integer
         Dim StrPath As String
-        Dim StrColName, StrLngId As String
+        Dim StrColName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), StrLngId As String
         Dim Nodelst As XmlNodeList
         Dim node As XmlNode
 
