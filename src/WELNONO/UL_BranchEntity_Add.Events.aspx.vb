@@ -22,6 +22,7 @@ Partial Public Class UL_BranchEntity_Add
     ''' takes the one kept in session in view mode), the captions and the lists, and replays a Get
     ''' It or a return from a child page; postbacks restore the schema and the stored state.
     ''' </summary>
+    Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
     Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim StrScript As String
         Dim ArrValidate() As String
@@ -36,6 +37,7 @@ Partial Public Class UL_BranchEntity_Add
             If Session("evUsrId") = "" Then
                 StrScript = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                 RegisterStartupScript("Login", StrScript)
+                blnStopEvents = True
                 Exit Sub
             End If
 
@@ -57,6 +59,7 @@ Partial Public Class UL_BranchEntity_Add
                     StrRtnErrMsg = ArrValidate(1)
                     FnShowMsgPage("PB", False)
                 End If
+                blnStopEvents = True
                 Exit Sub
             End If
 
@@ -244,6 +247,7 @@ Partial Public Class UL_BranchEntity_Add
 
     Private Sub btnToolHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnToolbarActions(ToolTxt.Value.Trim, False)
         Catch ex As Exception
             WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -256,6 +260,7 @@ Partial Public Class UL_BranchEntity_Add
     ''' Control event round trip to the OM; a failure shows the message and keeps the OM task group.
     ''' </summary>
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
+        If blnStopEvents Then Exit Sub
         Dim RetVal As Object
         Try
             btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
@@ -280,6 +285,7 @@ Partial Public Class UL_BranchEntity_Add
 
     Private Sub btnGHUHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             'A "1" means the message was dismissed: the toolbar goes back to "Z"
             If HdnErrMsgvalue.Value = "1" Then
                 ToolTxt.Value = "Z"
@@ -297,6 +303,7 @@ Partial Public Class UL_BranchEntity_Add
 
     Private Sub BtnParent_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnUp()
             Session("BtnTriggered") = "BtnParent"
         Catch ex As Exception
@@ -308,6 +315,7 @@ Partial Public Class UL_BranchEntity_Add
 
     Private Sub BtnClose_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnClose()
         Catch ex As Exception
             WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -318,6 +326,7 @@ Partial Public Class UL_BranchEntity_Add
 
     Private Sub btnGetIt_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnGetIt()
         Catch ex As Exception
             WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -332,6 +341,7 @@ Partial Public Class UL_BranchEntity_Add
     ''' </summary>
     Private Sub ADDADDRESS_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ADDADDRESS.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             If dsFlds.Tables("SAM_tAddDetl").Rows.Count <= 0 Then
                 dsFlds.Tables("SAM_tAddDetl").Rows.Add(dsFlds.Tables("SAM_tAddDetl").NewRow())
             End If
@@ -350,6 +360,7 @@ Partial Public Class UL_BranchEntity_Add
     ''' before the message ("N" to a Confirm process message cancels the record).
     ''' </summary>
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
+        If blnStopEvents Then Exit Sub
         Dim blnIsCancel As Boolean = False
         Dim StrHdnVal As String
         Dim StrScrId As String

@@ -26,6 +26,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
     'Change On 5th APR 2009
     'Defect Sl NO. 104 VSS
 
+    Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim strScript As String, strlogin As String
         Dim ArrRetQrystr() As String
@@ -43,6 +44,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                 ' below runs for this request.
                 strlogin = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                 Page.RegisterStartupScript("Login", strlogin)
+                blnStopEvents = True
             Else
                 If Not IsPostBack Then
                     FnVerifyChildPage()
@@ -64,6 +66,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         ' This branch runs when IsFromPostBack was already set by an earlier
                         ' failed check on this page.
                         ProcBtnUp()
+                        blnStopEvents = True
                         Exit Sub
                     Else
                         ViewState("IsFromPostBack") = "True"
@@ -71,6 +74,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         StrRtnErrMsg = ArrRetQrystr(1)
                         FnShowMsgPage("PB", False)
                     End If
+                    blnStopEvents = True
                     Exit Sub
                 End If
                 If (Session.Item("evScrType") <> Nothing) And (Trim(Session.Item("evScrType")) <> "") Then
@@ -245,6 +249,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
 
     Private Sub btnToolHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnToolbarActions(ToolTxt.Value.Trim, False)
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -253,6 +258,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
         End Try
     End Sub
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
+        If blnStopEvents Then Exit Sub
         Dim objret As Object
         Dim sInitJavcriptFunction As String
         Try
@@ -288,6 +294,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
 
     Private Sub btnGHUHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             If HdnErrMsgvalue.Value = "1" Then
                 'if it is child page and child page is close, then record is saved with parent cgkey.. instead of cgkey
                 'so changing toolbtn to "Z" to track on to the Parent
@@ -307,6 +314,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
 
     Private Sub BtnParent_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnUp()
             Session("BtnTriggered") = "BtnParent"
         Catch ex As Exception
@@ -317,6 +325,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
     End Sub
     Private Sub BtnClose_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnClose()
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -326,6 +335,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
     End Sub
     Private Sub btnGetIt_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnGetIt()
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -334,6 +344,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
         End Try
     End Sub
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
+        If blnStopEvents Then Exit Sub
         Dim strConfirm As String
         Dim StrArrConfirm() As String
         Try

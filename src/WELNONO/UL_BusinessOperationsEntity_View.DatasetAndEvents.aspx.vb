@@ -25,6 +25,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
     '   Description     :   Checks the user and the menu right, then shows the record that the
     '                       Add page stored in session (view mode) or starts an empty screen
     '****************************************************************************
+    Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
     Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim strScript As String
         Dim ArrRetQrystr() As String
@@ -38,6 +39,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
             If Session("evUsrId") = "" Then
                 strScript = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                 RegisterStartupScript("Login", strScript)
+                blnStopEvents = True
                 Exit Sub
             End If
 
@@ -59,6 +61,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
                     StrRtnErrMsg = ArrRetQrystr(1)
                     FnShowMsgPage("PB", False)
                 End If
+                blnStopEvents = True
                 Exit Sub
             End If
 

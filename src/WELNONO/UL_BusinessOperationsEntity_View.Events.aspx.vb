@@ -85,6 +85,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
     '****************************************************************************
     Private Sub btnToolHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnToolbarActions(ToolTxt.Value.Trim, False)
         Catch exp As Exception
             ExceptionManager.Publish(exp)
@@ -104,6 +105,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
     '****************************************************************************
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
             Dim blnCheck As Object
             blnCheck = FnUIEventRtnFuncs("btnHidden", "ServerClick")
@@ -134,6 +136,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
 
     Private Sub btnGHUHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             If HdnErrMsgvalue.Value = "1" Then 'When Error is recived in GetNExt
                 ToolTxt.Value = "Z"
                 PrevToolTxt.Value = "Z"
@@ -159,6 +162,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
     '****************************************************************************
     Private Sub BtnParent_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnUp()
             Session("BtnTriggered") = "BtnParent"
         Catch exp As Exception
@@ -180,6 +184,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
     '****************************************************************************
     Private Sub BtnClose_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnClose()
         Catch exp As Exception
             ExceptionManager.Publish(exp)
@@ -201,6 +206,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
     '****************************************************************************
     Private Sub btnGetIt_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnGetIt()
         Catch exp As Exception
             ExceptionManager.Publish(exp)
@@ -223,6 +229,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
 
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
 
             Dim blnCancel As Boolean = False
 

@@ -29,6 +29,7 @@ Partial Public Class UL_ChrgBOLnk_Add
 #Region " Controls "
 #End Region
 
+    Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
 #Region " Page Load Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load "
     Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
@@ -52,6 +53,7 @@ Partial Public Class UL_ChrgBOLnk_Add
             If Session("evUsrId") = "" Then
                 StrScript = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                 RegisterStartupScript("Login", StrScript)
+                blnStopEvents = True
                 Exit Sub
             End If
 
@@ -76,11 +78,13 @@ Partial Public Class UL_ChrgBOLnk_Add
                 ' check, or dismissing that message, moves up instead of showing it again.
                 If ViewState("IsFromPostBack") = "True" Then
                     ProcBtnUp()
+                    blnStopEvents = True
                     Exit Sub
                 Else
                     ViewState("IsFromPostBack") = "True"
                     StrRtnErrMsg = validate(1)
                     FnShowMsgPage("PB", False)
+                    blnStopEvents = True
                     Exit Sub
                 End If
             End If
@@ -262,6 +266,7 @@ Partial Public Class UL_ChrgBOLnk_Add
 
     Private Sub btnToolHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnToolbarActions(ToolTxt.Value.Trim, False)
         Catch objBOErr As Exception
             ExceptionManager.Publish(objBOErr)
@@ -275,6 +280,7 @@ Partial Public Class UL_ChrgBOLnk_Add
 #Region "  ButtonHidden server click Private Sub btnHidden_ServerClick "
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
             Dim RtnArrMsg As Object
             RtnArrMsg = FnUIEventRtnFuncs("btnHidden", "ServerClick")
@@ -307,6 +313,7 @@ Partial Public Class UL_ChrgBOLnk_Add
 
     Private Sub btnGHUHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ' An error-message value of "1" resets both the current and the previous toolbar
             ' action to "Z" instead of running the action.
             If HdnErrMsgvalue.Value = "1" Then
@@ -331,6 +338,7 @@ Partial Public Class UL_ChrgBOLnk_Add
 
     Private Sub BtnParent_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnUp()
             Session("BtnTriggered") = "BtnParent"
         Catch objBOErr As Exception
@@ -346,6 +354,7 @@ Partial Public Class UL_ChrgBOLnk_Add
 
     Private Sub BtnClose_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnClose()
         Catch objBOErr As Exception
             ExceptionManager.Publish(objBOErr)
@@ -360,6 +369,7 @@ Partial Public Class UL_ChrgBOLnk_Add
 
     Private Sub btnGetIt_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnGetIt()
         Catch objBOErr As Exception
             ExceptionManager.Publish(objBOErr)
@@ -371,6 +381,7 @@ Partial Public Class UL_ChrgBOLnk_Add
 
 
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
+        If blnStopEvents Then Exit Sub
 
         Dim blnIsContinue As Boolean
         Dim StrHdnVal As String

@@ -27,6 +27,7 @@ Partial Public Class UL_FMarking_Add
 
     End Sub
 
+    Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             Dim strscript As String
@@ -41,6 +42,7 @@ Partial Public Class UL_FMarking_Add
                 Dim strsc1a As String
                 strsc1a = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                 RegisterStartupScript("Login", strsc1a)
+                blnStopEvents = True
                 Exit Sub
             End If
             If Not IsPostBack Then
@@ -64,6 +66,7 @@ Partial Public Class UL_FMarking_Add
                     StrRtnErrMsg = aa(1)
                     FnShowMsgPage("PB", False)
                 End If
+                blnStopEvents = True
                 Exit Sub
             Else
                 ' The screen type is handed over through Session only once. It is kept in
@@ -284,6 +287,7 @@ Partial Public Class UL_FMarking_Add
 
     Private Sub btnToolHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnToolbarActions(ToolTxt.Value.Trim, False)
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -294,6 +298,7 @@ Partial Public Class UL_FMarking_Add
 
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             Dim strSpl As String
             Dim objOFnRes As Object
             btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")

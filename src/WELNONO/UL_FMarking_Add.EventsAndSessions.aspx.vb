@@ -32,6 +32,7 @@ Partial Public Class UL_FMarking_Add
 
     Private Sub btnGHUHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             If HdnErrMsgvalue.Value = "1" Then
                 Me.ToolTxt.Value = "Z"
                 Me.PrevToolTxt.Value = "Z"
@@ -48,6 +49,7 @@ Partial Public Class UL_FMarking_Add
 
     Private Sub BtnParent_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnUp()
             Session("BtnTriggered") = "BtnParent"
         Catch ex As Exception
@@ -59,6 +61,7 @@ Partial Public Class UL_FMarking_Add
 
     Private Sub BtnClose_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnClose()
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -69,6 +72,7 @@ Partial Public Class UL_FMarking_Add
 
     Private Sub btnGetIt_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnGetIt()
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -79,6 +83,7 @@ Partial Public Class UL_FMarking_Add
 
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             Dim BlnParentFocus As Boolean = False
             Dim ErrMsg As String
             Dim TmpStr As String

@@ -23,6 +23,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
     '--Procedure calls all the functions which are needed for page level
     '--gets all the sesssions and initializes the source
     '--------- Page events begin -----
+    Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try 'line to handle session expired
             Dim StrScript As String
@@ -42,6 +43,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
             If Session("evUsrId") = "" Then
                 StrToken = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                 RegisterStartupScript("Login", StrToken)
+                blnStopEvents = True
                 Exit Sub
             End If
             If Not IsPostBack Then
@@ -68,10 +70,11 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
                 ' while that flag is set goes up to the parent instead of showing the message
                 ' again. Both paths leave before the entity collection and dataset are written
                 ' back.
-                If ViewState("IsFromPostBack") = "True" Then ProcBtnUp() : Exit Sub
+                If ViewState("IsFromPostBack") = "True" Then ProcBtnUp() : blnStopEvents = True : Exit Sub
                 ViewState("IsFromPostBack") = "True"
                 StrRtnErrMsg = arrMnuAction(1)     'Set the error message to the display string for the given user
                 FnShowMsgPage("PB", False)         'Calls the "funcshowmsgpage" function to show the error message in page banner error page.
+                blnStopEvents = True
                 Exit Sub
             End If
 
@@ -268,6 +271,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
 
 #Region "Event Button Section Starts Here---------"
     Private Sub btnToolHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
+        If blnStopEvents Then Exit Sub
         Try 'line to handle page level exception
 
             FnToolbarActions(ToolTxt.Value.Trim, False)
@@ -284,6 +288,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
     'Call the "Server event OF FIRE BUTTON" ACTIONS on change events of control and it calls the fuction and command lines.
     'It returns the focus set by the ENTITY VAR definitions
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
+        If blnStopEvents Then Exit Sub
 
         Dim StrEvVarFnRes As Object
         Dim StrScript As String
@@ -318,6 +323,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
         End Try
     End Sub
     Private Sub btnGHUHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
+        If blnStopEvents Then Exit Sub
         Try 'line to handle page level exception
             ' A value of "1" means the message was dismissed. The toolbar returns to "Z" instead
             ' of running the get/update action.
@@ -337,6 +343,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
     End Sub
     '--Procedure calls the "BtnUp_Click" Event and it goes to the initial of the parent page and checks the session variable and it sets the parent ID can go this with  Th -face
     Private Sub BtnParent_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
+        If blnStopEvents Then Exit Sub
         Try 'line to handle page level exception
             ProcBtnUp()
             ' The flag is set after ProcBtnUp so that the parent page's first load (Page_Load)
@@ -353,6 +360,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
     End Sub
     'Call the function FnBtnClose it checks out the lock and closes the childpage and it restores the state of the parent page
     Private Sub BtnClose_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
+        If blnStopEvents Then Exit Sub
         Try 'line to handle page level exception
             ProcBtnClose()
         Catch ex As Exception 'line to handle page level exception
@@ -365,6 +373,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
     End Sub
     'Call the function from business layer to fetch the corresponding xmlData string based  on primary key
     Private Sub btnGetIt_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
+        If blnStopEvents Then Exit Sub
         Try 'line to handle page level exception
             FnGetIt()
         Catch ex As Exception 'line to handle page level exception
@@ -377,6 +386,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
     End Sub
     'It calls the correction action by calling the pretbaction and checks for the override variable and the BRExceptions messages which are present in the collection.
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
+        If blnStopEvents Then Exit Sub
         Try 'line to handle page level exception
             Dim StrFlag As Boolean
             Dim StrErrVal As String

@@ -5,6 +5,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
 #Region "Page Events"
     '--Checks the user and the menu right, then shows the record the Add page stored in session
     '--(view mode) or starts an empty screen
+    Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Dim StrScript As String
@@ -19,6 +20,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
             If Session("evUsrId") = "" Then
                 StrScript = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                 RegisterStartupScript("Login", StrScript)
+                blnStopEvents = True
                 Exit Sub
             End If
             If Not IsPostBack Then
@@ -32,10 +34,11 @@ Partial Public Class UL_FRWBusnsRuleLink_View
             arrMnuAction = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
             If Not arrMnuAction(0) = "-1" Then
                 'The first refusal shows the message, a later one goes up a level
-                If ViewState("IsFromPostBack") = "True" Then ProcBtnUp() : Exit Sub
+                If ViewState("IsFromPostBack") = "True" Then ProcBtnUp() : blnStopEvents = True : Exit Sub
                 ViewState("IsFromPostBack") = "True"
                 StrRtnErrMsg = arrMnuAction(1)
                 FnShowMsgPage("PB", False)
+                blnStopEvents = True
                 Exit Sub
             End If
 
@@ -200,6 +203,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
 #Region "Event Button Section"
     Private Sub btnToolHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnToolbarActions(ToolTxt.Value.Trim, False)
         Catch ex As Exception
             WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -210,6 +214,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
 
     '--Control event round trip to the OM
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
+        If blnStopEvents Then Exit Sub
         Dim StrEvVarFnRes As Object
         Dim StrScript As String
         Try
@@ -236,6 +241,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
 
     Private Sub btnGHUHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             'A "1" means the message was dismissed: the toolbar goes back to "Z"
             If HdnErrMsgvalue.Value = "1" Then
                 ToolTxt.Value = "Z" : PrevToolTxt.Value = "Z" : FnChangeToPreTBAction()
@@ -251,6 +257,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
 
     Private Sub BtnParent_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnUp()
             Session("BtnTriggered") = "BtnParent"
         Catch ex As Exception
@@ -262,6 +269,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
 
     Private Sub BtnClose_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnClose()
         Catch ex As Exception
             WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -272,6 +280,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
 
     Private Sub btnGetIt_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnGetIt()
         Catch ex As Exception
             WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -284,6 +293,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
     '--the toolbar state from before the message
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             Dim StrFlag As Boolean = False
             Dim StrErrVal As String = HdnErrMsgvalue.Value
             If StrErrVal = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then

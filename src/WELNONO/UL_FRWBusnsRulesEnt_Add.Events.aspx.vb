@@ -393,6 +393,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
     End Sub
 
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
+        If blnStopEvents Then Exit Sub
         Dim evClkVal As Object
         Dim strMyScript1 As String
         Try

@@ -19,6 +19,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
 #Region " Web Form Designer Generated Code "
     Private Sub BtnClose_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
 
             ProcBtnClose()
 
@@ -32,6 +33,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
 
     Private Sub btnGetIt_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
 
             FnGetIt()
 
@@ -45,6 +47,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
 
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
 
 
             Dim blnIsSqlError As Boolean = False

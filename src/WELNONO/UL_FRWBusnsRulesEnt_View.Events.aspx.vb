@@ -40,6 +40,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
     End Sub
 
     'Load Business Rules Entity view screen
+    Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim StrAryRtn() As String
         Dim SessionExprst As String
@@ -62,6 +63,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                 ' the dataset are written back at the end of Page_Load.
                 strNotFoundPg = "<SCRIPT language='javascript'>" & "FnLinkUp('/UI_login.aspx')" & "</SCRIPT>"
                 RegisterStartupScript("Login", strNotFoundPg)
+                blnStopEvents = True
                 Exit Sub
             End If
             'Defect ID: 7503
@@ -91,6 +93,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                     ProcBtnUp()
                     ' The "True" string in ViewState marks that the message was already shown
                     ' once, so later failures go straight to ProcBtnUp.
+                    blnStopEvents = True
                     Exit Sub
                 Else
                     'This block of code will be called when user clicks for the first time.
@@ -98,6 +101,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                     ' StrRtnErrMsg must be set before FnShowMsgPage runs.
                     StrRtnErrMsg = StrAryRtn(1)
                     FnShowMsgPage("PB", False)
+                    blnStopEvents = True
                     Exit Sub
                 End If
             End If
@@ -298,6 +302,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
     'btn handlers
     Private Sub btnToolHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnToolbarActions(ToolTxt.Value.Trim, False)
         Catch ex As Exception
             FRWExceptionMgr.ExceptionManager.Publish(ex)
@@ -307,6 +312,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
     End Sub
 
     Private Sub btnHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
+        If blnStopEvents Then Exit Sub
 
         Dim StrRtnTrnBlk As Object
         Dim StrFailMsg As String
@@ -343,6 +349,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
 
     Private Sub btnGHUHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ' An error flag of "1" resets both the current and the previous toolbar value to "Z"
             ' before returning to the previous toolbar action.
             If HdnErrMsgvalue.Value = "1" Then
@@ -361,6 +368,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
 
     Private Sub BtnParent_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ' ProcBtnUp runs before the flag is set. Page_Load reads BtnTriggered on the next
             ' fresh load.
             ProcBtnUp()
@@ -375,6 +383,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
 
     Private Sub BtnClose_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnClose()
         Catch ex As Exception
             FRWExceptionMgr.ExceptionManager.Publish(ex)

@@ -11,6 +11,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
 
     Private Sub btnGetIt_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
 
 
             FnGetIt()
@@ -25,6 +26,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
 
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             Dim blnRtnCancel As Boolean
             Dim strErrAction As String
             blnRtnCancel = False

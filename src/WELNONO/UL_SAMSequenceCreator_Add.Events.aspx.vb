@@ -31,6 +31,7 @@ Namespace WELNONO
         ''' The session timout interval is read from the web.config file.
         ''' </summary>
         ''' <remarks></remarks>
+        Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
         Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
             Dim stript As String
             Dim StrMnuValid As String()
@@ -50,6 +51,7 @@ Namespace WELNONO
                 If Session("evUsrId") = "" Then
                     strPageElementSecurity = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                     RegisterStartupScript("Login", strPageElementSecurity)
+                    blnStopEvents = True
                     Exit Sub
                 End If
 
@@ -79,12 +81,14 @@ Namespace WELNONO
                     ' the message.
                     If Me.ViewState("IsFromPostBack") = "True" Then
                         ProcBtnUp()
+                        blnStopEvents = True
                         Exit Sub
                     End If
                     Me.ViewState("IsFromPostBack") = "True"
 
                     StrRtnErrMsg = StrMnuValid(1)
                     FnShowMsgPage("PB", False)
+                    blnStopEvents = True
                     Exit Sub
                 End If
 
@@ -302,6 +306,7 @@ Namespace WELNONO
         ''' <remarks></remarks>
         Private Sub btnToolHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 FnToolbarActions(ToolTxt.Value.Trim, False)
             Catch ex As Exception
                 WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -317,6 +322,7 @@ Namespace WELNONO
         ''' <param name="e"></param>
         ''' <remarks></remarks>
         Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
+            If blnStopEvents Then Exit Sub
             Dim objResult As Object
             Dim stMessage As String
             Try
@@ -349,6 +355,7 @@ Namespace WELNONO
 
         Private Sub btnGHUHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 ' A value of "1" from the error message resets both toolbar fields to "Z" and
                 ' returns to the previous toolbar action.
                 If Me.HdnErrMsgvalue.Value = "1" Then
@@ -373,6 +380,7 @@ Namespace WELNONO
         ''' <remarks></remarks>
         Private Sub BtnParent_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 ProcBtnUp()
                 Session("BtnTriggered") = "BtnParent"
             Catch ex As Exception
@@ -389,6 +397,7 @@ Namespace WELNONO
         ''' <remarks></remarks>
         Private Sub BtnClose_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 ProcBtnClose()
             Catch ex As Exception
                 WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -404,6 +413,7 @@ Namespace WELNONO
         ''' <remarks></remarks>
         Private Sub btnGetIt_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 FnGetIt()
             Catch ex As Exception
                 WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -419,6 +429,7 @@ Namespace WELNONO
         ''' <remarks></remarks>
         '''
         Private Sub btnHdnErrMsg_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
+            If blnStopEvents Then Exit Sub
             Dim boolReturn As Boolean
             Dim ErrMsg As String
             Dim StrProcName As String

@@ -35,6 +35,7 @@ Partial Public Class UL_SAMSequenceCreator_View
     Protected WithEvents HdnDynTlBrChange As System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents btnHidden As System.Web.UI.HtmlControls.HtmlInputButton
 
+    Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         Try
@@ -50,6 +51,7 @@ Partial Public Class UL_SAMSequenceCreator_View
             If Session("evUsrId") = "" Then
                 StrScript = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                 Page.RegisterStartupScript("Login", StrScript)
+                blnStopEvents = True
                 Exit Sub
             End If
 
@@ -71,12 +73,14 @@ Partial Public Class UL_SAMSequenceCreator_View
             If strResult(0) <> "-1" Then
                 If ViewState("IsFromPostBack") = "True" Then
                     ProcBtnUp()
+                    blnStopEvents = True
                     Exit Sub
                 Else
                     ViewState("IsFromPostBack") = "True"
                 End If
                 StrRtnErrMsg = strResult(1)
                 FnShowMsgPage("PB", False)
+                blnStopEvents = True
                 Exit Sub
             End If
             ' The screen type is used only once. It is moved into ViewState and cleared from
@@ -235,6 +239,7 @@ Partial Public Class UL_SAMSequenceCreator_View
 
     Private Sub btnToolHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnToolbarActions(ToolTxt.Value.Trim(), False)
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -244,6 +249,7 @@ Partial Public Class UL_SAMSequenceCreator_View
     End Sub
     Private Sub btnHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
             Dim MyObj As Object = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' "-1" means success. Otherwise the origin is recorded as "True#btnHidden" so the
@@ -271,6 +277,7 @@ Partial Public Class UL_SAMSequenceCreator_View
     End Sub
     Private Sub btnGHUHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             'HdnErrMsgvalue.Value incase when pressing Get for Date Undefined and returns 1
             If HdnErrMsgvalue.Value = "1" Then
                 'to reset to grew toolbar when pressing Get for Date Undefined
@@ -289,6 +296,7 @@ Partial Public Class UL_SAMSequenceCreator_View
 
     Private Sub BtnParent_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
 
             ProcBtnUp()
             Session("BtnTriggered") = "BtnParent"
@@ -302,6 +310,7 @@ Partial Public Class UL_SAMSequenceCreator_View
 
     Private Sub BtnClose_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnClose()
 
         Catch ex As Exception
@@ -313,6 +322,7 @@ Partial Public Class UL_SAMSequenceCreator_View
 
     Private Sub btnGetIt_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnGetIt()
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -323,6 +333,7 @@ Partial Public Class UL_SAMSequenceCreator_View
 
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             Dim boolCancel As Boolean = False
             Dim strHdnErrMsgvalue As String = HdnErrMsgvalue.Value
             ' A "Y" answer overrides only when the returned message holds a BRExceptions type. The

@@ -47,6 +47,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
 
 #Region " Page Events "
 
+    Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         Try
@@ -64,6 +65,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
             If Session("evUsrId") = "" Then
                 StrChk = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                 RegisterStartupScript("Login", StrChk)
+                blnStopEvents = True
                 Exit Sub
             End If
 
@@ -94,11 +96,13 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                 ' again.
                 If ViewState("IsFromPostBack") = "True" Then
                     ProcBtnUp()
+                    blnStopEvents = True
                     Exit Sub
                 End If
                 ViewState("IsFromPostBack") = "True"
                 StrRtnErrMsg = arrRtnVls(1)
                 FnShowMsgPage("PB", False)
+                blnStopEvents = True
                 Exit Sub
             End If
 
@@ -280,6 +284,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
 #Region " Control Events "
     Private Sub btnToolHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnToolbarActions(ToolTxt.Value.Trim, False)
         Catch ex As Exception
             FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -289,6 +294,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
     End Sub
     Private Sub btnHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
             Dim RtnVal As Object = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' A result other than "-1" shows the message. IsFromEvent is then marked
@@ -320,6 +326,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
     End Sub
     Private Sub btnGHUHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ' A value of "1" resets both the current and previous toolbar action to "Z" before
             ' going back to the previous action.
             If HdnErrMsgvalue.Value = "1" Then
@@ -338,6 +345,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
 
     Private Sub BtnParent_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnUp()
             ' The flag is set after ProcBtnUp and is read by Page_LoadNNN on a later first load.
             Session("BtnTriggered") = "BtnParent"
@@ -351,6 +359,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
 
     Private Sub BtnClose_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnClose()
         Catch ex As Exception
             FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -361,6 +370,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
     End Sub
     Private Sub btnGetIt_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnGetIt()
         Catch ex As Exception
             FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -370,6 +380,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
     End Sub
 
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
+        If blnStopEvents Then Exit Sub
         Dim strArr As String()
         Dim StrMsgText As String
         Try

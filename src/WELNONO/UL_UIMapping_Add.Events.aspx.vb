@@ -11,6 +11,7 @@ Namespace WELNONO
 Partial Public Class UL_UIMapping_Add
     Inherits System.Web.UI.Page
 
+    Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
     Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             Dim strscript, strStartUpScript As String
@@ -24,6 +25,7 @@ Partial Public Class UL_UIMapping_Add
             If Session("evUsrId") = "" Then
                 strStartUpScript = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                 RegisterStartupScript("Login", strStartUpScript)
+                blnStopEvents = True
                 Exit Sub
             End If
             If IsPostBack = False Then
@@ -44,11 +46,13 @@ Partial Public Class UL_UIMapping_Add
                 ' that acknowledges it, the page goes straight up to the parent.
                 If Me.ViewState("IsFromPostBack") = "True" Then
                     ProcBtnUp()
+                    blnStopEvents = True
                     Exit Sub
                 Else
                     Me.ViewState("IsFromPostBack") = "True"
                     StrRtnErrMsg = arrParam(1)
                     FnShowMsgPage("PB", False)
+                    blnStopEvents = True
                     Exit Sub
                 End If
             End If
@@ -195,6 +199,7 @@ Partial Public Class UL_UIMapping_Add
     End Sub
 
     Private Sub btnToolHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
+        If blnStopEvents Then Exit Sub
         'ASSGNLOGON
         Try
             FnToolbarActions(ToolTxt.Value.Trim, False)
@@ -206,6 +211,7 @@ Partial Public Class UL_UIMapping_Add
     End Sub
 
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
+        If blnStopEvents Then Exit Sub
         'Add Record
         Try
             'TASKGROUPadd
@@ -236,6 +242,7 @@ Partial Public Class UL_UIMapping_Add
 
     Private Sub btnGHUHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
 
             ' "1" resets both the current and previous toolbar values to "Z" before reverting.
             If HdnErrMsgvalue.Value = "1" Then
@@ -256,6 +263,7 @@ Partial Public Class UL_UIMapping_Add
 
     Private Sub BtnParent_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnUp()
             ' Set after going up so the parent's next load replays the return from the child.
             Session("BtnTriggered") = "BtnParent"
@@ -268,6 +276,7 @@ Partial Public Class UL_UIMapping_Add
 
     Private Sub BtnClose_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnClose()
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -278,6 +287,7 @@ Partial Public Class UL_UIMapping_Add
 
     Private Sub btnGetIt_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnGetIt()
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -288,6 +298,7 @@ Partial Public Class UL_UIMapping_Add
 
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             Dim strOprType As String = HdnErrMsgvalue.Value
             ' "Y" allows the override: the previous toolbar action is restored and rerun. The
             ' hidden value is cleared so the override is not applied again on the next postback.

@@ -23,6 +23,7 @@ Namespace WELNONO
 
         Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 Dim StrRtn As Object
                 btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
                 StrRtn = FnUIEventRtnFuncs("btnHidden", "ServerClick")
@@ -55,6 +56,7 @@ Namespace WELNONO
         End Sub
         Private Sub btnGHUHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
 
                 ' "1" resets both the current and the previous toolbar value to "Z" before
                 ' reverting to the previous action.
@@ -75,6 +77,7 @@ Namespace WELNONO
 
         Private Sub BtnParent_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 ProcBtnUp()
                 ' This is set only after ProcBtnUp completes. If it throws, the error page is
                 ' shown and the flag stays unchanged.
@@ -88,6 +91,7 @@ Namespace WELNONO
 
         Private Sub BtnClose_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 ProcBtnClose()
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
@@ -98,6 +102,7 @@ Namespace WELNONO
 
         Private Sub btnGetIt_ServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnGetIt.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 FnGetIt()
             Catch ex As Exception
                 ExceptionManager.Publish(ex)
@@ -108,6 +113,7 @@ Namespace WELNONO
 
         Private Sub btnHdnErrMsg_ServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnHdnErrMsg.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
 
 
                 Dim lv_HdnErrMsgValue As String

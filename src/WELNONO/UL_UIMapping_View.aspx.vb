@@ -21,6 +21,7 @@ Namespace WELNONO
         ''' </summary>
         Private Sub btnToolHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 ' The toolbar code arrives in ToolTxt. False is passed here, and True is passed
                 ' when the action is replayed on a return from a child page.
                 FnToolbarActions(ToolTxt.Value.Trim(), False)
@@ -47,6 +48,7 @@ Namespace WELNONO
 
 #End Region
 
+        Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
         Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
             Dim strScript As String
             Dim arrMenuRtn() As String
@@ -63,6 +65,7 @@ Namespace WELNONO
                 If Session("evUsrId") = "" Then
                     strLoginScript = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                     RegisterStartupScript("Login", strLoginScript)
+                    blnStopEvents = True
                     Exit Sub
                 End If
                 If Not IsPostBack Then
@@ -83,11 +86,13 @@ Namespace WELNONO
                     ' on this page takes the ProcBtnUp route instead of showing the message again.
                     If ViewState("IsFromPostBack") = "True" Then
                         ProcBtnUp()
+                        blnStopEvents = True
                         Exit Sub
                     End If
                     ViewState("IsFromPostBack") = "True"
                     StrRtnErrMsg = arrMenuRtn(1)
                     FnShowMsgPage("PB", False)
+                    blnStopEvents = True
                     Exit Sub
                 End If
                 ' The screen type is copied to ViewState and cleared from the session, so it is

@@ -45,6 +45,7 @@ Namespace WELNONO
         '<Revision       : >
         '================================================================================================
         <System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Globalization", "CA1303:Do not pass literals as localized parameters", MessageId:="System.Web.UI.Control.RegisterStartupScript(System.String,System.String)")> _
+        Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
         Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
             Try
@@ -60,6 +61,7 @@ Namespace WELNONO
                     ' so no entity or dataset storage is written for this request.
                     strScript = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                     RegisterStartupScript("Login", strScript)
+                    blnStopEvents = True
                     Exit Sub
                 End If
 
@@ -92,6 +94,7 @@ Namespace WELNONO
                     ' message is not shown again and again.
                     If Me.ViewState("IsFromPostBack") = "True" Then
                         ProcBtnUp()
+                        blnStopEvents = True
                         Exit Sub
                     Else
                         ' Set before the message is shown so that the reply postback takes the
@@ -99,6 +102,7 @@ Namespace WELNONO
                         Me.ViewState("IsFromPostBack") = "True"
                         StrRtnErrMsg = strMnuValidStat(1)
                         FnShowMsgPage("PB", False)
+                        blnStopEvents = True
                         Exit Sub
                     End If
                 End If
@@ -370,6 +374,7 @@ Namespace WELNONO
         '================================================================================================
         Private Sub btnToolHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 ' The toolbar code is trimmed because the hidden field can carry surrounding
                 ' spaces.
                 FnToolbarActions(ToolTxt.Value.Trim(), False)
@@ -391,6 +396,7 @@ Namespace WELNONO
         '========================================================================================
         Private Sub btnHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
                 Dim EventReturn
                 EventReturn = FnUIEventRtnFuncs("btnHidden", "ServerClick")
@@ -433,6 +439,7 @@ Namespace WELNONO
         '==========================================================================================
         Private Sub btnGHUHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 ' A value of "1" means the error path: the current and the previous toolbar values
                 ' are both reset to "Z" before the previous action is restored.
                 If HdnErrMsgvalue.Value = "1" Then
@@ -463,6 +470,7 @@ Namespace WELNONO
         '========================================================================================
         Private Sub BtnParent_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 ' The same up-navigation is used when an access-denied or init-failure message is
                 ' declined.
                 ProcBtnUp()
@@ -490,6 +498,7 @@ Namespace WELNONO
         '========================================================================================
         Private Sub BtnClose_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 ProcBtnClose()
             Catch ex As Exception
                 WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -514,6 +523,7 @@ Namespace WELNONO
         '========================================================================================
         Private Sub btnGetIt_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 FnGetIt()
             Catch ex As Exception
                 WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -537,6 +547,7 @@ Namespace WELNONO
         '========================================================================================
         Private Sub btnHdnErrMsg_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
             Try
+                If blnStopEvents Then Exit Sub
                 Dim StrSplitValue() As String
                 ' This local variable hides the field of the same name. Here it holds the user's
                 ' answer, "Y" for override, and not an error message.

@@ -21,6 +21,7 @@ Partial Public Class UL_UserLeaveUnBlock_Add
 
 #Region "PageEvents"
 
+    Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
     Private Sub Page_Load(ByVal s As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strKeepSessionAlive As String
         Try
@@ -34,6 +35,7 @@ Partial Public Class UL_UserLeaveUnBlock_Add
                 Dim strScript As String
                 strScript = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                 RegisterStartupScript("Login", strScript)
+                blnStopEvents = True
                 Exit Sub
             End If
 
@@ -55,11 +57,13 @@ Partial Public Class UL_UserLeaveUnBlock_Add
                 ' instead of showing the message again.
                 If ViewState("IsFromPostBack") = "True" Then
                     ProcBtnUp()
+                    blnStopEvents = True
                     Exit Sub
                 Else
                     ViewState("IsFromPostBack") = "True"
                     StrRtnErrMsg = strRes(1)
                     FnShowMsgPage("PB", False)
+                    blnStopEvents = True
                     Exit Sub
                 End If
             End If
@@ -225,6 +229,7 @@ Partial Public Class UL_UserLeaveUnBlock_Add
 #Region "Toolbar Button events"
     Private Sub btnToolHidden_ServerClick(ByVal s As Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnToolbarActions(ToolTxt.Value.Trim(), False)
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -235,6 +240,7 @@ Partial Public Class UL_UserLeaveUnBlock_Add
 
     Private Sub btnHidden_ServerClick(ByVal s As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             Dim objRes As Object
             Dim StrJS As String
             btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
@@ -264,6 +270,7 @@ Partial Public Class UL_UserLeaveUnBlock_Add
 
     Private Sub btnGHUHidden_ServerClick(ByVal s As Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ' A dialog value of "1" resets both toolbar states to "Z" instead of running the
             ' action.
             If HdnErrMsgvalue.Value = "1" Then
@@ -281,6 +288,7 @@ Partial Public Class UL_UserLeaveUnBlock_Add
     End Sub
     Private Sub BtnParent_ServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles BtnParent.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnUp()
             ' This is set after ProcBtnUp. Page_Load reads it on the next first load.
             Session("BtnTriggered") = "BtnParent"
@@ -292,6 +300,7 @@ Partial Public Class UL_UserLeaveUnBlock_Add
     End Sub
     Private Sub BtnClose_ServerClick(ByVal s As Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnClose()
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -301,6 +310,7 @@ Partial Public Class UL_UserLeaveUnBlock_Add
     End Sub
     Private Sub btnGetIt_ServerClick(ByVal s As Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnGetIt()
         Catch ex As Exception
             ExceptionManager.Publish(ex)
@@ -326,6 +336,7 @@ Partial Public Class UL_UserLeaveUnBlock_Add
 #Region "Messae Page events"
 
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
+        If blnStopEvents Then Exit Sub
         Dim strBtnStat As String
         Dim arrBtn() As String
         Try

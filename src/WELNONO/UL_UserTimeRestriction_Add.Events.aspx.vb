@@ -31,6 +31,7 @@ Partial Public Class UL_UserTimeRestriction_Add
 
     ' This fucntion is used to initialise the Objects
     ' Starting point of the Program execution
+    Private blnStopEvents As Boolean 'Set in Page_Load when the button handlers must not run for this request
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
 
@@ -55,6 +56,7 @@ Partial Public Class UL_UserTimeRestriction_Add
                 ' skips all security and state work.
                 StrlogScript = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                 RegisterStartupScript("Login", StrlogScript)
+                blnStopEvents = True
                 Exit Sub
             End If
 
@@ -85,11 +87,13 @@ Partial Public Class UL_UserTimeRestriction_Add
                 ' repeating the message.
                 If Me.ViewState("IsFromPostBack") = "True" Then
                     ProcBtnUp()
+                    blnStopEvents = True
                     Exit Sub
                 Else
                     Me.ViewState("IsFromPostBack") = "True"
                     StrRtnErrMsg = strData(1)
                     FnShowMsgPage("PB", False)
+                    blnStopEvents = True
                     Exit Sub
                 End If
             End If
@@ -354,6 +358,7 @@ Partial Public Class UL_UserTimeRestriction_Add
 
     Private Sub btnToolHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
 
             FnToolbarActions(ToolTxt.Value.Trim, False)
         Catch ex As Exception
@@ -365,6 +370,7 @@ Partial Public Class UL_UserTimeRestriction_Add
 
     Private Sub btnHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             Dim strVal As Object
             Dim sptval As String
             btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
@@ -393,6 +399,7 @@ Partial Public Class UL_UserTimeRestriction_Add
 
     Private Sub btnGHUHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
 
             ' A value of "1" resets both the current and the previous toolbar action to "Z" before
             ' restoring the earlier toolbar state.
@@ -412,6 +419,7 @@ Partial Public Class UL_UserTimeRestriction_Add
 
     Private Sub BtnParent_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnUp()
             ' The trigger is left in the session for the parent screen, which reads it on its next
             ' first load.
@@ -426,6 +434,7 @@ Partial Public Class UL_UserTimeRestriction_Add
 
     Private Sub BtnClose_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             ProcBtnClose()
         Catch ex As Exception
             WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
@@ -437,6 +446,7 @@ Partial Public Class UL_UserTimeRestriction_Add
 
     Private Sub btnGetIt_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
         Try
+            If blnStopEvents Then Exit Sub
             FnGetIt()
 
         Catch ex As Exception
@@ -450,6 +460,7 @@ Partial Public Class UL_UserTimeRestriction_Add
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
 
         Try
+            If blnStopEvents Then Exit Sub
 
 
             Dim ErrMsgValue As String

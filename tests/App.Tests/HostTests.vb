@@ -94,6 +94,25 @@ Public Class HostTests
         Assert.Contains("does not exist", objSession.MessageText())
     End Sub
 
+    ' A postback after the session ended (logged out in another tab) runs no toolbar action: the record stays.
+    <Fact>
+    Public Sub EndedSession_RunsNoToolbarAction()
+        Dim objSession As HttpSession = HttpSession.LoggedIn(StrSeqAdd)
+        Dim dicKey As New Dictionary(Of String, String) From {{"TXTPurpose", HttpSession.NewKey("E")}}
+        objSession.Act("N", Nothing, dicKey)
+        objSession.Act("C", "confirmed", New Dictionary(Of String, String) From {{"TXTPrefix", "EMP"}})
+        objSession.Toolbar("Z")
+        Dim StrUrl As String = objSession.Url, StrHtml As String = objSession.Html
+        objSession.GetPage("/UI_login.aspx?LOGOUT=Y")
+        objSession.Url = StrUrl
+        objSession.Html = StrHtml
+        Assert.Contains("FnLinkUp('/UI_login.aspx')", objSession.Toolbar("D", dicKey))
+
+        objSession = HttpSession.LoggedIn(StrSeqAdd)
+        objSession.Act("M", Nothing, dicKey)
+        Assert.Equal("EMP", objSession.FieldValue("TXTPrefix"))
+    End Sub
+
     ' Print: an empty grid reads "no rows"; grid rows stand under their column names, empty cells kept.
     <Fact>
     Public Sub Print_EmptyAndSparseGrids()
