@@ -380,9 +380,9 @@ Partial Public Class UL_BranchEntity_Add
                     ' ThreadAbortException is raised, so the rest of the page lifecycle still runs
                     ' after this call. The hidden value positions map to the query keys as 1 to
                     ' MID, 2 to SCR, 3 to MPT and 4 to ACR.
-                    Response.Redirect(StrOpenPageName & "?ACR=" & CAcr & "&MID=" & CMenuId & "&SCR=" & CScrId & "&MPT=" & CMpt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & CAcr & "&MID=" & CMenuId & "&SCR=" & CScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(CMpt) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                 Else
-                    Response.Redirect(StrOpenPageName & "?ACR=" & CAcr & "&MID=" & CMenuId & "&SCR=" & CScrId & "&MPT=" & CMpt & "&SCRTYP=" & StrScrType, False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & CAcr & "&MID=" & CMenuId & "&SCR=" & CScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(CMpt) & "&SCRTYP=" & StrScrType, False)
                 End If
             End If
         Catch

@@ -401,9 +401,9 @@ Namespace WELNONO
           If IsChildPage = True Then
             ' Redirect is called with False, so the response is not ended and the rest of this
             ' method still runs.
-            Response.Redirect(StrAddPageName & "?ACR=" & AcrCd & "&MID=" & [Module] & "&SCR=" & ScreenName & "&MPT=" & MnuParam & "&CHILD=YES", False)
+            Response.Redirect(StrAddPageName & "?ACR=" & AcrCd & "&MID=" & [Module] & "&SCR=" & ScreenName & "&MPT=" & System.Web.HttpUtility.UrlEncode(MnuParam) & "&CHILD=YES", False)
           Else
-            Response.Redirect(StrAddPageName & "?ACR=" & AcrCd & "&MID=" & [Module] & "&SCR=" & ScreenName & "&MPT=" & MnuParam, False)
+            Response.Redirect(StrAddPageName & "?ACR=" & AcrCd & "&MID=" & [Module] & "&SCR=" & ScreenName & "&MPT=" & System.Web.HttpUtility.UrlEncode(MnuParam), False)
           End If
         Else
           FnChangeColValues("evOprtnTag", "G", False)
@@ -419,9 +419,9 @@ Namespace WELNONO
           AsgnEntColintoStorage()
           AsgnDsfldsintoSession()
           If IsChildPage = True Then
-            Response.Redirect(StrAddPageName & "?ACR=" & AcrCd & "&MID=" & [Module] & "&SCR=" & ScreenName & "&MPT=" & MnuParam & "&CHILD=YES", False)
+            Response.Redirect(StrAddPageName & "?ACR=" & AcrCd & "&MID=" & [Module] & "&SCR=" & ScreenName & "&MPT=" & System.Web.HttpUtility.UrlEncode(MnuParam) & "&CHILD=YES", False)
           Else
-            Response.Redirect(StrAddPageName & "?ACR=" & AcrCd & "&MID=" & [Module] & "&SCR=" & ScreenName & "&MPT=" & MnuParam, False)
+            Response.Redirect(StrAddPageName & "?ACR=" & AcrCd & "&MID=" & [Module] & "&SCR=" & ScreenName & "&MPT=" & System.Web.HttpUtility.UrlEncode(MnuParam), False)
           End If
         Else
           FnChangeColValues("evOprtnTag", "H", False)
@@ -437,9 +437,9 @@ Namespace WELNONO
           AsgnEntColintoStorage()
           AsgnDsfldsintoSession()
           If IsChildPage = True Then
-            Response.Redirect(StrAddPageName & "?ACR=" & AcrCd & "&MID=" & [Module] & "&SCR=" & ScreenName & "&MPT=" & MnuParam & "&CHILD=YES", False)
+            Response.Redirect(StrAddPageName & "?ACR=" & AcrCd & "&MID=" & [Module] & "&SCR=" & ScreenName & "&MPT=" & System.Web.HttpUtility.UrlEncode(MnuParam) & "&CHILD=YES", False)
           Else
-            Response.Redirect(StrAddPageName & "?ACR=" & AcrCd & "&MID=" & [Module] & "&SCR=" & ScreenName & "&MPT=" & MnuParam, False)
+            Response.Redirect(StrAddPageName & "?ACR=" & AcrCd & "&MID=" & [Module] & "&SCR=" & ScreenName & "&MPT=" & System.Web.HttpUtility.UrlEncode(MnuParam), False)
           End If
         Else
           FnChangeColValues("evOprtnTag", "U", False)

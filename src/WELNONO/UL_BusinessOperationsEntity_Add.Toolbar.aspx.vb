@@ -66,9 +66,9 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         If IsChildPage Then
                             ' The query string carries the four hidden-field values as ACR, MID,
                             ' SCR and MPT. CHILD=YES is added only for child pages.
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID), False)
                         End If
                     Else
                         ' Draft passes True as the third argument, and so does Confirm, while the
@@ -109,9 +109,9 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -136,9 +136,9 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -164,9 +164,9 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -196,7 +196,7 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         AsgnDsfldsintoSession()
 
                         If Not IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID), False)
                             ' Leaving here skips the common storage step at the end, so the two
                             ' storage calls above must run before the redirect.
                             Exit Function
@@ -239,9 +239,9 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID), False)
                         End If
                     Else
                         ' Confirm passes True here, like Draft.
@@ -267,9 +267,9 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -294,9 +294,9 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID), False)
                         End If
 
                     Else
@@ -322,9 +322,9 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID), False)
                         End If
                     Else
                         ' Clear runs without changing evOprtnTag, unlike the other non-view
@@ -365,9 +365,9 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -392,9 +392,9 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -419,9 +419,9 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -447,9 +447,9 @@ Partial Public Class UL_BusinessOperationsEntity_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & StrRcrdUnqueID, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strTbActns & "&MID=" & StrSysCode & "&SCR=" & StrScrnCode & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrRcrdUnqueID), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)

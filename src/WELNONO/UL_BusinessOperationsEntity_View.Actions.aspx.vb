@@ -37,7 +37,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
                 If strMenuType = "M" Then
                     strPgName = strMenuPkg
                 Else
-                    strPgName = strMenuPkg & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strPgName = strMenuPkg & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(HdnPageQryStrVal.Value, 3))
                 End If
                 ' Restores the current page's menu and screen values. Later session keys and
                 ' redirects depend on position 2 of this field.

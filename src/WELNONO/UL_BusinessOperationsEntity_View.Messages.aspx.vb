@@ -44,9 +44,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
                     If IsChildPage Then
                         ' Passing False does not end the response, so code after the redirect
                         ' keeps running.
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrScrName & "&MID=" & StrMenuId & "&SCR=" & strScreenId & "&MPT=" & StrAcro & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrScrName & "&MID=" & StrMenuId & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrAcro) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrScrName & "&MID=" & StrMenuId & "&SCR=" & strScreenId & "&MPT=" & StrAcro & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrScrName & "&MID=" & StrMenuId & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrAcro) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -66,9 +66,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
                     AsgnDsfldsintoSession()
                     'Showpage according to Ivew And Edit 
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrScrName & "&MID=" & StrMenuId & "&SCR=" & strScreenId & "&MPT=" & StrAcro & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrScrName & "&MID=" & StrMenuId & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrAcro) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrScrName & "&MID=" & StrMenuId & "&SCR=" & strScreenId & "&MPT=" & StrAcro & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrScrName & "&MID=" & StrMenuId & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrAcro) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -88,9 +88,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
                     AsgnDsfldsintoSession()
                     'Showpage according to Ivew And Edit 
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrScrName & "&MID=" & StrMenuId & "&SCR=" & strScreenId & "&MPT=" & StrAcro & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrScrName & "&MID=" & StrMenuId & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrAcro) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrScrName & "&MID=" & StrMenuId & "&SCR=" & strScreenId & "&MPT=" & StrAcro & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrScrName & "&MID=" & StrMenuId & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrAcro) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

@@ -67,9 +67,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
                             ' carries on past End Select, so the storage and session calls at the
                             ' end of the function run a second time after the redirect is queued.
                             ' CHILD=YES is added only when this is a child page.
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
 
@@ -104,9 +104,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
 
                         Call AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
 
@@ -131,9 +131,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
 
                         Call AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
 
@@ -158,9 +158,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
 
                         Call AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
 
@@ -184,7 +184,7 @@ Partial Public Class UL_BusinessOperationsEntity_View
 
                         Call AsgnDsfldsintoSession()
                         If Not IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType, False)
                             ' The redirect does not stop execution, so this Exit Function is
                             ' needed. Without it, a non-child page in view mode would go on to set
                             ' the tag again and run ProcCancelAction after queuing the redirect.
@@ -219,9 +219,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
 
                         Call AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
 
@@ -248,9 +248,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
 
                         Call AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
 
@@ -277,9 +277,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
                         Call AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
 
@@ -304,9 +304,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
 
                         Call AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
 
@@ -348,9 +348,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
 
                         Call AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
 
@@ -375,9 +375,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
 
                         Call AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
 
@@ -402,9 +402,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
 
                         Call AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
 
@@ -429,9 +429,9 @@ Partial Public Class UL_BusinessOperationsEntity_View
 
                         Call AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + strUNQTBMALLRESID + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strUNQTBMACTNRESID + "&MID=" + strUNQTBMID + "&SCR=" + strUNQSCRID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strUNQTBMALLRESID) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
 

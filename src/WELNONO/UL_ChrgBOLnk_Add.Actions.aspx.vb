@@ -164,9 +164,9 @@ Partial Public Class UL_ChrgBOLnk_Add
             Call AsgnDsfldsintoSession()
             ViewState("DoLdCMenu") = "Y"
             If IsChildPage = True Then
-                Response.Redirect(StrOpenPageName & "?ACR=" & StrAccessRight & "&MID=" & StrMenuId & "&SCR=" & StrScrName & "&MPT=" & StrPgTyp & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & StrAccessRight & "&MID=" & StrMenuId & "&SCR=" & StrScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrPgTyp) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
             Else
-                Response.Redirect(StrOpenPageName & "?ACR=" & StrAccessRight & "&MID=" & StrMenuId & "&SCR=" & StrScrName & "&MPT=" & StrPgTyp & "&SCRTYP=" & StrScrType, False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & StrAccessRight & "&MID=" & StrMenuId & "&SCR=" & StrScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrPgTyp) & "&SCRTYP=" & StrScrType, False)
             End If
         Catch
             Throw

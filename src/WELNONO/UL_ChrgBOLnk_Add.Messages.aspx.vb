@@ -38,9 +38,9 @@ Partial Class UL_ChrgBOLnk_Add
 
                     If IsChildPage = True Then
 
-                        Response.Redirect(StrAddPageName & "?ACR=" & AccRigts & "&MID=" & MenuId & "&SCR=" & ScrnId & "&MPT=" & MnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & AccRigts & "&MID=" & MenuId & "&SCR=" & ScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(MnuPath) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & AccRigts & "&MID=" & MenuId & "&SCR=" & ScrnId & "&MPT=" & MnuPath & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & AccRigts & "&MID=" & MenuId & "&SCR=" & ScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(MnuPath) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -61,9 +61,9 @@ Partial Class UL_ChrgBOLnk_Add
 
                     If IsChildPage = True Then
 
-                        Response.Redirect(StrAddPageName & "?ACR=" & AccRigts & "&MID=" & MenuId & "&SCR=" & ScrnId & "&MPT=" & MnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & AccRigts & "&MID=" & MenuId & "&SCR=" & ScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(MnuPath) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & AccRigts & "&MID=" & MenuId & "&SCR=" & ScrnId & "&MPT=" & MnuPath & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & AccRigts & "&MID=" & MenuId & "&SCR=" & ScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(MnuPath) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -86,9 +86,9 @@ Partial Class UL_ChrgBOLnk_Add
 
                     If IsChildPage = True Then
 
-                        Response.Redirect(StrAddPageName & "?ACR=" & AccRigts & "&MID=" & MenuId & "&SCR=" & ScrnId & "&MPT=" & MnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & AccRigts & "&MID=" & MenuId & "&SCR=" & ScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(MnuPath) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & AccRigts & "&MID=" & MenuId & "&SCR=" & ScrnId & "&MPT=" & MnuPath & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & AccRigts & "&MID=" & MenuId & "&SCR=" & ScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(MnuPath) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

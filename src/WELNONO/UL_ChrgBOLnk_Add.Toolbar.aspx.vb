@@ -61,10 +61,10 @@ Partial Public Class UL_ChrgBOLnk_Add
                             ' ThreadAbortException is raised inside the Try. Execution continues
                             ' after this call and the storage calls at the end of the function run
                             ' again before the response ends.
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' Draft and Confirm pass True as a third argument to FnChangeColValues,
@@ -96,10 +96,10 @@ Partial Public Class UL_ChrgBOLnk_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -120,10 +120,10 @@ Partial Public Class UL_ChrgBOLnk_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -141,10 +141,10 @@ Partial Public Class UL_ChrgBOLnk_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -167,7 +167,7 @@ Partial Public Class UL_ChrgBOLnk_Add
                         ' skips the redirect and falls through to ProcBtnUp below, keeping the tag
                         ' already set to Z.
                         If Not IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                             ' Exit here skips the final storage calls, which already ran just
                             ' before the redirect.
                             Exit Function
@@ -201,10 +201,10 @@ Partial Public Class UL_ChrgBOLnk_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
 
                         End If
 
@@ -228,10 +228,10 @@ Partial Public Class UL_ChrgBOLnk_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
 
                         End If
 
@@ -255,10 +255,10 @@ Partial Public Class UL_ChrgBOLnk_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
 
                         End If
 
@@ -281,10 +281,10 @@ Partial Public Class UL_ChrgBOLnk_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
 
                         End If
 
@@ -318,10 +318,10 @@ Partial Public Class UL_ChrgBOLnk_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
 
                         End If
 
@@ -343,10 +343,10 @@ Partial Public Class UL_ChrgBOLnk_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
 
                         End If
 
@@ -367,10 +367,10 @@ Partial Public Class UL_ChrgBOLnk_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
 
                         End If
 
@@ -390,10 +390,10 @@ Partial Public Class UL_ChrgBOLnk_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strCurScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
 
                         End If
 

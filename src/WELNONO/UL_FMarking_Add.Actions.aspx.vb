@@ -547,9 +547,9 @@ Partial Class UL_FMarking_Add
                     ' Passing False to Response.Redirect does not end the response, so no
                     ' ThreadAbortException is raised and the rest of the request still runs. Only
                     ' the child branch adds CHILD=YES.
-                    Response.Redirect(StrOpenPageName & "?ACR=" & strOpenParams & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMenuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & strOpenParams & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMenuPath) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                 Else
-                    Response.Redirect(StrOpenPageName & "?ACR=" & strOpenParams & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMenuPath & "&SCRTYP=" & StrScrType, False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & strOpenParams & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMenuPath) & "&SCRTYP=" & StrScrType, False)
                 End If
             End If
 

@@ -330,7 +330,7 @@ Partial Public Class UL_FMarking_Add
                 If StrLnkType = "M" Then
                     StrLnkHref = StrLnkURl
                 Else
-                    StrLnkHref = StrLnkURl & "?ACR=" & FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
+                    StrLnkHref = StrLnkURl & "?ACR=" & FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) & "&MPT=" & System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3))
                 End If
                 HdnPageQryStrVal.Value = StrFocus
                 Drrow = Nothing
@@ -367,7 +367,7 @@ Partial Public Class UL_FMarking_Add
                 If StrLnkType = "M" Then
                     StrLnkHref = StrLnkURl
                 Else
-                    StrLnkHref = StrLnkURl & "?ACR=" & FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
+                    StrLnkHref = StrLnkURl & "?ACR=" & FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) & "&MPT=" & System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3))
                 End If
                 HdnPageQryStrVal.Value = StrFocus
                 Drrow = Nothing

@@ -44,9 +44,9 @@ Namespace WELNONO
                         Call AsgnEntColintoStorage()
                         Call AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & FNGHUToolBarAction_Rights & "&MID=" & FNGHUToolBarAction_MnuId & "&SCR=" & FNGHUToolBarAction_ScrId & "&MPT=" & FNGHUToolBarAction_MnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & FNGHUToolBarAction_Rights & "&MID=" & FNGHUToolBarAction_MnuId & "&SCR=" & FNGHUToolBarAction_ScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(FNGHUToolBarAction_MnuPath) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & FNGHUToolBarAction_Rights & "&MID=" & FNGHUToolBarAction_MnuId & "&SCR=" & FNGHUToolBarAction_ScrId & "&MPT=" & FNGHUToolBarAction_MnuPath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & FNGHUToolBarAction_Rights & "&MID=" & FNGHUToolBarAction_MnuId & "&SCR=" & FNGHUToolBarAction_ScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(FNGHUToolBarAction_MnuPath) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         Call FnChangeColValues("evOprtnTag", "G")
@@ -64,9 +64,9 @@ Namespace WELNONO
                         Call AsgnEntColintoStorage()
                         Call AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & FNGHUToolBarAction_Rights & "&MID=" & FNGHUToolBarAction_MnuId & "&SCR=" & FNGHUToolBarAction_ScrId & "&MPT=" & FNGHUToolBarAction_MnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & FNGHUToolBarAction_Rights & "&MID=" & FNGHUToolBarAction_MnuId & "&SCR=" & FNGHUToolBarAction_ScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(FNGHUToolBarAction_MnuPath) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & FNGHUToolBarAction_Rights & "&MID=" & FNGHUToolBarAction_MnuId & "&SCR=" & FNGHUToolBarAction_ScrId & "&MPT=" & FNGHUToolBarAction_MnuPath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & FNGHUToolBarAction_Rights & "&MID=" & FNGHUToolBarAction_MnuId & "&SCR=" & FNGHUToolBarAction_ScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(FNGHUToolBarAction_MnuPath) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         Call FnChangeColValues("evOprtnTag", "H")
@@ -84,9 +84,9 @@ Namespace WELNONO
                         Call AsgnEntColintoStorage()
                         Call AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & FNGHUToolBarAction_Rights & "&MID=" & FNGHUToolBarAction_MnuId & "&SCR=" & FNGHUToolBarAction_ScrId & "&MPT=" & FNGHUToolBarAction_MnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & FNGHUToolBarAction_Rights & "&MID=" & FNGHUToolBarAction_MnuId & "&SCR=" & FNGHUToolBarAction_ScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(FNGHUToolBarAction_MnuPath) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & FNGHUToolBarAction_Rights & "&MID=" & FNGHUToolBarAction_MnuId & "&SCR=" & FNGHUToolBarAction_ScrId & "&MPT=" & FNGHUToolBarAction_MnuPath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & FNGHUToolBarAction_Rights & "&MID=" & FNGHUToolBarAction_MnuId & "&SCR=" & FNGHUToolBarAction_ScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(FNGHUToolBarAction_MnuPath) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         Call FnChangeColValues("evOprtnTag", "U")

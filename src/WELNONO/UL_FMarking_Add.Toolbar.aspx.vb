@@ -52,9 +52,9 @@ Namespace WELNONO
                             If IsChildPage Then
                                 ' Passing False means the response is not ended, so the method
                                 ' goes on and runs the save after End Select a second time.
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             ' Draft and Confirm are the only actions that pass True as the third
@@ -76,9 +76,9 @@ Namespace WELNONO
                             AsgnEntColintoStorage()
                             AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action)
@@ -92,9 +92,9 @@ Namespace WELNONO
                             AsgnEntColintoStorage()
                             AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action)
@@ -108,9 +108,9 @@ Namespace WELNONO
                             AsgnEntColintoStorage()
                             AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action)
@@ -127,7 +127,7 @@ Namespace WELNONO
                             AsgnEntColintoStorage()
                             AsgnDsfldsintoSession()
                             If IsChildPage = False Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                                 ' Exiting here skips the save after End Select, which already ran
                                 ' just above.
                                 Exit Function
@@ -155,9 +155,9 @@ Namespace WELNONO
                             AsgnEntColintoStorage()
                             AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, True)
@@ -171,9 +171,9 @@ Namespace WELNONO
                             AsgnEntColintoStorage()
                             AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action)
@@ -187,9 +187,9 @@ Namespace WELNONO
                             AsgnEntColintoStorage()
                             AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action)
@@ -205,9 +205,9 @@ Namespace WELNONO
                             AsgnEntColintoStorage()
                             AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             ProcClearAction()
@@ -229,9 +229,9 @@ Namespace WELNONO
                             AsgnEntColintoStorage()
                             AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action)
@@ -245,9 +245,9 @@ Namespace WELNONO
                             AsgnEntColintoStorage()
                             AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action)
@@ -261,9 +261,9 @@ Namespace WELNONO
                             AsgnEntColintoStorage()
                             AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action)
@@ -277,9 +277,9 @@ Namespace WELNONO
                             AsgnEntColintoStorage()
                             AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strACRID & "&MID=" & strMNUID & "&SCR=" & strSCRID & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             ' Execute, like Print, uses its tag only while it runs. Unlike Print,

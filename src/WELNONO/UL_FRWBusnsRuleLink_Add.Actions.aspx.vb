@@ -171,9 +171,9 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
             If IsChildPage Then
                 ' Passing False to Redirect lets the rest of the request finish instead of ending
                 ' the response at once. Only a child page adds CHILD=YES.
-                Response.Redirect(StrOpenPageName & "?ACR=" & strACR & "&MID=" & strMPgId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & strACR & "&MID=" & strMPgId & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
             Else
-                Response.Redirect(StrOpenPageName & "?ACR=" & strACR & "&MID=" & strMPgId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & strACR & "&MID=" & strMPgId & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
             End If
 
         Catch

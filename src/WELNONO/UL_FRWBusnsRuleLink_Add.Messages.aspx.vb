@@ -81,9 +81,9 @@ Partial Class UL_FRWBusnsRuleLink_Add
                     AsgnDsfldsintoSession()
                     ' Child pages add CHILD=YES. Otherwise the query string is the same.
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strMode & "&MID=" & strPageQryStrVal & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strMode & "&MID=" & strPageQryStrVal & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMnuPath) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strMode & "&MID=" & strPageQryStrVal & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strMode & "&MID=" & strPageQryStrVal & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMnuPath) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -101,9 +101,9 @@ Partial Class UL_FRWBusnsRuleLink_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strMode & "&MID=" & strPageQryStrVal & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strMode & "&MID=" & strPageQryStrVal & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMnuPath) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strMode & "&MID=" & strPageQryStrVal & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strMode & "&MID=" & strPageQryStrVal & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMnuPath) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -121,9 +121,9 @@ Partial Class UL_FRWBusnsRuleLink_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strMode & "&MID=" & strPageQryStrVal & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strMode & "&MID=" & strPageQryStrVal & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMnuPath) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strMode & "&MID=" & strPageQryStrVal & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strMode & "&MID=" & strPageQryStrVal & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMnuPath) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

@@ -76,9 +76,9 @@ Namespace WELNONO
                                 ' Passing False to Redirect does not end the response, so the code
                                 ' after the Select still runs. CHILD=YES is added only for a child
                                 ' page, so the entry page opens in child mode too.
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             ' Draft and Confirm pass True as the third argument here, while the
@@ -108,9 +108,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -129,9 +129,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -150,9 +150,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -173,7 +173,7 @@ Namespace WELNONO
                             ' page in view mode still saves its state above, then falls through to
                             ' the hand-back below.
                             If Not IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType, False)
                                 Exit Function
                             End If
                         End If
@@ -204,9 +204,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, True)
@@ -224,9 +224,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -245,9 +245,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -267,9 +267,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             ' Clear does not change the tag outside view mode, so the screen stays
@@ -299,9 +299,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -320,9 +320,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -341,9 +341,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -362,9 +362,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & strCrntMPgType & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & strCrntACR & "&MID=" & strCrntMID & "&SCR=" & strCrntScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(strCrntMPgType) & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)

@@ -171,9 +171,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                 AsgnDsfldsintoSession()
                 ViewState("DoLdCMenu") = "Y"
                 If IsChildPage Then
-                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAccessRight & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPSNo & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAccessRight & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPSNo) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                 Else
-                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAccessRight & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPSNo & "&SCRTYP=" & StrScrType, False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAccessRight & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPSNo) & "&SCRTYP=" & StrScrType, False)
                 End If
             End If
 

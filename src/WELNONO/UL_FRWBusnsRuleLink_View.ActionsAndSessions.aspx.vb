@@ -178,7 +178,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                     StrUpLink = StrLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & _
                                       "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & _
                                       "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & _
-                                      "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                                      "&MPT=" & System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(HdnPageQryStrVal.Value, 3))
                 End If
 
                 HdnPageQryStrVal.Value = TempHdnVal
@@ -226,7 +226,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                     StrUpLink = StrLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & _
                                       "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & _
                                       "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & _
-                                      "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                                      "&MPT=" & System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(HdnPageQryStrVal.Value, 3))
                 End If
 
                 HdnPageQryStrVal.Value = TempHdnVal

@@ -28,9 +28,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrPageRights & "&MID=" & StrPageMnuId & "&SCR=" & StrPageSceenId & "&MPT=" & StrPageMenuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrPageRights & "&MID=" & StrPageMnuId & "&SCR=" & StrPageSceenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrPageMenuPath) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrPageRights & "&MID=" & StrPageMnuId & "&SCR=" & StrPageSceenId & "&MPT=" & StrPageMenuPath & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrPageRights & "&MID=" & StrPageMnuId & "&SCR=" & StrPageSceenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrPageMenuPath) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -49,9 +49,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrPageRights & "&MID=" & StrPageMnuId & "&SCR=" & StrPageSceenId & "&MPT=" & StrPageMenuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrPageRights & "&MID=" & StrPageMnuId & "&SCR=" & StrPageSceenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrPageMenuPath) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrPageRights & "&MID=" & StrPageMnuId & "&SCR=" & StrPageSceenId & "&MPT=" & StrPageMenuPath & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrPageRights & "&MID=" & StrPageMnuId & "&SCR=" & StrPageSceenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrPageMenuPath) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -70,9 +70,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrPageRights & "&MID=" & StrPageMnuId & "&SCR=" & StrPageSceenId & "&MPT=" & StrPageMenuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrPageRights & "&MID=" & StrPageMnuId & "&SCR=" & StrPageSceenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrPageMenuPath) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrPageRights & "&MID=" & StrPageMnuId & "&SCR=" & StrPageSceenId & "&MPT=" & StrPageMenuPath & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrPageRights & "&MID=" & StrPageMnuId & "&SCR=" & StrPageSceenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrPageMenuPath) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

@@ -70,9 +70,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                             ' Passing False as endResponse means the request is not aborted.
                             ' Execution leaves the Select and still runs the final storage calls
                             ' before the redirect reaches the browser.
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -104,9 +104,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -126,9 +126,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -148,9 +148,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -171,7 +171,7 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                         ' In view mode, Cancel on a child page stores the state but does not
                         ' redirect. It falls through to the child-page handling below.
                         If Not IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType, False)
                             ' Leaving here skips the final storage calls, which already ran just
                             ' above.
                             Exit Function
@@ -201,9 +201,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -224,9 +224,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -246,9 +246,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -268,9 +268,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -302,9 +302,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -324,9 +324,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -347,9 +347,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -368,9 +368,9 @@ Partial Public Class UL_FRWBusnsRuleLink_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & strPrvldgCd & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strModCd & "&SCR=" & strScrCd & "&MPT=" & System.Web.HttpUtility.UrlEncode(strPrvldgCd) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else

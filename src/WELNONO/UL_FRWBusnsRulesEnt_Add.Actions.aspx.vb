@@ -619,10 +619,10 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
             If IsChildPage Then
                 ' Passing False lets the request finish normally instead of ending the response at
                 ' once, so later page processing still runs. Child pages also get CHILD=YES.
-                Response.Redirect(StrOpenPageName & "?ACR=" & StrACR & "&MID=" & StrMenuId & "&SCR=" & StrScrID & "&MPT=" & StrMenuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & StrACR & "&MID=" & StrMenuId & "&SCR=" & StrScrID & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMenuPath) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
             Else
 
-                Response.Redirect(StrOpenPageName & "?ACR=" & StrACR & "&MID=" & StrMenuId & "&SCR=" & StrScrID & "&MPT=" & StrMenuPath & "&SCRTYP=" & StrScrType, False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & StrACR & "&MID=" & StrMenuId & "&SCR=" & StrScrID & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMenuPath) & "&SCRTYP=" & StrScrType, False)
             End If
 
         Catch

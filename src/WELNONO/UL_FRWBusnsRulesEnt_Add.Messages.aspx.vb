@@ -38,9 +38,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
 
-                        Response.Redirect(StrAddPageName & "?ACR=" & AId & "&MID=" & MId & "&SCR=" & SId & "&MPT=" & HId & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & AId & "&MID=" & MId & "&SCR=" & SId & "&MPT=" & System.Web.HttpUtility.UrlEncode(HId) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & AId & "&MID=" & MId & "&SCR=" & SId & "&MPT=" & HId & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & AId & "&MID=" & MId & "&SCR=" & SId & "&MPT=" & System.Web.HttpUtility.UrlEncode(HId) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
 
@@ -60,9 +60,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                     AsgnDsfldsintoSession()
 
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & AId & "&MID=" & MId & "&SCR=" & SId & "&MPT=" & HId & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & AId & "&MID=" & MId & "&SCR=" & SId & "&MPT=" & System.Web.HttpUtility.UrlEncode(HId) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & AId & "&MID=" & MId & "&SCR=" & SId & "&MPT=" & HId & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & AId & "&MID=" & MId & "&SCR=" & SId & "&MPT=" & System.Web.HttpUtility.UrlEncode(HId) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -82,9 +82,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                     AsgnDsfldsintoSession()
 
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & AId & "&MID=" & MId & "&SCR=" & SId & "&MPT=" & HId & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & AId & "&MID=" & MId & "&SCR=" & SId & "&MPT=" & System.Web.HttpUtility.UrlEncode(HId) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & AId & "&MID=" & MId & "&SCR=" & SId & "&MPT=" & HId & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & AId & "&MID=" & MId & "&SCR=" & SId & "&MPT=" & System.Web.HttpUtility.UrlEncode(HId) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

@@ -103,10 +103,10 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                             ' run a second time after the redirect has been set up. This holds for
                             ' every redirect in this method except the non-child one in the cancel
                             ' branch, which returns straight after.
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType, False)
                         End If
 
 
@@ -149,10 +149,10 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                         AsgnDsfldsintoSession()
 
                         If Me.IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else 'Current URL <> Right of 'F'
@@ -179,10 +179,10 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                         AsgnDsfldsintoSession()
 
                         If Me.IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType, False)
                         End If
 
 
@@ -210,10 +210,10 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                         AsgnDsfldsintoSession()
 
                         If Me.IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType, False)
                         End If
 
 
@@ -243,7 +243,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                         AsgnDsfldsintoSession()
 
                         If Not Me.IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType, False) 'Page Redirected
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType, False) 'Page Redirected
                             ' Returns at once, so the storage calls at the end of the method do
                             ' not run a second time for this redirect.
                             Return Nothing
@@ -283,10 +283,10 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                         AsgnDsfldsintoSession()
 
                         If Me.IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType, False)
                         End If
 
 
@@ -314,10 +314,10 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                         AsgnDsfldsintoSession()
 
                         If Me.IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType, False)
                         End If
 
 
@@ -344,10 +344,10 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                         AsgnDsfldsintoSession()
 
                         If Me.IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType, False)
                         End If
 
 
@@ -374,10 +374,10 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                         AsgnDsfldsintoSession()
 
                         If Me.IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType, False)
                         End If
 
 
@@ -419,10 +419,10 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                         AsgnDsfldsintoSession()
 
                         If Me.IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else 'Current URL <> Right of 'F'
@@ -449,10 +449,10 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                         AsgnDsfldsintoSession()
 
                         If Me.IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else 'Current URL <> Right of 'F'
@@ -478,10 +478,10 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                         AsgnDsfldsintoSession()
 
                         If Me.IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else 'Current URL <> Right of 'F'
@@ -507,10 +507,10 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
                         AsgnDsfldsintoSession()
 
                         If Me.IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & strMptScrName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMnuId & "&SCR=" & strScrName & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMptScrName) & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else 'Current URL <> Right of 'F'

@@ -49,9 +49,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                     If IsChildPage Then
                         ' CHILD=YES is added only for a child page. The other query values are the
                         ' same in both redirects.
-                        Response.Redirect(StrAddPageName & "?ACR=" & strQueryStringValue & "&MID=" & StrSelMnuId & "&SCR=" & StrSetAcrnCalled & "&MPT=" & StrScope & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strQueryStringValue & "&MID=" & StrSelMnuId & "&SCR=" & StrSetAcrnCalled & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrScope) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strQueryStringValue & "&MID=" & StrSelMnuId & "&SCR=" & StrSetAcrnCalled & "&MPT=" & StrScope & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strQueryStringValue & "&MID=" & StrSelMnuId & "&SCR=" & StrSetAcrnCalled & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrScope) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -74,9 +74,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strQueryStringValue & "&MID=" & StrSelMnuId & "&SCR=" & StrSetAcrnCalled & "&MPT=" & StrScope & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strQueryStringValue & "&MID=" & StrSelMnuId & "&SCR=" & StrSetAcrnCalled & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrScope) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strQueryStringValue & "&MID=" & StrSelMnuId & "&SCR=" & StrSetAcrnCalled & "&MPT=" & StrScope & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strQueryStringValue & "&MID=" & StrSelMnuId & "&SCR=" & StrSetAcrnCalled & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrScope) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -98,9 +98,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strQueryStringValue & "&MID=" & StrSelMnuId & "&SCR=" & StrSetAcrnCalled & "&MPT=" & StrScope & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strQueryStringValue & "&MID=" & StrSelMnuId & "&SCR=" & StrSetAcrnCalled & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrScope) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strQueryStringValue & "&MID=" & StrSelMnuId & "&SCR=" & StrSetAcrnCalled & "&MPT=" & StrScope & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strQueryStringValue & "&MID=" & StrSelMnuId & "&SCR=" & StrSetAcrnCalled & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrScope) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

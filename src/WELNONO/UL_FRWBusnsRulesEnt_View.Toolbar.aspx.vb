@@ -54,9 +54,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         ' Draft and Confirm pass True as the third argument here, while the other
@@ -85,9 +85,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                         ' Child pages add CHILD=YES to the query string. Apart from that, both
                         ' redirects carry the same five parameters.
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -104,9 +104,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -124,9 +124,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -144,7 +144,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                         AsgnDsfldsintoSession()
 
                         If Not IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType, False)
 
                             Exit Function
                         End If
@@ -172,9 +172,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, True)
@@ -191,9 +191,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -210,9 +210,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -230,9 +230,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         ' Unlike the other commands, Clear does not set evOprtnTag to L before
@@ -260,9 +260,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -280,9 +280,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -300,9 +300,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -319,9 +319,9 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + strMPT + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + strACR + "&MID=" + strMID + "&SCR=" + strSCID + "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)

@@ -164,10 +164,10 @@ Partial Public Class UL_SAMSequenceCreator_Add
                 ' Passing False to Redirect does not end the response, so the rest of the page
                 ' lifecycle still runs after this call.
                 Response.Redirect(StrOpenPageName & "?ACR=" & strACRM & "&MID=" & strModuleId & "&SCR=" & strPgName & _
-                                  "&MPT=" & strMainPgName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                  "&MPT=" & System.Web.HttpUtility.UrlEncode(strMainPgName) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
             Else
                 Response.Redirect(StrOpenPageName & "?ACR=" & strACRM & "&MID=" & strModuleId & "&SCR=" & strPgName & _
-                                  "&MPT=" & strMainPgName & "&SCRTYP=" & StrScrType, False)
+                                  "&MPT=" & System.Web.HttpUtility.UrlEncode(strMainPgName) & "&SCRTYP=" & StrScrType, False)
             End If
 
         Catch

@@ -44,10 +44,10 @@ Partial Public Class UL_SAMSequenceCreator_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then 'If called from Child page
-                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScreenId & "&MPT=" & strMenuPathh & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMenuPathh) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
 
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScreenId & "&MPT=" & strMenuPathh & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMenuPathh) & "&SCRTYP=" & StrScrType, False)
 
                     End If
                 Else
@@ -66,9 +66,9 @@ Partial Public Class UL_SAMSequenceCreator_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then 'If called from Child page
-                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScreenId & "&MPT=" & strMenuPathh & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMenuPathh) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScreenId & "&MPT=" & strMenuPathh & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMenuPathh) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -87,9 +87,9 @@ Partial Public Class UL_SAMSequenceCreator_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then 'If called from Child page
-                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScreenId & "&MPT=" & strMenuPathh & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMenuPathh) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScreenId & "&MPT=" & strMenuPathh & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMenuPathh) & "&SCRTYP=" & StrScrType, False)
                     End If
 
 

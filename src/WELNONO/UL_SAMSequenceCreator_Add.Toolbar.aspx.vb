@@ -54,9 +54,9 @@ Partial Public Class UL_SAMSequenceCreator_Add
                         If IsChildPage Then
                             ' With False the redirect does not end the response. Execution
                             ' continues after this call, including the code after the Select.
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' Draft and Confirm are the only handlers that pass True as the third
@@ -85,9 +85,9 @@ Partial Public Class UL_SAMSequenceCreator_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -105,9 +105,9 @@ Partial Public Class UL_SAMSequenceCreator_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -127,9 +127,9 @@ Partial Public Class UL_SAMSequenceCreator_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -149,7 +149,7 @@ Partial Public Class UL_SAMSequenceCreator_Add
                         ' In view mode, a non-child page redirects and exits here. It skips
                         ' ProcCancelAction and the storage calls after the Select.
                         If Not IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                             Exit Function
                         End If
                     End If
@@ -177,9 +177,9 @@ Partial Public Class UL_SAMSequenceCreator_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, True)
@@ -198,9 +198,9 @@ Partial Public Class UL_SAMSequenceCreator_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -219,9 +219,9 @@ Partial Public Class UL_SAMSequenceCreator_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -240,9 +240,9 @@ Partial Public Class UL_SAMSequenceCreator_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' Clear is the only handler that does not set the tag first. The page
@@ -275,9 +275,9 @@ Partial Public Class UL_SAMSequenceCreator_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -296,9 +296,9 @@ Partial Public Class UL_SAMSequenceCreator_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -317,9 +317,9 @@ Partial Public Class UL_SAMSequenceCreator_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -338,9 +338,9 @@ Partial Public Class UL_SAMSequenceCreator_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACRMode & "&MID=" & strMID & "&SCR=" & strScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)

@@ -246,9 +246,9 @@ Namespace WELNONO
                     ' The child variant differs only in the trailing CHILD=YES. Passing False to
                     ' Redirect does not end the response, so the rest of the page lifecycle still
                     ' runs after this line.
-                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & strScr & "&MPT=" & StrMpt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & strScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMpt) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                 Else
-                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & strScr & "&MPT=" & StrMpt & "&SCRTYP=" & StrScrType, False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & strScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMpt) & "&SCRTYP=" & StrScrType, False)
                 End If
 
             Catch

@@ -137,7 +137,7 @@ Partial Public Class UL_SAMSequenceCreator_View : Inherits System.Web.UI.Page
                 If strOpMnuLevel = "M" Then
                     strLinkUp = strSrc
                 Else
-                    strLinkUp = strSrc + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strLinkUp = strSrc + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(HdnPageQryStrVal.Value, 3))
                 End If
 
                 HdnPageQryStrVal.Value = strHdnVal
@@ -172,7 +172,7 @@ Partial Public Class UL_SAMSequenceCreator_View : Inherits System.Web.UI.Page
                 If strOpMnuLevel = "M" Then
                     strLinkUp = strSrc
                 Else
-                    strLinkUp = strSrc + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strLinkUp = strSrc + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(HdnPageQryStrVal.Value, 3))
                 End If
 
                 HdnPageQryStrVal.Value = strHdnVal

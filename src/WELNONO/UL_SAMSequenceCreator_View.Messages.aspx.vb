@@ -30,9 +30,9 @@ Partial Public Class UL_SAMSequenceCreator_View
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrScrId & "&SCR=" & StrKeyFields & "&MPT=" & StrMpt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrScrId & "&SCR=" & StrKeyFields & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMpt) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrScrId & "&SCR=" & StrKeyFields & "&MPT=" & StrMpt & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrScrId & "&SCR=" & StrKeyFields & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMpt) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -51,9 +51,9 @@ Partial Public Class UL_SAMSequenceCreator_View
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrScrId & "&SCR=" & StrKeyFields & "&MPT=" & StrMpt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrScrId & "&SCR=" & StrKeyFields & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMpt) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrScrId & "&SCR=" & StrKeyFields & "&MPT=" & StrMpt & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrScrId & "&SCR=" & StrKeyFields & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMpt) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -71,9 +71,9 @@ Partial Public Class UL_SAMSequenceCreator_View
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrScrId & "&SCR=" & StrKeyFields & "&MPT=" & StrMpt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrScrId & "&SCR=" & StrKeyFields & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMpt) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrScrId & "&SCR=" & StrKeyFields & "&MPT=" & StrMpt & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrScrId & "&SCR=" & StrKeyFields & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMpt) & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

@@ -74,9 +74,9 @@ Partial Class UL_SAMSequenceCreator_View
                             ' Redirect with False does not end the request, so execution carries
                             ' on and the storage calls after the Select run again after this
                             ' redirect.
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType, False)
 
                         End If
                     Else
@@ -114,9 +114,9 @@ Partial Class UL_SAMSequenceCreator_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -142,9 +142,9 @@ Partial Class UL_SAMSequenceCreator_View
                         AsgnDsfldsintoSession()
                         ' The CHILD=YES flag is the only difference between the two redirect URLs.
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -167,9 +167,9 @@ Partial Class UL_SAMSequenceCreator_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -195,7 +195,7 @@ Partial Class UL_SAMSequenceCreator_View
 
                             ' Only the non-child page redirects for Cancel. Exit Function skips
                             ' the storage calls at the end, which already ran just above.
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType, False)
 
                             Exit Function
 
@@ -229,9 +229,9 @@ Partial Class UL_SAMSequenceCreator_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, True)
@@ -256,9 +256,9 @@ Partial Class UL_SAMSequenceCreator_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -281,9 +281,9 @@ Partial Class UL_SAMSequenceCreator_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -306,9 +306,9 @@ Partial Class UL_SAMSequenceCreator_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' Clear does not update "evOprtnTag" outside view mode, so the screen
@@ -346,9 +346,9 @@ Partial Class UL_SAMSequenceCreator_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -371,9 +371,9 @@ Partial Class UL_SAMSequenceCreator_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -396,9 +396,9 @@ Partial Class UL_SAMSequenceCreator_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -419,9 +419,9 @@ Partial Class UL_SAMSequenceCreator_View
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & StrModPosting & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrACRMode & "&MID=" & StrActvMnuId & "&SCR=" & StrSrceScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModPosting) & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' Like Print, Execute outside view mode restores the tag saved before the

@@ -204,9 +204,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                     ' Redirect with False so the request is not aborted by a ThreadAbortException.
                     ' The rest of the page lifecycle still runs, so nothing after this call may
                     ' assume the response has ended.
-                    Response.Redirect(StrOpenPageName & "?ACR=" & ACR & "&MID=" & PageId & "&SCR=" & ScreenId & "&MPT=" & MPT & "&CHILD=YES", False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & ACR & "&MID=" & PageId & "&SCR=" & ScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(MPT) & "&CHILD=YES", False)
                 Else
-                    Response.Redirect(StrOpenPageName & "?ACR=" & ACR & "&MID=" & PageId & "&SCR=" & ScreenId & "&MPT=" & MPT, False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & ACR & "&MID=" & PageId & "&SCR=" & ScreenId & "&MPT=" & System.Web.HttpUtility.UrlEncode(MPT), False)
                 End If
             End If
         Catch

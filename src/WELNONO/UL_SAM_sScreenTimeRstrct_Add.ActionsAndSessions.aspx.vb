@@ -134,7 +134,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                 If strMnuType = "M" Then
                     strLink = strMenuLink
                 Else
-                    strLink = strMenuLink + "?ACR=" + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
+                    strLink = strMenuLink + "?ACR=" + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) + "&MPT=" + System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3))
                 End If
                 Me.HdnPageQryStrVal.Value = strHdnVal
                 dtrow = Nothing
@@ -169,7 +169,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                 If strMnuType = "M" Then
                     strLink = strMenuLink
                 Else
-                    strLink = strMenuLink + "?ACR=" + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
+                    strLink = strMenuLink + "?ACR=" + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) + "&MPT=" + System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3))
                 End If
                 Me.HdnPageQryStrVal.Value = strHdnVal
                 dtrow = Nothing

@@ -44,9 +44,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" & StrPrntMnuId + "&SCR=" & StrOrgnlScrId & "&MPT=" & StrModId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" & StrPrntMnuId + "&SCR=" & StrOrgnlScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" & StrPrntMnuId + "&SCR=" & StrOrgnlScrId & "&MPT=" & StrModId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" & StrPrntMnuId + "&SCR=" & StrOrgnlScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModId), False)
                         End If
                         Exit Function
                     Else
@@ -67,9 +67,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" & StrPrntMnuId + "&SCR=" & StrOrgnlScrId & "&MPT=" & StrModId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" & StrPrntMnuId + "&SCR=" & StrOrgnlScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" & StrPrntMnuId + "&SCR=" & StrOrgnlScrId & "&MPT=" & StrModId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" & StrPrntMnuId + "&SCR=" & StrOrgnlScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModId), False)
                         End If
                         Exit Function
                     Else
@@ -90,9 +90,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" & StrPrntMnuId + "&SCR=" & StrOrgnlScrId & "&MPT=" & StrModId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" & StrPrntMnuId + "&SCR=" & StrOrgnlScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" & StrPrntMnuId + "&SCR=" & StrOrgnlScrId & "&MPT=" & StrModId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" & StrPrntMnuId + "&SCR=" & StrOrgnlScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrModId), False)
                         End If
                         Exit Function
                     Else

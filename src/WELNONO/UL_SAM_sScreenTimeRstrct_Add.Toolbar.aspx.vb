@@ -69,9 +69,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         ' Child pages add CHILD=YES to the URL. Apart from that, both URLs are the
                         ' same, with parameters in the order ACR, MID, SCR, MPT.
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT), False)
                         End If
 
                     Else
@@ -105,9 +105,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -126,9 +126,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -146,9 +146,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -170,7 +170,7 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         ' exits at once. The storage calls just above have already saved the state
                         ' the add page will read.
                         If IsChildPage = False Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT), False)
                             Exit Function
                         End If
 
@@ -202,9 +202,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, True)
@@ -224,9 +224,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -248,9 +248,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         If IsChildPage = True Then
 
 
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT), False)
                         End If
 
                     Else
@@ -273,9 +273,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
 
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT), False)
                         End If
 
                     Else
@@ -310,9 +310,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -331,9 +331,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -353,9 +353,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -373,9 +373,9 @@ Partial Public Class UL_SAM_sScreenTimeRstrct_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + strMPT, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" + strACR + "&MID=" + strMID & "&SCR=" + strScr & "&MPT=" + System.Web.HttpUtility.UrlEncode(strMPT), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)

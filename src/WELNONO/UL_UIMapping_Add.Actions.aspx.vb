@@ -215,9 +215,9 @@ Partial Public Class UL_UIMapping_Add
 
             If (IsChildPage) Then
                 ' Child pages get "&CHILD=YES" added. Otherwise the query string is identical.
-                Response.Redirect(StrOpenPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & strMPTillSfx & "&CHILD=YES", False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPTillSfx) & "&CHILD=YES", False)
             Else
-                Response.Redirect(StrOpenPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & strMPTillSfx, False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPTillSfx), False)
             End If
 
 
@@ -403,9 +403,9 @@ Partial Public Class UL_UIMapping_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If (IsChildPage) Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & strMPTillSfx & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPTillSfx) & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & strMPTillSfx, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPTillSfx), False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G", False)
@@ -425,9 +425,9 @@ Partial Public Class UL_UIMapping_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If (IsChildPage) Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & strMPTillSfx & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPTillSfx) & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & strMPTillSfx, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPTillSfx), False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H", False)
@@ -447,9 +447,9 @@ Partial Public Class UL_UIMapping_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If (IsChildPage) Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & strMPTillSfx & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPTillSfx) & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & strMPTillSfx, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strSessionMPTill & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPTillSfx), False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U", False)

@@ -61,9 +61,9 @@ Partial Public Class UL_UIMapping_Add
                         If IsChildPage = True Then
                             ' A child page adds CHILD=YES so the reopened entry page keeps running
                             ' as a child. Otherwise the URL is the same as the top-level form.
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam), False)
                         End If
                     Else
                         ' Draft and Confirm are the only branches that pass True as the third
@@ -89,9 +89,9 @@ Partial Public Class UL_UIMapping_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -107,9 +107,9 @@ Partial Public Class UL_UIMapping_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -125,9 +125,9 @@ Partial Public Class UL_UIMapping_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -146,7 +146,7 @@ Partial Public Class UL_UIMapping_Add
                         ' in view mode falls through to the pop-up close below instead of
                         ' reopening the entry page.
                         If IsChildPage = False Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam), False)
                             ' Exit Function skips the storage calls at the end. They were already
                             ' made just above, before the redirect.
                             Exit Function
@@ -172,9 +172,9 @@ Partial Public Class UL_UIMapping_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, True)
@@ -190,9 +190,9 @@ Partial Public Class UL_UIMapping_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -208,9 +208,9 @@ Partial Public Class UL_UIMapping_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -226,9 +226,9 @@ Partial Public Class UL_UIMapping_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam), False)
                         End If
                     Else
                         ' Clear from a non-view mode leaves evOprtnTag unchanged, unlike every
@@ -252,9 +252,9 @@ Partial Public Class UL_UIMapping_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -270,9 +270,9 @@ Partial Public Class UL_UIMapping_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -288,9 +288,9 @@ Partial Public Class UL_UIMapping_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -306,9 +306,9 @@ Partial Public Class UL_UIMapping_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & GblMPgNam, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & GblScrNam & "&MID=" & GblMPgCde & "&SCR=" & GblScrCde & "&MPT=" & System.Web.HttpUtility.UrlEncode(GblMPgNam), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)

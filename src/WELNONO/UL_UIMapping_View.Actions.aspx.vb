@@ -144,9 +144,9 @@ Partial Class UL_UIMapping_View
             If IsChildPage = True Then
                 ' Passing False to Redirect does not abort the thread. Code after this line and
                 ' the rest of the page lifecycle still run.
-                Response.Redirect(StrOpenPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strSCR & "&MPT=" & strMPT & "&CHILD=YES", False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strSCR & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
             Else
-                Response.Redirect(StrOpenPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strSCR & "&MPT=" & strMPT, False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strSCR & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT), False)
             End If
         Catch
             Throw
@@ -322,9 +322,9 @@ Partial Class UL_UIMapping_View
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMId & "&SCR=" & strSCR & "&MPT=" & strMPT & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMId & "&SCR=" & strSCR & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMId & "&SCR=" & strSCR & "&MPT=" & strMPT, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMId & "&SCR=" & strSCR & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT), False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G", False)
@@ -342,9 +342,9 @@ Partial Class UL_UIMapping_View
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMId & "&SCR=" & strSCR & "&MPT=" & strMPT & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMId & "&SCR=" & strSCR & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMId & "&SCR=" & strSCR & "&MPT=" & strMPT, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMId & "&SCR=" & strSCR & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT), False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H", False)
@@ -362,9 +362,9 @@ Partial Class UL_UIMapping_View
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMId & "&SCR=" & strSCR & "&MPT=" & strMPT & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMId & "&SCR=" & strSCR & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT) & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMId & "&SCR=" & strSCR & "&MPT=" & strMPT, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMId & "&SCR=" & strSCR & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPT), False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U", False)

@@ -190,7 +190,7 @@ Partial Public Class UL_UIMapping_View
                 If (btnType = "M") Then
                     dbCmd = dbLinkUp
                 Else
-                    dbCmd = dbLinkUp + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    dbCmd = dbLinkUp + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(HdnPageQryStrVal.Value, 3))
                 End If
                 HdnPageQryStrVal.Value = LocalHdnPageQryStrVal
                 dsRowUp = Nothing
@@ -227,7 +227,7 @@ Partial Public Class UL_UIMapping_View
                 If (btnType = "M") Then
                     dbCmd = dbLinkTop
                 Else
-                    dbCmd = dbLinkTop + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    dbCmd = dbLinkTop + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(HdnPageQryStrVal.Value, 3))
                 End If
                 HdnPageQryStrVal.Value = LocalHdnPageQryStrVal
                 dsRowTop = Nothing

@@ -48,9 +48,9 @@ Partial Public Class UL_UIMapping_View
                             ' Redirect(url, False) does not end the request. Execution continues
                             ' to the storage writes after the Select, which then run a second
                             ' time.
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId), False)
                         End If
                     Else
                         ' Draft and Confirm pass True as the third argument here; the other
@@ -78,9 +78,9 @@ Partial Public Class UL_UIMapping_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -97,9 +97,9 @@ Partial Public Class UL_UIMapping_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -116,9 +116,9 @@ Partial Public Class UL_UIMapping_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -140,7 +140,7 @@ Partial Public Class UL_UIMapping_View
                         ' There is no CHILD=YES variant here, because child pages never redirect
                         ' on Cancel.
                         If IsChildPage = False Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId), False)
                             ' Leaving here skips the final storage writes; they already ran just
                             ' above with the new tag.
                             Exit Function
@@ -170,9 +170,9 @@ Partial Public Class UL_UIMapping_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, True)
@@ -189,9 +189,9 @@ Partial Public Class UL_UIMapping_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -208,9 +208,9 @@ Partial Public Class UL_UIMapping_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -227,9 +227,9 @@ Partial Public Class UL_UIMapping_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId), False)
                         End If
                     Else
                         ' Clear runs without changing the tag, so the page stays in its current
@@ -253,9 +253,9 @@ Partial Public Class UL_UIMapping_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -272,9 +272,9 @@ Partial Public Class UL_UIMapping_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -291,9 +291,9 @@ Partial Public Class UL_UIMapping_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -310,9 +310,9 @@ Partial Public Class UL_UIMapping_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & evPgeMPrctId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & evAcId & "&MID=" & evPgeMId & "&SCR=" & evPgeScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(evPgeMPrctId), False)
                         End If
                     Else
                         ' Execute switches the tag only while ProcExecuteAction runs.

@@ -209,7 +209,7 @@ Partial Public Class UL_UserLeaveBlock_Add
                 Else
                     strTmpLink = strLink + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + _
                                 FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + _
-                                "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                                "&MPT=" + System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(HdnPageQryStrVal.Value, 3))
                 End If
                 HdnPageQryStrVal.Value = strTmp
                 rdrData = Nothing
@@ -254,7 +254,7 @@ Partial Public Class UL_UserLeaveBlock_Add
                 Else
                     strTmpLink = strLink + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + _
                                 FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + _
-                                "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                                "&MPT=" + System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(HdnPageQryStrVal.Value, 3))
                 End If
                 HdnPageQryStrVal.Value = strTmp
                 rdrData = Nothing

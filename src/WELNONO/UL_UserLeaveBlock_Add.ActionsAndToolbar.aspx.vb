@@ -200,9 +200,9 @@ Partial Public Class UL_UserLeaveBlock_Add
             If IsChildPage Then
                 ' Redirect with False does not end the request. Execution returns here and the
                 ' page lifecycle carries on.
-                Response.Redirect(Me.StrOpenPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & strMPgTyp & "&CHILD=YES", False)
+                Response.Redirect(Me.StrOpenPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPgTyp) & "&CHILD=YES", False)
             Else
-                Response.Redirect(Me.StrOpenPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & strMPgTyp, False)
+                Response.Redirect(Me.StrOpenPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPgTyp), False)
             End If
             Exit Sub
         Catch
@@ -432,9 +432,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                     Me.AsgnDsfldsintoSession() ''--2
 
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & strMPgTyp & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPgTyp) & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & strMPgTyp, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPgTyp), False)
                     End If
                 Else
                     Me.FnChangeColValues("evOprtnTag", "G")
@@ -461,9 +461,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                     Me.AsgnDsfldsintoSession() ''--2
 
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & strMPgTyp & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPgTyp) & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & strMPgTyp, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPgTyp), False)
                     End If
                 Else
                     Me.FnChangeColValues("evOprtnTag", "H")
@@ -491,9 +491,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                     Me.AsgnDsfldsintoSession() ''--2
 
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & strMPgTyp & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPgTyp) & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & strMPgTyp, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuid & "&SCR=" & strScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMPgTyp), False)
                     End If
                 Else
                     Me.FnChangeColValues("evOprtnTag", "U")

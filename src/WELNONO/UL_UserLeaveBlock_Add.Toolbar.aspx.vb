@@ -56,9 +56,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                             ' Redirect with False does not end the request. Execution carries on
                             ' past the Select, so the storage calls at the end run a second time
                             ' after the redirect has been issued.
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                         End If
                     Else
                         ' Draft and Confirm are the only actions that pass True as the third
@@ -84,9 +84,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                         Me.AsgnEntColintoStorage()
                         Me.AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                         End If
                     Else
                         Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -102,9 +102,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                         Me.AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                         End If
                     Else
                         Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -120,9 +120,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                         Me.AsgnEntColintoStorage()
                         Me.AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                         End If
                     Else
                         Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -141,7 +141,7 @@ Partial Public Class UL_UserLeaveBlock_Add
                         Me.AsgnEntColintoStorage()
                         Me.AsgnDsfldsintoSession()
                         If Not IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                             ' Exiting here skips the storage calls at the end, because they
                             ' already ran a few lines above.
                             Exit Function
@@ -170,9 +170,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                         Me.AsgnEntColintoStorage()
                         Me.AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                         End If
                     Else
                         Me.FnChangeColValues("evOprtnTag", Action, True)
@@ -188,9 +188,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                         Me.AsgnEntColintoStorage()
                         Me.AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                         End If
                     Else
                         Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -206,9 +206,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                         Me.AsgnEntColintoStorage()
                         Me.AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                         End If
                     Else
                         Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -224,9 +224,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                         Me.AsgnEntColintoStorage()
                         Me.AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                         End If
                     Else
                         ' Clear does not change the operation tag outside view mode, so the page
@@ -250,9 +250,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                         Me.AsgnEntColintoStorage()
                         Me.AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                         End If
                     Else
                         Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -268,9 +268,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                         Me.AsgnEntColintoStorage()
                         Me.AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                         End If
                     Else
                         Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -286,9 +286,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                         Me.AsgnEntColintoStorage()
                         Me.AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                         End If
                     Else
                         Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -304,9 +304,9 @@ Partial Public Class UL_UserLeaveBlock_Add
                         Me.AsgnEntColintoStorage()
                         Me.AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                         End If
                     Else
                         ' The tag is set to "E" only while ProcExecuteAction runs.

@@ -156,9 +156,9 @@ Namespace WELNONO
                 If IsChildPage Then
                     ' Redirect with False lets the request finish normally instead of aborting the
                     ' thread, so the Catch below is not entered by the redirect.
-                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & StrMenuId & "&SCR=" & StrMnuPath & "&MPT=" & StrMPTag & "&CHILD=YES", False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & StrMenuId & "&SCR=" & StrMnuPath & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMPTag) & "&CHILD=YES", False)
                 Else
-                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & StrMenuId & "&SCR=" & StrMnuPath & "&MPT=" & StrMPTag, False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & StrMenuId & "&SCR=" & StrMnuPath & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMPTag), False)
                 End If
             Catch
                 Throw
@@ -329,9 +329,9 @@ Namespace WELNONO
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrMnuPath & "&MPT=" & StrMPTag & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrMnuPath & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMPTag) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrMnuPath & "&MPT=" & StrMPTag, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrMnuPath & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMPTag), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", "G")
@@ -351,9 +351,9 @@ Namespace WELNONO
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrMnuPath & "&MPT=" & StrMPTag & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrMnuPath & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMPTag) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrMnuPath & "&MPT=" & StrMPTag, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrMnuPath & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMPTag), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", "H")
@@ -372,9 +372,9 @@ Namespace WELNONO
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrMnuPath & "&MPT=" & StrMPTag & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrMnuPath & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMPTag) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrMnuPath & "&MPT=" & StrMPTag, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrMnuPath & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMPTag), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", "U")

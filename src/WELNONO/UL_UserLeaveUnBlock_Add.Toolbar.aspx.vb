@@ -28,9 +28,9 @@ Namespace WELNONO
                             Me.AsgnEntColintoStorage()
                             AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                             End If
                         Else
                             Me.FnChangeColValues("evOprtnTag", Action, True)
@@ -52,9 +52,9 @@ Namespace WELNONO
                             Me.AsgnEntColintoStorage()
                             Me.AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                             End If
                         Else
                             Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -70,9 +70,9 @@ Namespace WELNONO
                             Me.AsgnEntColintoStorage()
                             AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                             End If
                         Else
                             Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -88,9 +88,9 @@ Namespace WELNONO
                             Me.AsgnEntColintoStorage()
                             Me.AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                             End If
                         Else
                             Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -106,7 +106,7 @@ Namespace WELNONO
                             Me.AsgnEntColintoStorage()
                             Me.AsgnDsfldsintoSession()
                             If Not IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                                 Exit Function
                             End If
                         End If
@@ -129,9 +129,9 @@ Namespace WELNONO
                             Me.AsgnEntColintoStorage()
                             Me.AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                             End If
                         Else
                             Me.FnChangeColValues("evOprtnTag", Action, True)
@@ -147,9 +147,9 @@ Namespace WELNONO
                             Me.AsgnEntColintoStorage()
                             Me.AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                             End If
                         Else
                             Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -165,9 +165,9 @@ Namespace WELNONO
                             Me.AsgnEntColintoStorage()
                             Me.AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                             End If
                         Else
                             Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -183,9 +183,9 @@ Namespace WELNONO
                             Me.AsgnEntColintoStorage()
                             Me.AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                             End If
                         Else
                             Me.ProcClearAction()
@@ -205,9 +205,9 @@ Namespace WELNONO
                             Me.AsgnEntColintoStorage()
                             Me.AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                             End If
                         Else
                             Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -223,9 +223,9 @@ Namespace WELNONO
                             Me.AsgnEntColintoStorage()
                             Me.AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                             End If
                         Else
                             Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -241,9 +241,9 @@ Namespace WELNONO
                             Me.AsgnEntColintoStorage()
                             Me.AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                             End If
                         Else
                             Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -259,9 +259,9 @@ Namespace WELNONO
                             Me.AsgnEntColintoStorage()
                             Me.AsgnDsfldsintoSession()
                             If IsChildPage Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName) & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & StrComparePageName, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrPageHdnVal & "&MID=" & StrPageModuleId & "&SCR=" & StrScrId & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrComparePageName), False)
                             End If
                         Else
                             Me.FnChangeColValues("evOprtnTag", Action, False)

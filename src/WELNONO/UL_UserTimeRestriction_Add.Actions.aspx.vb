@@ -197,9 +197,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                 ' after the redirect is set. Query fields 4, 1, 2 and 3 become ACR, MID, SCR and
                 ' MPT, and CHILD=YES is added only for a child page.
                 If IsChildPage = True Then
-                    Response.Redirect(StrOpenPageName & "?ACR=" & StrACR & "&MID=" & StrMId & "&SCR=" & StrScr & "&MPT=" & StrMpt & "&CHILD=YES", False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & StrACR & "&MID=" & StrMId & "&SCR=" & StrScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMpt) & "&CHILD=YES", False)
                 Else
-                    Response.Redirect(StrOpenPageName & "?ACR=" & StrACR & "&MID=" & StrMId & "&SCR=" & StrScr & "&MPT=" & StrMpt, False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & StrACR & "&MID=" & StrMId & "&SCR=" & StrScr & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrMpt), False)
                 End If
             End If
 

@@ -123,7 +123,7 @@ Namespace WELNONO
                         + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" _
                         + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" _
                         + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" _
-                        + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                        + System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(HdnPageQryStrVal.Value, 3))
                     End If
                     HdnPageQryStrVal.Value = strUpMenu
                     dr = Nothing
@@ -165,7 +165,7 @@ Namespace WELNONO
                         + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" _
                         + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" _
                         + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" _
-                        + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                        + System.Web.HttpUtility.UrlEncode(FnRetPageHdnVal(HdnPageQryStrVal.Value, 3))
                     End If
 
                     HdnPageQryStrVal.Value = strUpMenu

@@ -38,9 +38,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                     If IsChildPage Then
                         ' Redirect with False does not end the response. The rest of the page
                         ' lifecycle still runs after this call.
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrlvScrCalled & "&MID=" & StrlvMnuUrl & "&SCR=" & StrlvScrAcr & "&MPT=" & StrlvMPth & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrlvScrCalled & "&MID=" & StrlvMnuUrl & "&SCR=" & StrlvScrAcr & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrlvMPth) & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrlvScrCalled & "&MID=" & StrlvMnuUrl & "&SCR=" & StrlvScrAcr & "&MPT=" & StrlvMPth, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrlvScrCalled & "&MID=" & StrlvMnuUrl & "&SCR=" & StrlvScrAcr & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrlvMPth), False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -58,9 +58,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                     Call AsgnEntColintoStorage()
                     Call AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrlvScrCalled & "&MID=" & StrlvMnuUrl & "&SCR=" & StrlvScrAcr & "&MPT=" & StrlvMPth & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrlvScrCalled & "&MID=" & StrlvMnuUrl & "&SCR=" & StrlvScrAcr & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrlvMPth) & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrlvScrCalled & "&MID=" & StrlvMnuUrl & "&SCR=" & StrlvScrAcr & "&MPT=" & StrlvMPth, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrlvScrCalled & "&MID=" & StrlvMnuUrl & "&SCR=" & StrlvScrAcr & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrlvMPth), False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -78,9 +78,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                     Call AsgnEntColintoStorage()
                     Call AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrlvScrCalled & "&MID=" & StrlvMnuUrl & "&SCR=" & StrlvScrAcr & "&MPT=" & StrlvMPth & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrlvScrCalled & "&MID=" & StrlvMnuUrl & "&SCR=" & StrlvScrAcr & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrlvMPth) & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrlvScrCalled & "&MID=" & StrlvMnuUrl & "&SCR=" & StrlvScrAcr & "&MPT=" & StrlvMPth, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrlvScrCalled & "&MID=" & StrlvMnuUrl & "&SCR=" & StrlvScrAcr & "&MPT=" & System.Web.HttpUtility.UrlEncode(StrlvMPth), False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

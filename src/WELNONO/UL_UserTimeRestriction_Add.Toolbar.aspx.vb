@@ -86,9 +86,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, True)
@@ -124,9 +124,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -150,9 +150,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath), False)
                         End If
 
                     Else
@@ -176,9 +176,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -204,7 +204,7 @@ Partial Public Class UL_UserTimeRestriction_Add
                         ' page. Only a non-child page is redirected, and Exit Function stops the
                         ' final storage from running again after the redirect.
                         If IsChildPage = False Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath), False)
                             Exit Function
 
                         End If
@@ -241,9 +241,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, True)
@@ -266,9 +266,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath), False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -290,9 +290,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath), False)
                         End If
 
                     Else
@@ -316,9 +316,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath), False)
                         End If
 
                     Else
@@ -360,9 +360,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath), False)
                         End If
 
 
@@ -386,9 +386,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath), False)
                         End If
 
 
@@ -413,9 +413,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath), False)
                         End If
 
                     Else
@@ -438,9 +438,9 @@ Partial Public Class UL_UserTimeRestriction_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath) & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & strMpath, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strActRecNo & "&MID=" & strMenuId & "&SCR=" & strScrnId & "&MPT=" & System.Web.HttpUtility.UrlEncode(strMpath), False)
                         End If
 
                     Else
