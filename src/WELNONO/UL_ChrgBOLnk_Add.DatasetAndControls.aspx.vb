@@ -114,22 +114,22 @@ Partial Public Class UL_ChrgBOLnk_Add
             End If
             With dsFlds.Tables("SAM_tChrgBOLnk").Rows(0)
                 .Item("DPrdID") = DTXTPrdID.Text.ToString()
-                .Item("PrdID") = (CType(TXTPrdID, TextBox)).Text.ToString()
+                .Item("PrdID") = TXTPrdID.Text.ToString()
                 .Item("DPrdChrgID") = DTXTPrdChrgID.Text.ToString()
-                .Item("PrdChrgID") = (CType(TXTPrdChrgID, TextBox)).Text.ToString()
+                .Item("PrdChrgID") = TXTPrdChrgID.Text.ToString()
                 .Item("UIMapID") = HDNUIMapID.Value.ToString()
                 .Item("DChrgBOID") = DTXTChrgBOID.Text.ToString()
-                .Item("ChrgBOID") = (CType(TXTChrgBOID, TextBox)).Text.ToString()
-                .Item("AcctID") = (CType(TXTAcctID, TextBox)).Text.ToString()
+                .Item("ChrgBOID") = TXTChrgBOID.Text.ToString()
+                .Item("AcctID") = TXTAcctID.Text.ToString()
                 ' Check boxes are stored through FnRtnBlnValue rather than Checked, so the columns
                 ' stay strings like all the others in this table.
                 .Item("AllowSingleTime") = FnRtnBlnValue(CHKAllowSingleTime)
                 .Item("IsAdjChrg") = FnRtnBlnValue(CHKIsAdjChrg)
-                .Item("AppAcctSPName") = (CType(TXTAppAcctSPName, TextBox)).Text.ToString()
-                .Item("YrsCalcSPName") = (CType(TXTYrsCalcSPName, TextBox)).Text.ToString()
-                .Item("MnsCalcSPName") = (CType(TXTMnsCalcSPName, TextBox)).Text.ToString()
-                .Item("AmtCalcSPName") = (CType(TXTAmtCalcSPName, TextBox)).Text.ToString()
-                .Item("DaysCalcSPName") = (CType(TXTDaysCalcSPName, TextBox)).Text.ToString()
+                .Item("AppAcctSPName") = TXTAppAcctSPName.Text.ToString()
+                .Item("YrsCalcSPName") = TXTYrsCalcSPName.Text.ToString()
+                .Item("MnsCalcSPName") = TXTMnsCalcSPName.Text.ToString()
+                .Item("AmtCalcSPName") = TXTAmtCalcSPName.Text.ToString()
+                .Item("DaysCalcSPName") = TXTDaysCalcSPName.Text.ToString()
             End With
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
                 Dim drCntrl As DataRow = dsFlds.Tables("TBLCONTROL").NewRow()
@@ -150,7 +150,7 @@ Partial Public Class UL_ChrgBOLnk_Add
             End If
             With dsFlds.Tables("SAM_tChargeEntity").Rows(0)
                 .Item("DChargeId") = DTXTChargeId.Text.ToString()
-                .Item("ChargeId") = (CType(TXTChargeId, TextBox)).Text.ToString()
+                .Item("ChargeId") = TXTChargeId.Text.ToString()
             End With
             If dsFlds.Tables("SAM_tBusnsOprtnUIMapng").Rows.Count <= 0 Then
                 Dim drUIMpng As DataRow = dsFlds.Tables("SAM_tBusnsOprtnUIMapng").NewRow()
@@ -199,20 +199,20 @@ Partial Public Class UL_ChrgBOLnk_Add
             End If
             With dsFlds.Tables("SAM_tChrgBOLnk").Rows(0)
                 DTXTPrdID.Text = CType(FnChkDBNull(.Item("DPrdID"), "String"), String)
-                CType(TXTPrdID, TextBox).Text = CType(FnChkDBNull(.Item("PrdID"), "String"), String)
+                TXTPrdID.Text = CType(FnChkDBNull(.Item("PrdID"), "String"), String)
                 DTXTPrdChrgID.Text = CType(FnChkDBNull(.Item("DPrdChrgID"), "String"), String)
-                CType(TXTPrdChrgID, TextBox).Text = CType(FnChkDBNull(.Item("PrdChrgID"), "String"), String)
+                TXTPrdChrgID.Text = CType(FnChkDBNull(.Item("PrdChrgID"), "String"), String)
                 HDNUIMapID.Value = CType(FnChkDBNull(.Item("UIMapID"), "String"), String)
                 DTXTChrgBOID.Text = CType(FnChkDBNull(.Item("DChrgBOID"), "String"), String)
-                CType(TXTChrgBOID, TextBox).Text = CType(FnChkDBNull(.Item("ChrgBOID"), "String"), String)
-                CType(TXTAcctID, TextBox).Text = CType(FnChkDBNull(.Item("AcctID"), "String"), String)
+                TXTChrgBOID.Text = CType(FnChkDBNull(.Item("ChrgBOID"), "String"), String)
+                TXTAcctID.Text = CType(FnChkDBNull(.Item("AcctID"), "String"), String)
                 FnSetBlnValue(CHKAllowSingleTime, CType(FnChkDBNull(.Item("AllowSingleTime"), "String"), String))
                 FnSetBlnValue(CHKIsAdjChrg, CType(FnChkDBNull(.Item("IsAdjChrg"), "String"), String))
-                CType(TXTAppAcctSPName, TextBox).Text = CType(FnChkDBNull(.Item("AppAcctSPName"), "String"), String)
-                CType(TXTYrsCalcSPName, TextBox).Text = CType(FnChkDBNull(.Item("YrsCalcSPName"), "String"), String)
-                CType(TXTMnsCalcSPName, TextBox).Text = CType(FnChkDBNull(.Item("MnsCalcSPName"), "String"), String)
-                CType(TXTAmtCalcSPName, TextBox).Text = CType(FnChkDBNull(.Item("AmtCalcSPName"), "String"), String)
-                CType(TXTDaysCalcSPName, TextBox).Text = CType(FnChkDBNull(.Item("DaysCalcSPName"), "String"), String)
+                TXTAppAcctSPName.Text = CType(FnChkDBNull(.Item("AppAcctSPName"), "String"), String)
+                TXTYrsCalcSPName.Text = CType(FnChkDBNull(.Item("YrsCalcSPName"), "String"), String)
+                TXTMnsCalcSPName.Text = CType(FnChkDBNull(.Item("MnsCalcSPName"), "String"), String)
+                TXTAmtCalcSPName.Text = CType(FnChkDBNull(.Item("AmtCalcSPName"), "String"), String)
+                TXTDaysCalcSPName.Text = CType(FnChkDBNull(.Item("DaysCalcSPName"), "String"), String)
             End With
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
                 Dim drCntrl As DataRow = dsFlds.Tables("TBLCONTROL").NewRow()
@@ -233,7 +233,7 @@ Partial Public Class UL_ChrgBOLnk_Add
             End If
             With dsFlds.Tables("SAM_tChargeEntity").Rows(0)
                 DTXTChargeId.Text = CType(FnChkDBNull(.Item("DChargeId"), "String"), String)
-                CType(TXTChargeId, TextBox).Text = CType(FnChkDBNull(.Item("ChargeId"), "String"), String)
+                TXTChargeId.Text = CType(FnChkDBNull(.Item("ChargeId"), "String"), String)
             End With
             If dsFlds.Tables("SAM_tBusnsOprtnUIMapng").Rows.Count <= 0 Then
                 Dim drUIMpng As DataRow = dsFlds.Tables("SAM_tBusnsOprtnUIMapng").NewRow()
@@ -280,21 +280,21 @@ Partial Public Class UL_ChrgBOLnk_Add
             ' next FnAssignToDataset copies them.
             GRDChrgDetls.ClearGrid()
             DTXTChargeId.Text = ""
-            CType(TXTChargeId, TextBox).Text = ""
+            TXTChargeId.Text = ""
             HDNUIMapID.Value = ""
             DTXTChrgBOID.Text = ""
-            CType(TXTChrgBOID, TextBox).Text = ""
-            CType(TXTAcctID, TextBox).Text = ""
+            TXTChrgBOID.Text = ""
+            TXTAcctID.Text = ""
             ' The string "False" matches the form the check-box columns use in the data set.
             FnSetBlnValue(CHKAllowSingleTime, "False")
             FnSetBlnValue(CHKIsAdjChrg, "False")
-            CType(TXTAppAcctSPName, TextBox).Text = ""
-            CType(TXTYrsCalcSPName, TextBox).Text = ""
-            CType(TXTMnsCalcSPName, TextBox).Text = ""
-            CType(TXTAmtCalcSPName, TextBox).Text = ""
+            TXTAppAcctSPName.Text = ""
+            TXTYrsCalcSPName.Text = ""
+            TXTMnsCalcSPName.Text = ""
+            TXTAmtCalcSPName.Text = ""
             HDNOprBrID.Value = ""
             HDNSetlmntId.Value = ""
-            CType(TXTDaysCalcSPName, TextBox).Text = ""
+            TXTDaysCalcSPName.Text = ""
             HDN_HDU_PK_ID.Value = ""
             HDN_URL.Value = ""
             HdnDynTlBrChange.Value = ""
@@ -314,9 +314,9 @@ Partial Public Class UL_ChrgBOLnk_Add
     Function FnClearKeyCtls()
         Try
             DTXTPrdID.Text = ""
-            CType(TXTPrdID, TextBox).Text = ""
+            TXTPrdID.Text = ""
             DTXTPrdChrgID.Text = ""
-            CType(TXTPrdChrgID, TextBox).Text = ""
+            TXTPrdChrgID.Text = ""
         Catch
             Throw
         End Try
@@ -329,11 +329,11 @@ Partial Public Class UL_ChrgBOLnk_Add
     Function FnFocusToFirstCtl()
         Try
             If IsChildPage Then
-                If (CType(TXTChargeId, TextBox)).Enabled Then
+                If TXTChargeId.Enabled Then
                     SetFocus("TXTChargeId")
                 End If
             Else
-                If (CType(TXTChargeId, TextBox)).Enabled Then
+                If TXTChargeId.Enabled Then
                     SetFocus("TXTChargeId")
                 End If
             End If
@@ -359,16 +359,16 @@ Partial Public Class UL_ChrgBOLnk_Add
             ' HtmlInputButton has Disabled rather than Enabled, so the flag is inverted here and
             ' on the find buttons below.
             btnAddToGRDChrgDetls.Disabled = Not Enabled
-            CType(TXTChargeId, TextBox).Enabled = Enabled
-            CType(TXTChrgBOID, TextBox).Enabled = Enabled
-            CType(TXTAcctID, TextBox).Enabled = Enabled
+            TXTChargeId.Enabled = Enabled
+            TXTChrgBOID.Enabled = Enabled
+            TXTAcctID.Enabled = Enabled
             CHKAllowSingleTime.Enabled = Enabled
             CHKIsAdjChrg.Enabled = Enabled
-            CType(TXTAppAcctSPName, TextBox).Enabled = Enabled
-            CType(TXTYrsCalcSPName, TextBox).Enabled = Enabled
-            CType(TXTMnsCalcSPName, TextBox).Enabled = Enabled
-            CType(TXTAmtCalcSPName, TextBox).Enabled = Enabled
-            CType(TXTDaysCalcSPName, TextBox).Enabled = Enabled
+            TXTAppAcctSPName.Enabled = Enabled
+            TXTYrsCalcSPName.Enabled = Enabled
+            TXTMnsCalcSPName.Enabled = Enabled
+            TXTAmtCalcSPName.Enabled = Enabled
+            TXTDaysCalcSPName.Enabled = Enabled
         Catch
             Throw
         End Try
@@ -397,8 +397,8 @@ Partial Public Class UL_ChrgBOLnk_Add
 
     Function FnEnableKeyCtls(ByVal Enabled As Boolean)
         Try
-            CType(TXTPrdID, TextBox).Enabled = Enabled
-            CType(TXTPrdChrgID, TextBox).Enabled = Enabled
+            TXTPrdID.Enabled = Enabled
+            TXTPrdChrgID.Enabled = Enabled
         Catch
             Throw
         End Try

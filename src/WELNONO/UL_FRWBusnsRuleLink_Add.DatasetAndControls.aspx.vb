@@ -110,13 +110,13 @@ Namespace WELNONO
                     ' and this line throws before anything is sent.
                     .Item("CallerType") = CBOCallerType.SelectedItem.Value.ToString()
                     .Item("DCallerTypeId") = DTXTCallerTypeId.Text.ToString()
-                    .Item("CallerTypeId") = CType(TXTCallerTypeId, TextBox).Text.ToString()
+                    .Item("CallerTypeId") = TXTCallerTypeId.Text.ToString()
                     .Item("DBruleId") = DTXTBruleId.Text.ToString()
-                    .Item("BruleId") = CType(TXTBruleId, TextBox).Text.ToString()
+                    .Item("BruleId") = TXTBruleId.Text.ToString()
                     .Item("DSuccessAction") = DTXTSuccessAction.Text.ToString()
-                    .Item("SuccessAction") = CType(TXTSuccessAction, TextBox).Text.ToString()
+                    .Item("SuccessAction") = TXTSuccessAction.Text.ToString()
                     .Item("DFailureAction") = DTXTFailureAction.Text.ToString()
-                    .Item("FailureAction") = CType(TXTFailureAction, TextBox).Text.ToString()
+                    .Item("FailureAction") = TXTFailureAction.Text.ToString()
                     ' ChkOrder is a Double column. It is filled from NumericValue here, but
                     ' FnRetriveFromDs writes it back into the same control as TextBox text.
                     .Item("ChkOrder") = TTNChkOrder.NumericValue
@@ -191,14 +191,14 @@ Namespace WELNONO
                     ' so that only one item ends up selected.
                     CBOCallerType.Items.FindByValue(FnChkDBNull(.Item("CallerType"), "String")).Selected = True
                     DTXTCallerTypeId.Text = FnChkDBNull(.Item("DCallerTypeId"), "String")
-                    CType(TXTCallerTypeId, TextBox).Text = FnChkDBNull(.Item("CallerTypeId"), "String")
+                    TXTCallerTypeId.Text = FnChkDBNull(.Item("CallerTypeId"), "String")
                     DTXTBruleId.Text = FnChkDBNull(.Item("DBruleId"), "String")
-                    CType(TXTBruleId, TextBox).Text = FnChkDBNull(.Item("BruleId"), "String")
+                    TXTBruleId.Text = FnChkDBNull(.Item("BruleId"), "String")
                     DTXTSuccessAction.Text = FnChkDBNull(.Item("DSuccessAction"), "String")
-                    CType(TXTSuccessAction, TextBox).Text = FnChkDBNull(.Item("SuccessAction"), "String")
+                    TXTSuccessAction.Text = FnChkDBNull(.Item("SuccessAction"), "String")
                     DTXTFailureAction.Text = FnChkDBNull(.Item("DFailureAction"), "String")
-                    CType(TXTFailureAction, TextBox).Text = FnChkDBNull(.Item("FailureAction"), "String")
-                    CType(TTNChkOrder, TextBox).Text = FnChkDBNull(.Item("ChkOrder"), "Double")
+                    TXTFailureAction.Text = FnChkDBNull(.Item("FailureAction"), "String")
+                    TTNChkOrder.Text = FnChkDBNull(.Item("ChkOrder"), "Double")
                     CBOOperation.ClearSelection()
                     ' The same rule applies as for CallerType: the stored Operation, including ""
                     ' after FnClearDataset, must match an item value in CBOOperation.
@@ -262,12 +262,12 @@ Namespace WELNONO
             Try
                 GRDGRDBRDetails.ClearGrid()
                 DTXTBruleId.Text = ""
-                CType(TXTBruleId, TextBox).Text = ""
+                TXTBruleId.Text = ""
                 DTXTSuccessAction.Text = ""
-                CType(TXTSuccessAction, TextBox).Text = ""
+                TXTSuccessAction.Text = ""
                 DTXTFailureAction.Text = ""
-                CType(TXTFailureAction, TextBox).Text = ""
-                CType(TTNChkOrder, TextBox).Text = ""
+                TXTFailureAction.Text = ""
+                TTNChkOrder.Text = ""
                 CBOOperation.ClearSelection()
                 HDN_HDU_PK_ID.Value = ""
                 HDN_URL.Value = ""
@@ -295,7 +295,7 @@ Namespace WELNONO
                 DCBOCallerType.Text = ""
                 CBOCallerType.ClearSelection()
                 DTXTCallerTypeId.Text = ""
-                CType(TXTCallerTypeId, TextBox).Text = ""
+                TXTCallerTypeId.Text = ""
             Catch ex As Exception
                 Throw ex
             End Try
@@ -307,9 +307,9 @@ Namespace WELNONO
             Try
                 If IsChildPage Then
                     ' SetFocus is only called when the field is enabled.
-                    If CType(TXTBruleId, WebControl).Enabled Then SetFocus("TXTBruleId")
+                    If TXTBruleId.Enabled Then SetFocus("TXTBruleId")
                 Else
-                    If CType(TXTBruleId, WebControl).Enabled Then SetFocus("TXTBruleId")
+                    If TXTBruleId.Enabled Then SetFocus("TXTBruleId")
                 End If
             Catch ex As Exception
                 Throw ex
@@ -330,10 +330,10 @@ Namespace WELNONO
             Try
                 GRDGRDBRDetails.Enabled = Enabled
                 btnAddToGRDGRDBRDetails.Disabled = Not Enabled
-                CType(TXTBruleId, WebControl).Enabled = Enabled
-                CType(TXTSuccessAction, WebControl).Enabled = Enabled
-                CType(TXTFailureAction, WebControl).Enabled = Enabled
-                CType(TTNChkOrder, WebControl).Enabled = Enabled
+                TXTBruleId.Enabled = Enabled
+                TXTSuccessAction.Enabled = Enabled
+                TXTFailureAction.Enabled = Enabled
+                TTNChkOrder.Enabled = Enabled
                 CBOOperation.Enabled = Enabled
 
             Catch ex As Exception
@@ -372,7 +372,7 @@ Namespace WELNONO
         Function FnEnableKeyCtls(ByVal Enabled As Boolean)
             Try
                 CBOCallerType.Enabled = Enabled
-                CType(TXTCallerTypeId, WebControl).Enabled = Enabled
+                TXTCallerTypeId.Enabled = Enabled
             Catch ex As Exception
                 Throw ex
             End Try

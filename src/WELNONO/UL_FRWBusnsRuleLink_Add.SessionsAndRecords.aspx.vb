@@ -436,7 +436,7 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
                     ' The value must exist in CBOCallerType, so the list has to be filled before
                     ' this runs.
                     Case 3 : CBOCallerType.ClearSelection() : CBOCallerType.Items.FindByValue(StrCtrlTag(3).ToString).Selected = True
-                    Case 4 : CType(TXTCallerTypeId, TextBox).Text = StrCtrlTag(4).ToString
+                    Case 4 : TXTCallerTypeId.Text = StrCtrlTag(4).ToString
                     Case Else
                 End Select
             Next

@@ -377,7 +377,7 @@ Partial Public Class UL_FRWBusnsRulesEnt_View
 
             For i = 3 To intUp
                 Select Case i
-                    Case 3 : CType(TXTBRuleId, TextBox).Text = Split(3).ToString
+                    Case 3 : TXTBRuleId.Text = Split(3).ToString
                 End Select
             Next
             If Split.Length > 2 Then

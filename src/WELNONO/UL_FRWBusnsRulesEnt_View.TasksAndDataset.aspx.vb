@@ -137,11 +137,11 @@ Partial Public Class UL_FRWBusnsRulesEnt_View : Inherits System.Web.UI.Page
         Try
             If IsChildPage Then
                 ' Focus is only set on an enabled control.
-                If CType(TXTBRuleId, WebControl).Enabled = True Then
+                If TXTBRuleId.Enabled = True Then
                     SetFocus("TXTBRuleId")
                 End If
             Else
-                If CType(TXTBRuleId, WebControl).Enabled = True Then
+                If TXTBRuleId.Enabled = True Then
                     SetFocus("TXTBRuleId")
                 End If
             End If

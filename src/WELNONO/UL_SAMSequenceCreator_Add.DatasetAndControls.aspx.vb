@@ -25,16 +25,16 @@ Partial Public Class UL_SAMSequenceCreator_Add
             End If
             DR_SAMtSeqInitial = dsFlds.Tables("SAM_tSeqInitial").Rows(0)
             DR_SAMtSeqInitial("DPurpose") = DTXTPurpose.Text.ToString
-            DR_SAMtSeqInitial("Purpose") = CType(TXTPurpose, TextBox).Text.ToString
-            DR_SAMtSeqInitial("Location") = CType(TXTLocation, TextBox).Text.ToString
+            DR_SAMtSeqInitial("Purpose") = TXTPurpose.Text.ToString
+            DR_SAMtSeqInitial("Location") = TXTLocation.Text.ToString
             DR_SAMtSeqInitial("InitialVal") = TTNInitialVal.NumericValue
             DR_SAMtSeqInitial("CurrentVal") = TTNCurrentVal.NumericValue
-            DR_SAMtSeqInitial("Prefix") = CType(TXTPrefix, TextBox).Text.ToString
-            DR_SAMtSeqInitial("Sufix") = CType(TXTSufix, TextBox).Text.ToString
+            DR_SAMtSeqInitial("Prefix") = TXTPrefix.Text.ToString
+            DR_SAMtSeqInitial("Sufix") = TXTSufix.Text.ToString
             DR_SAMtSeqInitial("IncBy") = TTNIncBy.NumericValue
             DR_SAMtSeqInitial("Maximum") = TTNMaximum.NumericValue
-            DR_SAMtSeqInitial("PresentYear") = CType(TXTPresentYear, TextBox).Text.ToString
-            DR_SAMtSeqInitial("PresentMonth") = CType(TXTPresentMonth, TextBox).Text.ToString
+            DR_SAMtSeqInitial("PresentYear") = TXTPresentYear.Text.ToString
+            DR_SAMtSeqInitial("PresentMonth") = TXTPresentMonth.Text.ToString
             DR_SAMtSeqInitial("FormatDigit") = TTNFormatDigit.NumericValue
             ' This drops only the local reference; the row stays in the table.
             DR_SAMtSeqInitial = Nothing
@@ -98,17 +98,17 @@ Partial Public Class UL_SAMSequenceCreator_Add
             ' FnChkDBNull is given the column type name, so a DBNull cell is turned into a value
             ' of that type before CStr or CInt is applied.
             DTXTPurpose.Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("DPurpose"), "String"))
-            CType(TXTPurpose, TextBox).Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("Purpose"), "String"))
-            CType(TXTLocation, TextBox).Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("Location"), "String"))
-            CType(TTNInitialVal, TextBox).Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("InitialVal"), "Double"))
-            CType(TTNCurrentVal, TextBox).Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("CurrentVal"), "Double"))
-            CType(TXTPrefix, TextBox).Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("Prefix"), "String"))
-            CType(TXTSufix, TextBox).Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("Sufix"), "String"))
-            CType(TTNIncBy, TextBox).Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("IncBy"), "Double"))
-            CType(TTNMaximum, TextBox).Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("Maximum"), "Double"))
-            CType(TXTPresentYear, TextBox).Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("PresentYear"), "String"))
-            CType(TXTPresentMonth, TextBox).Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("PresentMonth"), "String"))
-            CType(TTNFormatDigit, TextBox).Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("FormatDigit"), "Double"))
+            TXTPurpose.Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("Purpose"), "String"))
+            TXTLocation.Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("Location"), "String"))
+            TTNInitialVal.Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("InitialVal"), "Double"))
+            TTNCurrentVal.Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("CurrentVal"), "Double"))
+            TXTPrefix.Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("Prefix"), "String"))
+            TXTSufix.Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("Sufix"), "String"))
+            TTNIncBy.Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("IncBy"), "Double"))
+            TTNMaximum.Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("Maximum"), "Double"))
+            TXTPresentYear.Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("PresentYear"), "String"))
+            TXTPresentMonth.Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("PresentMonth"), "String"))
+            TTNFormatDigit.Text = CStr(FnChkDBNull(DR_SAMtSeqInitial("FormatDigit"), "Double"))
             DR_SAMtSeqInitial = Nothing
 
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
@@ -158,16 +158,16 @@ Partial Public Class UL_SAMSequenceCreator_Add
     Public Function FnClearCtls()
         Try
             GRDGRDItems.ClearGrid()
-            CType(TXTLocation, TextBox).Text = ""
-            CType(TTNInitialVal, TextBox).Text = ""
-            CType(TTNCurrentVal, TextBox).Text = ""
-            CType(TXTPrefix, TextBox).Text = ""
-            CType(TXTSufix, TextBox).Text = ""
-            CType(TTNIncBy, TextBox).Text = ""
-            CType(TTNMaximum, TextBox).Text = ""
-            CType(TXTPresentYear, TextBox).Text = ""
-            CType(TXTPresentMonth, TextBox).Text = ""
-            CType(TTNFormatDigit, TextBox).Text = ""
+            TXTLocation.Text = ""
+            TTNInitialVal.Text = ""
+            TTNCurrentVal.Text = ""
+            TXTPrefix.Text = ""
+            TXTSufix.Text = ""
+            TTNIncBy.Text = ""
+            TTNMaximum.Text = ""
+            TXTPresentYear.Text = ""
+            TXTPresentMonth.Text = ""
+            TTNFormatDigit.Text = ""
             HDN_HDU_PK_ID.Value = ""
             HDN_URL.Value = ""
             HdnDynTlBrChange.Value = ""
@@ -185,7 +185,7 @@ Partial Public Class UL_SAMSequenceCreator_Add
     Public Function FnClearKeyCtls()
         Try
             DTXTPurpose.Text = ""
-            CType(TXTPurpose, TextBox).Text = ""
+            TXTPurpose.Text = ""
         Catch
             Throw
         End Try
@@ -196,11 +196,11 @@ Partial Public Class UL_SAMSequenceCreator_Add
     Public Function FnFocusToFirstCtl()
         Try
             If IsChildPage = True Then
-                If CType(TXTLocation, WebControl).Enabled = True Then
+                If TXTLocation.Enabled = True Then
                     SetFocus("TXTLocation")
                 End If
             Else
-                If CType(TXTLocation, WebControl).Enabled = True Then
+                If TXTLocation.Enabled = True Then
                     SetFocus("TXTLocation")
                 End If
             End If
@@ -219,16 +219,16 @@ Partial Public Class UL_SAMSequenceCreator_Add
             GRDGRDItems.Enabled = Enabled
             ' HtmlInputButton has Disabled rather than Enabled, so the value is negated.
             btnAddToGRDGRDItems.Disabled = Not Enabled
-            CType(TXTLocation, WebControl).Enabled = Enabled
-            CType(TTNInitialVal, WebControl).Enabled = Enabled
-            CType(TTNCurrentVal, WebControl).Enabled = Enabled
-            CType(TXTPrefix, WebControl).Enabled = Enabled
-            CType(TXTSufix, WebControl).Enabled = Enabled
-            CType(TTNIncBy, WebControl).Enabled = Enabled
-            CType(TTNMaximum, WebControl).Enabled = Enabled
-            CType(TXTPresentYear, WebControl).Enabled = Enabled
-            CType(TXTPresentMonth, WebControl).Enabled = Enabled
-            CType(TTNFormatDigit, WebControl).Enabled = Enabled
+            TXTLocation.Enabled = Enabled
+            TTNInitialVal.Enabled = Enabled
+            TTNCurrentVal.Enabled = Enabled
+            TXTPrefix.Enabled = Enabled
+            TXTSufix.Enabled = Enabled
+            TTNIncBy.Enabled = Enabled
+            TTNMaximum.Enabled = Enabled
+            TXTPresentYear.Enabled = Enabled
+            TXTPresentMonth.Enabled = Enabled
+            TTNFormatDigit.Enabled = Enabled
         Catch
             Throw
         End Try
@@ -253,7 +253,7 @@ Partial Public Class UL_SAMSequenceCreator_Add
     End Function
     Public Function FnEnableKeyCtls(ByVal Enabled As Boolean)
         Try
-            CType(TXTPurpose, WebControl).Enabled = Enabled
+            TXTPurpose.Enabled = Enabled
         Catch
             Throw
         End Try
@@ -406,11 +406,11 @@ Partial Public Class UL_SAMSequenceCreator_Add
     Public Function FnFocusToFirstKCtl()
         Try
             If IsChildPage = True Then
-                If CType(TXTPurpose, WebControl).Enabled = True Then
+                If TXTPurpose.Enabled = True Then
                     SetFocus("TXTPurpose")
                 End If
             Else
-                If CType(TXTPurpose, WebControl).Enabled = True Then
+                If TXTPurpose.Enabled = True Then
                     SetFocus("TXTPurpose")
                 End If
             End If

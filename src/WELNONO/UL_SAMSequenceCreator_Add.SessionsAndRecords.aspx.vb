@@ -451,7 +451,7 @@ Partial Public Class UL_SAMSequenceCreator_Add
                 Select Case intCtr
                     Case 3
                         '--- Assign values to key fields seperated by Splitter "#"
-                        CType(TXTPurpose, TextBox).Text = StrKVal(3).ToString
+                        TXTPurpose.Text = StrKVal(3).ToString
                 End Select
             Next intCtr
             If StrKVal.Length > 2 Then  'Key Fields Exist 

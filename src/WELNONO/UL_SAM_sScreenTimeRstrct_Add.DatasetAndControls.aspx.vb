@@ -45,7 +45,7 @@ Partial Class UL_SAM_sScreenTimeRstrct_Add
 
 
                 .Item("DMenu_Id") = DTXTMenu_Id.Text.ToString
-                .Item("Menu_Id") = CType(TXTMenu_Id, TextBox).Text.ToString
+                .Item("Menu_Id") = TXTMenu_Id.Text.ToString
 
             End With
 
@@ -84,33 +84,33 @@ Partial Class UL_SAM_sScreenTimeRstrct_Add
 
                 ' Times are stored as the raw text of the boxes, with no parsing or range check
                 ' here; an empty box is stored as an empty string.
-                .Item("SundayStartTime") = CType(TIMSundayStartTime, TextBox).Text.ToString
+                .Item("SundayStartTime") = TIMSundayStartTime.Text.ToString
 
-                .Item("SundayEndTime") = CType(TIMSundayEndTime, TextBox).Text.ToString
+                .Item("SundayEndTime") = TIMSundayEndTime.Text.ToString
 
-                .Item("MondayStartTime") = CType(TIMMondayStartTime, TextBox).Text.ToString
+                .Item("MondayStartTime") = TIMMondayStartTime.Text.ToString
 
-                .Item("MondayEndTime") = CType(TIMMondayEndTime, TextBox).Text.ToString
+                .Item("MondayEndTime") = TIMMondayEndTime.Text.ToString
 
-                .Item("TuesdayStartTime") = CType(TIMTuesdayStartTime, TextBox).Text.ToString
+                .Item("TuesdayStartTime") = TIMTuesdayStartTime.Text.ToString
 
-                .Item("TuesdayEndTime") = CType(TIMTuesdayEndTime, TextBox).Text.ToString
+                .Item("TuesdayEndTime") = TIMTuesdayEndTime.Text.ToString
 
-                .Item("WednesdayStartTime") = CType(TIMWednesdayStartTime, TextBox).Text.ToString
+                .Item("WednesdayStartTime") = TIMWednesdayStartTime.Text.ToString
 
-                .Item("WednesdayEndTime") = CType(TIMWednesdayEndTime, TextBox).Text.ToString
+                .Item("WednesdayEndTime") = TIMWednesdayEndTime.Text.ToString
 
-                .Item("ThursdayStartTime") = CType(TIMThursdayStartTime, TextBox).Text.ToString
+                .Item("ThursdayStartTime") = TIMThursdayStartTime.Text.ToString
 
-                .Item("ThursdayEndTime") = CType(TIMThursdayEndTime, TextBox).Text.ToString
+                .Item("ThursdayEndTime") = TIMThursdayEndTime.Text.ToString
 
-                .Item("FridayStartTime") = CType(TIMFridayStartTime, TextBox).Text.ToString
+                .Item("FridayStartTime") = TIMFridayStartTime.Text.ToString
 
-                .Item("FridayEndTime") = CType(TIMFridayEndTime, TextBox).Text.ToString
+                .Item("FridayEndTime") = TIMFridayEndTime.Text.ToString
 
-                .Item("SaturdayStartTime") = CType(TIMSaturdayStartTime, TextBox).Text.ToString
+                .Item("SaturdayStartTime") = TIMSaturdayStartTime.Text.ToString
 
-                .Item("SaturdayEndTime") = CType(TIMSaturdayEndTime, TextBox).Text.ToString
+                .Item("SaturdayEndTime") = TIMSaturdayEndTime.Text.ToString
 
             End With
             ''m_TBLCONTROL
@@ -181,7 +181,7 @@ Partial Class UL_SAM_sScreenTimeRstrct_Add
                 ' A blank row holds DBNull, and FnChkDBNull is given the target type so the cast
                 ' that follows gets a usable value.
                 DTXTMenu_Id.Text = CType(FnChkDBNull(.Item("DMenu_Id"), "String"), String)
-                CType(TXTMenu_Id, TextBox).Text = CType(FnChkDBNull(.Item("Menu_Id"), "String"), String)
+                TXTMenu_Id.Text = CType(FnChkDBNull(.Item("Menu_Id"), "String"), String)
 
             End With
 
@@ -218,33 +218,33 @@ Partial Class UL_SAM_sScreenTimeRstrct_Add
             With dsFlds.Tables("SAM_tScrTimeRstrctDetl").Rows(0)
 
 
-                CType(TIMSundayStartTime, TextBox).Text = CType(FnChkDBNull(.Item("SundayStartTime"), "String"), String)
+                TIMSundayStartTime.Text = CType(FnChkDBNull(.Item("SundayStartTime"), "String"), String)
 
-                CType(TIMSundayEndTime, TextBox).Text = CType(FnChkDBNull(.Item("SundayEndTime"), "String"), String)
+                TIMSundayEndTime.Text = CType(FnChkDBNull(.Item("SundayEndTime"), "String"), String)
 
-                CType(TIMMondayStartTime, TextBox).Text = CType(FnChkDBNull(.Item("MondayStartTime"), "String"), String)
+                TIMMondayStartTime.Text = CType(FnChkDBNull(.Item("MondayStartTime"), "String"), String)
 
-                CType(TIMMondayEndTime, TextBox).Text = CType(FnChkDBNull(.Item("MondayEndTime"), "String"), String)
+                TIMMondayEndTime.Text = CType(FnChkDBNull(.Item("MondayEndTime"), "String"), String)
 
-                CType(TIMTuesdayStartTime, TextBox).Text = CType(FnChkDBNull(.Item("TuesdayStartTime"), "String"), String)
+                TIMTuesdayStartTime.Text = CType(FnChkDBNull(.Item("TuesdayStartTime"), "String"), String)
 
-                CType(TIMTuesdayEndTime, TextBox).Text = CType(FnChkDBNull(.Item("TuesdayEndTime"), "String"), String)
+                TIMTuesdayEndTime.Text = CType(FnChkDBNull(.Item("TuesdayEndTime"), "String"), String)
 
-                CType(TIMWednesdayStartTime, TextBox).Text = CType(FnChkDBNull(.Item("WednesdayStartTime"), "String"), String)
+                TIMWednesdayStartTime.Text = CType(FnChkDBNull(.Item("WednesdayStartTime"), "String"), String)
 
-                CType(TIMWednesdayEndTime, TextBox).Text = CType(FnChkDBNull(.Item("WednesdayEndTime"), "String"), String)
+                TIMWednesdayEndTime.Text = CType(FnChkDBNull(.Item("WednesdayEndTime"), "String"), String)
 
-                CType(TIMThursdayStartTime, TextBox).Text = CType(FnChkDBNull(.Item("ThursdayStartTime"), "String"), String)
+                TIMThursdayStartTime.Text = CType(FnChkDBNull(.Item("ThursdayStartTime"), "String"), String)
 
-                CType(TIMThursdayEndTime, TextBox).Text = CType(FnChkDBNull(.Item("ThursdayEndTime"), "String"), String)
+                TIMThursdayEndTime.Text = CType(FnChkDBNull(.Item("ThursdayEndTime"), "String"), String)
 
-                CType(TIMFridayStartTime, TextBox).Text = CType(FnChkDBNull(.Item("FridayStartTime"), "String"), String)
+                TIMFridayStartTime.Text = CType(FnChkDBNull(.Item("FridayStartTime"), "String"), String)
 
-                CType(TIMFridayEndTime, TextBox).Text = CType(FnChkDBNull(.Item("FridayEndTime"), "String"), String)
+                TIMFridayEndTime.Text = CType(FnChkDBNull(.Item("FridayEndTime"), "String"), String)
 
-                CType(TIMSaturdayStartTime, TextBox).Text = CType(FnChkDBNull(.Item("SaturdayStartTime"), "String"), String)
+                TIMSaturdayStartTime.Text = CType(FnChkDBNull(.Item("SaturdayStartTime"), "String"), String)
 
-                CType(TIMSaturdayEndTime, TextBox).Text = CType(FnChkDBNull(.Item("SaturdayEndTime"), "String"), String)
+                TIMSaturdayEndTime.Text = CType(FnChkDBNull(.Item("SaturdayEndTime"), "String"), String)
 
             End With
             ''m_TBLCONTROL
@@ -307,59 +307,59 @@ Partial Class UL_SAM_sScreenTimeRstrct_Add
 
             'TIMSundayStartTime
 
-            CType(TIMSundayStartTime, TextBox).Text = ""
+            TIMSundayStartTime.Text = ""
 
             'TIMSundayEndTime
 
-            CType(TIMSundayEndTime, TextBox).Text = ""
+            TIMSundayEndTime.Text = ""
 
             'TIMMondayStartTime
 
-            CType(TIMMondayStartTime, TextBox).Text = ""
+            TIMMondayStartTime.Text = ""
 
             'TIMMondayEndTime
 
-            CType(TIMMondayEndTime, TextBox).Text = ""
+            TIMMondayEndTime.Text = ""
 
             'TIMTuesdayStartTime
 
-            CType(TIMTuesdayStartTime, TextBox).Text = ""
+            TIMTuesdayStartTime.Text = ""
 
             'TIMTuesdayEndTime
 
-            CType(TIMTuesdayEndTime, TextBox).Text = ""
+            TIMTuesdayEndTime.Text = ""
 
             'TIMWednesdayStartTime
 
-            CType(TIMWednesdayStartTime, TextBox).Text = ""
+            TIMWednesdayStartTime.Text = ""
 
             'TIMWednesdayEndTime
 
-            CType(TIMWednesdayEndTime, TextBox).Text = ""
+            TIMWednesdayEndTime.Text = ""
 
             'TIMThursdayStartTime
 
-            CType(TIMThursdayStartTime, TextBox).Text = ""
+            TIMThursdayStartTime.Text = ""
 
             'TIMThursdayEndTime
 
-            CType(TIMThursdayEndTime, TextBox).Text = ""
+            TIMThursdayEndTime.Text = ""
 
             'TIMFridayStartTime
 
-            CType(TIMFridayStartTime, TextBox).Text = ""
+            TIMFridayStartTime.Text = ""
 
             'TIMFridayEndTime
 
-            CType(TIMFridayEndTime, TextBox).Text = ""
+            TIMFridayEndTime.Text = ""
 
             'TIMSaturdayStartTime
 
-            CType(TIMSaturdayStartTime, TextBox).Text = ""
+            TIMSaturdayStartTime.Text = ""
 
             'TIMSaturdayEndTime
 
-            CType(TIMSaturdayEndTime, TextBox).Text = ""
+            TIMSaturdayEndTime.Text = ""
 
             HDN_HDU_PK_ID.Value = ""
             HDN_URL.Value = ""
@@ -388,7 +388,7 @@ Partial Class UL_SAM_sScreenTimeRstrct_Add
 
             'TXTMenu_Id
 
-            CType(TXTMenu_Id, TextBox).Text = ""
+            TXTMenu_Id.Text = ""
 
         Catch
             Throw
@@ -401,11 +401,11 @@ Partial Class UL_SAM_sScreenTimeRstrct_Add
         Try
             If IsChildPage Then
                 ' Focus is set only when the box is enabled; otherwise focus is left unchanged.
-                If CType(TIMSundayStartTime, TextBox).Enabled Then
+                If TIMSundayStartTime.Enabled Then
                     SetFocus("TIMSundayStartTime")
                 End If
             Else
-                If CType(TIMSundayStartTime, TextBox).Enabled Then
+                If TIMSundayStartTime.Enabled Then
                     SetFocus("TIMSundayStartTime")
                 End If
             End If
@@ -441,59 +441,59 @@ Partial Class UL_SAM_sScreenTimeRstrct_Add
 
             'TIMSundayStartTime
 
-            CType(TIMSundayStartTime, TextBox).Enabled = Enabled
+            TIMSundayStartTime.Enabled = Enabled
 
             'TIMSundayEndTime
 
-            CType(TIMSundayEndTime, TextBox).Enabled = Enabled
+            TIMSundayEndTime.Enabled = Enabled
 
             'TIMMondayStartTime
 
-            CType(TIMMondayStartTime, TextBox).Enabled = Enabled
+            TIMMondayStartTime.Enabled = Enabled
 
             'TIMMondayEndTime
 
-            CType(TIMMondayEndTime, TextBox).Enabled = Enabled
+            TIMMondayEndTime.Enabled = Enabled
 
             'TIMTuesdayStartTime
 
-            CType(TIMTuesdayStartTime, TextBox).Enabled = Enabled
+            TIMTuesdayStartTime.Enabled = Enabled
 
             'TIMTuesdayEndTime
 
-            CType(TIMTuesdayEndTime, TextBox).Enabled = Enabled
+            TIMTuesdayEndTime.Enabled = Enabled
 
             'TIMWednesdayStartTime
 
-            CType(TIMWednesdayStartTime, TextBox).Enabled = Enabled
+            TIMWednesdayStartTime.Enabled = Enabled
 
             'TIMWednesdayEndTime
 
-            CType(TIMWednesdayEndTime, TextBox).Enabled = Enabled
+            TIMWednesdayEndTime.Enabled = Enabled
 
             'TIMThursdayStartTime
 
-            CType(TIMThursdayStartTime, TextBox).Enabled = Enabled
+            TIMThursdayStartTime.Enabled = Enabled
 
             'TIMThursdayEndTime
 
-            CType(TIMThursdayEndTime, TextBox).Enabled = Enabled
+            TIMThursdayEndTime.Enabled = Enabled
 
             'TIMFridayStartTime
 
-            CType(TIMFridayStartTime, TextBox).Enabled = Enabled
+            TIMFridayStartTime.Enabled = Enabled
 
             'TIMFridayEndTime
 
-            CType(TIMFridayEndTime, TextBox).Enabled = Enabled
+            TIMFridayEndTime.Enabled = Enabled
 
             'TIMSaturdayStartTime
 
-            CType(TIMSaturdayStartTime, TextBox).Enabled = Enabled
+            TIMSaturdayStartTime.Enabled = Enabled
 
             'TIMSaturdayEndTime
 
-            CType(TIMSaturdayEndTime, TextBox).Enabled = Enabled
+            TIMSaturdayEndTime.Enabled = Enabled
 
         Catch
             Throw
@@ -531,7 +531,7 @@ Partial Class UL_SAM_sScreenTimeRstrct_Add
 
             'TXTMenu_Id
 
-            CType(TXTMenu_Id, TextBox).Enabled = Enabled
+            TXTMenu_Id.Enabled = Enabled
 
         Catch
             Throw
@@ -790,11 +790,11 @@ Partial Class UL_SAM_sScreenTimeRstrct_Add
             If IsChildPage Then
                 ' Focus is set only when the key box is enabled; otherwise focus is left
                 ' unchanged.
-                If CType(TXTMenu_Id, TextBox).Enabled Then
+                If TXTMenu_Id.Enabled Then
                     SetFocus("TXTMenu_Id")
                 End If
             Else
-                If CType(TXTMenu_Id, TextBox).Enabled Then
+                If TXTMenu_Id.Enabled Then
                     SetFocus("TXTMenu_Id")
                 End If
             End If

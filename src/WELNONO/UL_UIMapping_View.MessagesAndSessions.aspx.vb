@@ -625,7 +625,7 @@ Partial Public Class UL_UIMapping_View
                 Select Case i
                     Case 3
                         ' The cast requires TTtext to be a TextBox.
-                        CType(TXTScrId, TextBox).Text = StrKeyVal(3).ToString
+                        TXTScrId.Text = StrKeyVal(3).ToString
                     Case Else
 
                 End Select

@@ -238,14 +238,14 @@ Namespace WELNONO
                 ' dsFlds.
                 With dsFlds.Tables(0).Rows(0)
                     .Item("DUsrID") = DTXTUsrID.Text.ToString
-                    .Item("UsrID") = CType(TXTUsrID, TextBox).Text.ToString
-                    .Item("UsrName") = CType(TXTUsrName, TextBox).Text.ToString
+                    .Item("UsrID") = TXTUsrID.Text.ToString
+                    .Item("UsrName") = TXTUsrName.Text.ToString
                     .Item("DEmpId") = DTXTEmpId.Text.ToString
-                    .Item("EmpId") = CType(TXTEmpId, TextBox).Text.ToString
+                    .Item("EmpId") = TXTEmpId.Text.ToString
                     .Item("DBrId") = DTXTBrId.Text.ToString
-                    .Item("BrId") = CType(TXTBrId, TextBox).Text.ToString
+                    .Item("BrId") = TXTBrId.Text.ToString
                     .Item("DDefaultRoleId") = DTXTDefaultRoleId.Text.ToString
-                    .Item("DefaultRoleId") = CType(TXTDefaultRoleId, TextBox).Text.ToString
+                    .Item("DefaultRoleId") = TXTDefaultRoleId.Text.ToString
                     .Item("FromDate") = TTDFromDate.Text.ToString
                     .Item("ToDate") = TTDToDate.Text.ToString
                     .Item("BlockStatus") = CBOBlockStatus.SelectedItem.Value.ToString
@@ -270,14 +270,14 @@ Namespace WELNONO
             Try
                 With dsFlds.Tables(0).Rows(0)
                     DTXTUsrID.Text = CType(FnChkDBNull(.Item("DUsrID"), "String"), String)
-                    CType(TXTUsrID, TextBox).Text = CType(FnChkDBNull(.Item("UsrID"), "String"), String)
-                    CType(TXTUsrName, TextBox).Text = CType(FnChkDBNull(.Item("UsrName"), "String"), String)
+                    TXTUsrID.Text = CType(FnChkDBNull(.Item("UsrID"), "String"), String)
+                    TXTUsrName.Text = CType(FnChkDBNull(.Item("UsrName"), "String"), String)
                     DTXTEmpId.Text = CType(FnChkDBNull(.Item("DEmpId"), "String"), String)
-                    CType(TXTEmpId, TextBox).Text = CType(FnChkDBNull(.Item("EmpId"), "String"), String)
+                    TXTEmpId.Text = CType(FnChkDBNull(.Item("EmpId"), "String"), String)
                     DTXTBrId.Text = CType(FnChkDBNull(.Item("DBrId"), "String"), String)
-                    CType(TXTBrId, TextBox).Text = CType(FnChkDBNull(.Item("BrId"), "String"), String)
+                    TXTBrId.Text = CType(FnChkDBNull(.Item("BrId"), "String"), String)
                     DTXTDefaultRoleId.Text = CType(FnChkDBNull(.Item("DDefaultRoleId"), "String"), String)
-                    CType(TXTDefaultRoleId, TextBox).Text = CType(FnChkDBNull(.Item("DefaultRoleId"), "String"), String)
+                    TXTDefaultRoleId.Text = CType(FnChkDBNull(.Item("DefaultRoleId"), "String"), String)
                     TTDFromDate.Text = CType(FnChkDBNull(.Item("FromDate"), "String"), String)
                     TTDToDate.Text = CType(FnChkDBNull(.Item("ToDate"), "String"), String)
                     ' A single-select list rejects a second selected item, so the old selection is
@@ -513,7 +513,7 @@ Namespace WELNONO
         End Function
         Public Function FnEnableKeyCtls(ByVal Enabled As Boolean)
             Try
-                CType(TXTUsrID, TextBox).Enabled = Enabled
+                TXTUsrID.Enabled = Enabled
                 'Here key controls are user entered. If any one of the Key controls also has Find, whether that particular control will be enabled or not has to be catered. Generally, if the ctrl is enabled it is a new record and find cannot be used to fetch the record.
 
             Catch
