@@ -514,7 +514,8 @@ Partial Public Class UL_BranchEntity_Add
                 Next
                 DtList = Nothing
             End If
-            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strValf, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strValf, "String")).Selected = True
+            Dim liSelItem As System.Web.UI.WebControls.ListItem = ctrlName.Items.FindByValue(FnChkDBNull(strValf, "String"))
+            If Not IsNothing(liSelItem) Then liSelItem.Selected = True
         Catch
             Throw
         End Try

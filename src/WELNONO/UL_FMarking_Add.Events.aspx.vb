@@ -244,7 +244,8 @@ Partial Public Class UL_FMarking_Add
             ' The value kept from before the refresh must be in the new list. FindByValue returns
             ' Nothing otherwise, and the resulting exception is rethrown to the caller. An empty
             ' value always matches the "<Select>" entry.
-            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strValf, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strValf, "String")).Selected = True
+            Dim liSelItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(strValf, "String"))
+            If Not IsNothing(liSelItem) Then liSelItem.Selected = True
         Catch
             Throw
         End Try

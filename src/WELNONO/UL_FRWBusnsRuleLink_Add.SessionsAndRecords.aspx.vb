@@ -414,7 +414,8 @@ Partial Public Class UL_FRWBusnsRuleLink_Add
             ' Requires the previously selected value to still be among the refreshed items, since
             ' FindByValue otherwise returns Nothing; with no earlier selection the empty value
             ' reselects the "<Select>" entry.
-            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strSelectVal, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strSelectVal, "String")).Selected = True
+            Dim liSelItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(strSelectVal, "String"))
+            If Not IsNothing(liSelItem) Then liSelItem.Selected = True
         Catch
             Throw
         End Try

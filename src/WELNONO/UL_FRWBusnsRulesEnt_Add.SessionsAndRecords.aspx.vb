@@ -407,9 +407,8 @@ Partial Public Class UL_FRWBusnsRulesEnt_Add
             End If
 
             'maintains the selected item after postback
-            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strItemCode, "String"))) Then
-                ctrlName.Items.FindByValue(FnChkDBNull(strItemCode, "String")).Selected = True
-            End If
+            Dim liSelItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(strItemCode, "String"))
+            If Not IsNothing(liSelItem) Then liSelItem.Selected = True
 
         Catch
             Throw

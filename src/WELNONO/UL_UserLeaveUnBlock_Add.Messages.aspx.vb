@@ -412,9 +412,8 @@ Partial Public Class UL_UserLeaveUnBlock_Add
 
             ' The value selected before the refill is selected again when it is still listed. When nothing was selected,
             ' SelValue is "" and the "<Select>" entry is chosen.
-            If ctrlName.Items.FindByValue(FnChkDBNull(SelValue, "String")) IsNot Nothing Then
-                ctrlName.Items.FindByValue(FnChkDBNull(SelValue, "String")).Selected = True
-            End If
+            Dim liSelItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(SelValue, "String"))
+            If Not IsNothing(liSelItem) Then liSelItem.Selected = True
         Catch
 
             Throw
